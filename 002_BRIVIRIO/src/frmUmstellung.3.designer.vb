@@ -1,0 +1,6 @@
+Imports DevExpress.Utils
+
+Partial Class frmUmstellung
+    Inherits DevExpress.XtraEditors.XtraForm
+
+End Class
