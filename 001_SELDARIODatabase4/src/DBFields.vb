@@ -4,7 +4,7 @@ Public Class DBFields
 
     Public FieldArray As New List(Of DBFieldArray)
 
-    Public Sub Add(ByVal FieldName As String, ByVal FieldValue As Object, ByVal FieldType As DBFieldArray.DatenTyp)
+    Public Sub Add(ByVal FieldName As String, ByVal FieldValue As Object, Optional ByVal FieldType As DBFieldArray.DatenTyp = DBFieldArray.DatenTyp.Text)
         Try
             Dim fd As New DBFieldArray
             fd.FieldName = FieldName

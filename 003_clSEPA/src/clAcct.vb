@@ -74,7 +74,7 @@ Public Class clAcct
                 myElement.AppendChild(errNode)
                 pErrorOccured = True
             End If
-            Dim myIBAN As New clSEPA.SupportingClasses.IBAN.IBAN(Me.IBAN)
+            Dim myIBAN As New clSEPA.IBAN(Me.IBAN)
             If Not myIBAN.ValidateIBAN(Me.IBAN) Then
                 errNode = MyErrorDoc.CreateElement("Error")
                 errNode.InnerText = "@ERROR: Die IBAN konnte nicht validiert werden."

@@ -19,6 +19,7 @@ Public Module sharedFunctions
         PID
         ETE
         AVI
+        AVIS = AVI
     End Enum
     Public Enum enKind
         DbtrAgt = 1

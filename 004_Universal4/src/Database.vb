@@ -16,6 +16,15 @@ Public Class Database
         Oracle = 4
         DB2 = 5
         MySQL = 6
+        SQLServer = SQL
+        SQL_OLEDB = SQL
+        ADO = SQL
+        SqlClient = SQL
+        Access_OLEDB = Access
+        OLEDB = Access
+        OleDBAccess = Access
+        [Default] = None
+        Standard = None
     End Enum
 
     Public Enum EnumFieldType

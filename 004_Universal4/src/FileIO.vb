@@ -17,6 +17,7 @@ Public Class FileIO
     _Unicode
     _BigEndianUnicode
     _ANSI1252
+    [Default] = _Default
   End Enum
 
 #Region " WriteErrorLog "
