@@ -1,0 +1,95 @@
+' SELDARIO_Database4 (query builder) and Universal4 (INI files, null converters, SQL text helpers).
+Public Class UtilityTests
+    Shared ReadOnly Stamp As New Date(2024, 3, 5, 14, 5, 9)
+
+    <Fact>
+    Public Sub QueriesAreBuiltPerType()
+        Dim f As New SELDARIO_Database4.DBFields
+        f.Add("Name", "O'Brien")
+        f.Add("Anzahl", "12", SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
+        f.Add("Betrag", 2.5, SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlDBL)
+        f.Add("Datum", Stamp, SELDARIO_Database4.DBFieldArray.DatenTyp.Datum)
+        Const sqlVals = "'O''Brien', 12, 2.5, '20240305 14:05:09'"
+        Assert.Equal("INSERT INTO T (Name, Anzahl, Betrag, Datum) VALUES (" & sqlVals & ")", f.CreateQuery(SELDARIO_Database4.DBFields.QueryType.INSERT, Universal4.Database.EnumConnectionType.SQLServer, "T"))
+        Assert.Equal("INSERT INTO T (Name, Anzahl, Betrag, Datum) VALUES ('O''Brien', 12, 2.5, #03/05/2024 14:05:09#)", f.CreateQuery(2, Universal4.Database.EnumConnectionType.Access, "T"))
+        Assert.Equal("UPDATE T SET Name='O''Brien', Anzahl=12, Betrag=2.5, Datum='20240305 14:05:09' WHERE ID=1", f.CreateQuery(SELDARIO_Database4.DBFields.QueryType.UPDATE, Universal4.Database.EnumConnectionType.SQLServer, "T", "ID=1"))
+        Assert.Equal("UPDATE T SET Name='O''Brien', Anzahl=12, Betrag=2.5, Datum=#03/05/2024 14:05:09# WHERE ID=1", f.CreateQuery(SELDARIO_Database4.DBFields.QueryType.UPDATE, Universal4.Database.EnumConnectionType.Access, "T", "WHERE ID=1"))
+        Assert.Equal("DELETE FROM T WHERE Name='O''Brien' AND Anzahl=12 AND Betrag=2.5 AND Datum='20240305 14:05:09'", f.CreateQuery(SELDARIO_Database4.DBFields.QueryType.DELETE, Universal4.Database.EnumConnectionType.SQLServer, "T"))
+        ' An unset date (before 1800) is left out of an UPDATE.
+        f.Clear()
+        f.Add("Name", "x")
+        f.Add("Datum", Date.MinValue, SELDARIO_Database4.DBFieldArray.DatenTyp.Datum)
+        f.Add("Nr", 1, SELDARIO_Database4.DBFieldArray.DatenTyp.Numeric)
+        Assert.Equal("UPDATE T SET Name='x', Nr=1 WHERE ID=1", f.CreateQuery(SELDARIO_Database4.DBFields.QueryType.UPDATE, Universal4.Database.EnumConnectionType.SQLServer, "T", "ID=1"))
+    End Sub
+
+    <Fact>
+    Public Sub MaxIdFindAndWhereAreBuilt()
+        Dim f As New SELDARIO_Database4.DBFields
+        f.Add("Notiz", "%Mahnung%", SELDARIO_Database4.DBFieldArray.DatenTyp.TextMemo)
+        f.Add("Nr", 3, SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
+        Assert.Equal("INSERT INTO T (ID, Notiz, Nr) SELECT MAX(ID) + 1, '%Mahnung%', 3 FROM T", f.CreateQueryMaxID(Universal4.Database.EnumConnectionType.SQLServer, "T", "ID"))
+        Assert.Equal("SELECT ID FROM T WHERE Notiz LIKE '%Mahnung%' AND Nr = 3", f.CreateFindIDSelect(Universal4.Database.EnumConnectionType.Access, "T", "ID"))
+        Assert.Equal(" WHERE Notiz='%Mahnung%' AND Nr=3", f.CreateWhereCondition(Universal4.Database.EnumConnectionType.SQLServer))
+    End Sub
+
+    <Fact>
+    Public Sub IniValuesAreWrittenAndRead()
+        Dim ini = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N") & ".ini")
+        Try
+            Assert.True(Universal4.FileIO.INIWrite(ini, "Umstellung", "DBTypFIBU", "SQL"))
+            Universal4.FileIO.INIWrite(ini, "Sync", "SyncActive", True)
+            Universal4.FileIO.INIWrite(ini, "Umstellung", "Anzahl", 42)
+            Universal4.FileIO.INIWrite(ini, "Umstellung", "DBTypFIBU", "ACCESS")
+            Assert.Equal({"[Umstellung]", "Anzahl = 42", "DBTypFIBU = ACCESS", "[Sync]", "SyncActive = True"}, File.ReadAllLines(ini))
+            Assert.Equal("ACCESS", Universal4.FileIO.INIRead(ini, "umstellung", "dbtypfibu", ""))
+            Assert.Equal(CObj(42), Universal4.FileIO.INIRead(ini, "Umstellung", "Anzahl", 0))
+            Assert.Equal(CObj(True), Universal4.FileIO.INIRead(ini, "Sync", "SyncActive", False))
+            Assert.Equal("-", Universal4.FileIO.INIRead(ini, "Sync", "Anzahl", "-"))
+        Finally
+            File.Delete(ini)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub NullConvertersGiveDefaultsOrValues()
+        Assert.Equal("-", Universal4.Database.NINS(DBNull.Value, "-"))
+        Assert.Equal("", Universal4.Database.NINS(Nothing))
+        Assert.Equal("12 Stk", Universal4.Database.NINS(12, "", " Stk"))
+        Assert.Equal(7, Universal4.Database.NINI(DBNull.Value, 7))
+        Assert.Equal(13, Universal4.Database.NINI("12", 0, 1))
+        Assert.Equal(3, Universal4.Database.NINI("abc", 3))
+        Assert.Equal(0.0, Universal4.Database.NIND(Nothing))
+        Assert.Equal(3.5, Universal4.Database.NIND(2.5, 0, 1))
+        Assert.True(Universal4.Database.NINB(True) And Universal4.Database.NINB(1) And Universal4.Database.NINB(-1))
+        Assert.False(Universal4.Database.NINB(DBNull.Value) Or Universal4.Database.NINB(Nothing) Or Universal4.Database.NINB("TRUE"))
+        Assert.True(Universal4.Database.NINB("wahr", True) And Universal4.Database.NINB("5", True))
+        Assert.False(Universal4.Database.NINB("0", True))
+        Assert.Equal(Date.MinValue, Universal4.Database.NINT(DBNull.Value))
+        Assert.Equal(New Date(2024, 5, 1), Universal4.Database.NINT(Nothing, "2024-05-01"))
+        Assert.Equal(Stamp.Date, Universal4.Database.NINT(Stamp, Nothing, Universal4.Database.EnumTimeType.DateOnly))
+    End Sub
+
+    <Fact>
+    Public Sub DatesAreWrittenPerConnectionType()
+        Assert.Equal("'20240305'", Universal4.Database.DBDate(Stamp))
+        Assert.Equal("'20240306'", Universal4.Database.DBDate(Stamp, Universal4.Database.EnumConnectionType.SQL, 1))
+        Assert.Equal("#2024/3/5#", Universal4.Database.DBDate(Stamp, Universal4.Database.EnumConnectionType.Access))
+        Assert.Equal("TIMESTAMP'2024-03-05 00:00:00'", Universal4.Database.DBDate(Stamp, Universal4.Database.EnumConnectionType.Oracle))
+        Assert.Equal("'2024-03-05'", Universal4.Database.DBDate(Stamp, Universal4.Database.EnumConnectionType.MySQL))
+        Assert.Equal("'20240305 14:05:09'", Universal4.Database.DBDateTime(Stamp, Universal4.Database.EnumConnectionType.ADO))
+        Assert.Equal("'20240305 14:35:09'", Universal4.Database.DBDateTime(Stamp, Universal4.Database.EnumConnectionType.SqlClient, 30))
+        Assert.Equal("#2024/3/5 14:05:09#", Universal4.Database.DBDateTime(Stamp, Universal4.Database.EnumConnectionType.OleDBAccess))
+        Assert.Equal("'2024-03-05-14.05.09'", Universal4.Database.DBDateTime(Stamp, Universal4.Database.EnumConnectionType.DB2))
+    End Sub
+
+    <Fact>
+    Public Sub LikePatternsAreRewrittenForSqlAndAccess()
+        Const q = "SELECT * FROM Adr WHERE Name LIKE 'M*er?' AND PLZ like '#1*'"
+        Const ansi = "SELECT * FROM Adr WHERE Name LIKE 'M%er_' AND PLZ like '[0-9]1%'"
+        Assert.Equal(ansi, Universal4.Database.DBCorrectCommandString(q, Universal4.Database.EnumConnectionType.SQL))
+        Assert.Equal(ansi, Universal4.Database.DBCorrectCommandString(q, Universal4.Database.EnumConnectionType.Access))
+        Assert.Equal(q, Universal4.Database.DBCorrectCommandString(q))
+        Assert.Equal("SELECT Name FROM T WHERE Name LIKE 'M*'", Universal4.Database.DBCorrectCommandString("SELECT [Name] FROM T WHERE Name LIKE 'M*'", Universal4.Database.EnumConnectionType.MySQL))
+    End Sub
+End Class
