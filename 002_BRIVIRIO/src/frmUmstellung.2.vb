@@ -112,7 +112,7 @@ Partial Public Class frmUmstellung
                     ' type and ignored.
                     DBConnect(dbFIBU, beFIBUDBServer.Text)
                 Case "SQL"
-                    DBConnect(dbFIBU, beFIBUDBServer.Text, txtFIBUDBName.Text, txtFIBUDBUser.Text, txtFIBUDBPw.Text, EnumConnectionType.OleDB, False)
+                    DBConnect(dbFIBU, beFIBUDBServer.Text, txtFIBUDBName.Text, txtFIBUDBUser.Text, txtFIBUDBPw.Text, EnumConnectionType.ADO, False)
             End Select
 
             ' The settings are saved before the connection is checked, so settings that fail to

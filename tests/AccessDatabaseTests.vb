@@ -1,0 +1,39 @@
+' The program's own database in Access mode and Universal4 on an Access file, both through stubs/OleDb.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+Public Class AccessDatabaseTests
+    <Fact>
+    Public Sub OwnDatabaseIsCreatedUpgradedAndReopened()
+        Dim dir = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(dir)
+        MyConnection = New clDatabase(dir & "\")
+        Assert.True(File.Exists(Path.Combine(dir, "FIBSEPA.mdb")))
+        Assert.Equal(Application.StartupPath & "\SEPA-Dateien\", getGrundeinstellung(enGrundeinstellungen.Ausgabepfad))
+        Assert.Equal("", getGrundeinstellung(enGrundeinstellungen.Sicherungspfad))
+        Assert.True(setGrundeinstellung(enGrundeinstellungen.Sicherungspfad, "C:\Daten\O'Brien\"))
+        MyConnection.CloseDB()
+
+        MyConnection = New clDatabase(dir & "\")
+        Dim t As New DataTable
+        MyConnection.SelektionAusfuehren("SELECT DBVERSION FROM systbl", t)
+        Assert.Equal("1.0.0.40", Assert.Single(t.Rows)(0))
+        t = New DataTable
+        MyConnection.SelektionAusfuehren("SELECT Kennung FROM grundeinstellungen", t)
+        Assert.Equal(2, t.Rows.Count)
+        Assert.Equal("C:\Daten\O'Brien\", getGrundeinstellung(enGrundeinstellungen.Sicherungspfad))
+        MyConnection.CloseDB()
+    End Sub
+
+    <Fact>
+    Public Sub BankCodeFileIsReadAndWrittenThroughUniversal4()
+        Dim file = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N") & ".mdb")
+        IO.File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Resourcen", "BLZtoBIC.mdb"), file)
+        Dim db As IDbConnection = Nothing
+        Assert.Equal(Database.EnumConnectionType.Access, Database.DBConnect(db, file))
+        Dim t As New DataTable
+        Assert.True(Database.DBRead(db, t, "SELECT MAX(BIC) AS newBIC FROM BLZtoBic WHERE [Bank-leitzahl] = '37040044'"))
+        Assert.Equal("COBADEFFXXX", t.Rows(0)("newBIC"))
+        Assert.Equal(1, Database.DBExecute(db, "UPDATE BLZtoBic SET BIC = 'TESTDEFFXXX' WHERE [Bank-leitzahl] = '37040044'"))
+        Assert.Equal("TESTDEFFXXX", Database.DBGetValue(db, "BLZtoBic", "BIC", "[Bank-leitzahl] = '37040044'"))
+    End Sub
+End Class
