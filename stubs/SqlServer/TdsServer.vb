@@ -1,6 +1,6 @@
 ' Stands in for Microsoft SQL Server: a small TDS 7.4 server on 127.0.0.1 that answers PRELOGIN
 ' (no encryption), LOGIN7, SQL batches, transaction-manager requests and attention, and runs each
-' statement on MariaDB (session sql_mode MSSQL) through MySqlConnector, after the few rewrites the
+' statement on MariaDB (session sql_mode MSSQL, no backslash escapes) through MySqlConnector, after the few rewrites the
 ' program's own T-SQL needs. The TDS login is handed on as the MariaDB login.
 ' Settings: port as first argument or SQLSERVER_PORT (default 1433); MARIADB_HOST (127.0.0.1), MARIADB_PORT (3306).
 Public Module TdsServer
@@ -154,7 +154,7 @@ Class TdsSession
         Try
             Db = New MySqlConnection(cs.ConnectionString)
             Db.Open()
-            Exec("SET SESSION sql_mode = 'MSSQL'")
+            Exec("SET SESSION sql_mode = 'MSSQL,NO_BACKSLASH_ESCAPES'")
         Catch ex As MySqlException
             ErrorToken(If(ex.Number = 1049, 4060, 18456), ex.Message, 14) : Done(2, 0)
             Return

@@ -1,0 +1,39 @@
+' Shared by the program's tests: the SQL Server stand-in's login (stubs/SqlServer/start.sh settings),
+' temp folders, the form code's private handlers, and closing the modal windows that a job opens.
+Friend Module TestSupport
+    Friend ReadOnly SqlServer As String = "127.0.0.1," & If(Environment.GetEnvironmentVariable("SQLSERVER_PORT"), "1433")
+    Friend ReadOnly SqlUser As String = If(Environment.GetEnvironmentVariable("SQLSERVER_USER"), "sa")
+    Friend ReadOnly SqlPassword As String = If(Environment.GetEnvironmentVariable("SQLSERVER_PASSWORD"), "sepa2026")
+
+    Friend Function NewFolder() As String
+        Dim d = Path.Combine(Path.GetTempPath(), Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(d)
+        Return d
+    End Function
+
+    ''' <summary>
+    ''' Calls a private method of a form, as its button's handler does.
+    ''' </summary>
+    Friend Function CallPrivate(ByVal target As Object, ByVal name As String, ParamArray args() As Object) As Object
+        Return target.GetType().GetMethod(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).Invoke(target, args)
+    End Function
+
+    ''' <summary>
+    ''' Runs the action while a timer closes each modal window it opens (message boxes, dialogs),
+    ''' and returns their titles.
+    ''' </summary>
+    Friend Function WithDialogsClosed(ByVal action As Action) As List(Of String)
+        Dim titles As New List(Of String)
+        Using t As New Timer With {.Interval = 100}
+            AddHandler t.Tick, Sub()
+                                   For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal).ToList()
+                                       titles.Add(f.Text)
+                                       f.Close()
+                                   Next
+                               End Sub
+            t.Start()
+            action()
+        End Using
+        Return titles
+    End Function
+End Module
