@@ -8,6 +8,7 @@ Public Class frmMain
     Public Sub New()
         Text = MyConnection.ConnString
         ClientSize = New Size(340, 380)
+        StartPosition = FormStartPosition.CenterScreen
         Controls.Add(pJobs)
         AddJob("SEPA-Lastschriften CORE", Sub() SEPALauf(Sub() ErstelleLastschrift(clSEPA.clPmtTpInfLS.enLclInstrmCd.CORE)))
         AddJob("SEPA-Lastschriften B2B", Sub() SEPALauf(Sub() ErstelleLastschrift(clSEPA.clPmtTpInfLS.enLclInstrmCd.B2B)))
