@@ -307,9 +307,8 @@ Partial Public Class frmUmstellung
             If My.Computer.FileSystem.FileExists(btnPfadBICMDB.Text) Then
                 DBConnect(dbBIC, btnPfadBICMDB.Text)
 
-                If Database.DBConnectionCheck(dbBIC) Then
-                    lcgWWSVerarbeiten.Enabled = True
-                Else
+                ' A good BIC file keeps the state of the WWS check above.
+                If Not Database.DBConnectionCheck(dbBIC) Then
                     lcgWWSVerarbeiten.Enabled = False
                     DevExpress.XtraEditors.XtraMessageBox.Show("Verbindung zur BLZtoBIC-Datenbank konnte nicht hergestellt werden!", "", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End If
