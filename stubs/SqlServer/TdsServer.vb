@@ -1,5 +1,6 @@
 ' Stands in for Microsoft SQL Server: a small TDS 7.4 server on 127.0.0.1 that answers PRELOGIN
-' (no encryption), LOGIN7, SQL batches, transaction-manager requests and attention, and runs each
+' (no encryption), LOGIN7, SQL batches, sp_executesql calls (commands with parameters), transaction-manager
+' requests and attention, and runs each
 ' statement on MariaDB (session sql_mode MSSQL, no backslash escapes) through MySqlConnector, after the few rewrites the
 ' program's own T-SQL needs. The TDS login is handed on as the MariaDB login.
 ' Settings: port as first argument or SQLSERVER_PORT (default 1433); MARIADB_HOST (127.0.0.1), MARIADB_PORT (3306).
@@ -81,6 +82,7 @@ Class TdsSession
                     Case &H12 : W.Write(New Byte() {0, 0, 11, 0, 6, 1, 0, 17, 0, 1, &HFF, 15, 0, 0, 0, 0, 0, 2})
                     Case &H10 : Login(data)
                     Case 1 : Batch(Encoding.Unicode.GetString(data, SkipHeaders(data), data.Length - SkipHeaders(data)))
+                    Case 3 : Rpc(data)
                     Case &HE : Transaction(data)
                     Case 6 : Done(&H20, 0)
                     Case Else : ErrorToken(50000, "Request type " & type & " is not supported.", 16) : Done(2, 0)
@@ -181,6 +183,60 @@ Class TdsSession
         Next
     End Sub
 
+    ''' <summary>sp_executesql as SqlClient sends a command with parameters: the statement, the declarations,
+    ''' then the values (NVARCHAR, INTN, BITN, FLTN, DATETIMN, DECIMALN/NUMERICN), run with MariaDB parameters.</summary>
+    Private Sub Rpc(d As Byte())
+        Dim pos = SkipHeaders(d), k = 0, sql = "", prms As New List(Of MySqlParameter)
+        Dim u16 = Function() As Integer
+                      pos += 2
+                      Return BitConverter.ToUInt16(d, pos - 2)
+                  End Function
+        Dim n = u16()
+        pos += If(n = &HFFFF, 2, n * 2) + 2
+        While pos < d.Length
+            Dim name = Encoding.Unicode.GetString(d, pos + 1, d(pos) * 2), type = d(pos + 2 + d(pos) * 2), v As Object = DBNull.Value
+            pos += 3 + d(pos) * 2
+            If type = &H6C Then type = DecN ' NUMERICN
+            If type = NVarChar Then
+                Dim max = u16(), ms As New MemoryStream
+                pos += 5
+                If max <> &HFFFF Then
+                    n = u16()
+                    If n <> &HFFFF Then v = Encoding.Unicode.GetString(d, pos, n) : pos += n
+                ElseIf BitConverter.ToInt64(d, pos) = -1 Then
+                    pos += 8
+                Else
+                    pos += 8
+                    Do
+                        n = BitConverter.ToInt32(d, pos) : ms.Write(d, pos + 4, n) : pos += 4 + n
+                    Loop While n > 0
+                    v = Encoding.Unicode.GetString(ms.ToArray())
+                End If
+            Else
+                pos += If(type = DecN, 3, 1)
+                n = d(pos) : pos += 1
+                If n > 0 Then
+                    Select Case type
+                        Case IntN : v = If(n = 1, CLng(d(pos)), If(n = 2, BitConverter.ToInt16(d, pos), If(n = 4, BitConverter.ToInt32(d, pos), BitConverter.ToInt64(d, pos))))
+                        Case BitN : v = d(pos) <> 0
+                        Case FltN : v = If(n = 4, BitConverter.ToSingle(d, pos), BitConverter.ToDouble(d, pos))
+                        Case DateN : v = New DateTime(1900, 1, 1).AddDays(BitConverter.ToInt32(d, pos)).AddMilliseconds(Math.Round(BitConverter.ToUInt32(d, pos + 4) / 0.3))
+                        Case DecN : v = New Decimal(BitConverter.ToInt32(d, pos + 1), If(n > 5, BitConverter.ToInt32(d, pos + 5), 0), If(n > 9, BitConverter.ToInt32(d, pos + 9), 0), d(pos) = 0, d(pos - 2))
+                        Case Else : Throw New NotSupportedException("Parameter type " & type & " is not supported.")
+                    End Select
+                End If
+                pos += n
+            End If
+            k += 1
+            If k = 1 Then sql = CStr(v) Else If k > 2 Then prms.Add(New MySqlParameter(name, v))
+        End While
+        Try
+            Execute(Rewrite(sql), 0, prms)
+        Catch ex As Exception
+            ErrorToken(If(TypeOf ex Is MySqlException, DirectCast(ex, MySqlException).Number, 50000), ex.Message, 16) : Done(2, 0)
+        End Try
+    End Sub
+
     Private Sub Transaction(data As Byte())
         Try
             Select Case BitConverter.ToUInt16(data, SkipHeaders(data))
@@ -210,8 +266,8 @@ Class TdsSession
     End Sub
 
     ''' <summary>Runs one statement and writes its rows or its row count; DDL reports no count.</summary>
-    Private Sub Execute(sql As String, more As Integer)
-        Using cmd As New MySqlCommand(sql, Db), r = cmd.ExecuteReader()
+    Private Sub Execute(sql As String, more As Integer, Optional prms As List(Of MySqlParameter) = Nothing)
+        Using cmd As New MySqlCommand(sql, Db), r = WithParameters(cmd, prms).ExecuteReader()
             If r.FieldCount = 0 Then
                 If Regex.IsMatch(sql, "^\s*(INSERT|UPDATE|DELETE)\b", RegexOptions.IgnoreCase) Then Done(more Or &H10, r.RecordsAffected) Else Done(more, 0)
                 Return
@@ -255,6 +311,11 @@ Class TdsSession
             Done(more Or &H10, rows)
         End Using
     End Sub
+
+    Private Shared Function WithParameters(cmd As MySqlCommand, prms As List(Of MySqlParameter)) As MySqlCommand
+        If prms IsNot Nothing Then cmd.Parameters.AddRange(prms.ToArray())
+        Return cmd
+    End Function
 
     Private Sub WriteValue(v As Object, kind As Integer, size As Integer, scale As Integer)
         If TypeOf v Is DateTime AndAlso CDate(v).Year < 1753 Then v = DBNull.Value
