@@ -321,7 +321,7 @@ Module modSEPA
                         ' Avisse finden und anhängen
                         If IO.Directory.Exists(Ausgabepfad & "Lastschrift\" & myLastschrift.GrpHdr.MsgId) = True Then
 
-                            Dim myDateien() As String = IO.Directory.GetFiles(Ausgabepfad & "Lastschrift\" & myLastschrift.GrpHdr.MsgId, "*.pdf")
+                            Dim myDateien() As String = PdfDateien(Ausgabepfad & "Lastschrift\" & myLastschrift.GrpHdr.MsgId)
 
                             lstCreatedFiles.Add("Avisordner: ""Ausgabepfad""\Lastschrift\" & myLastschrift.GrpHdr.MsgId)
 
@@ -343,7 +343,7 @@ Module modSEPA
                         ' Avisse finden und anhängen
                         If IO.Directory.Exists(Ausgabepfad & "Lastschrift\ERROR_" & myLastschrift.GrpHdr.MsgId) = True Then
 
-                            Dim myDateien() As String = IO.Directory.GetFiles(Ausgabepfad & "Lastschrift\ERROR_" & myLastschrift.GrpHdr.MsgId, "*.pdf")
+                            Dim myDateien() As String = PdfDateien(Ausgabepfad & "Lastschrift\ERROR_" & myLastschrift.GrpHdr.MsgId)
 
                             lstCreatedFiles.Add("Avisordner: ""Ausgabepfad""\Lastschrift\ERROR_" & myLastschrift.GrpHdr.MsgId)
 
@@ -633,7 +633,7 @@ Module modSEPA
                         ' Avisse finden und anhängen
                         If IO.Directory.Exists(Ausgabepfad & "Ueberweisung\" & myÜberweisung.GrpHdr.MsgId) = True Then
 
-                            Dim myDateien() As String = IO.Directory.GetFiles(Ausgabepfad & "Ueberweisung\" & myÜberweisung.GrpHdr.MsgId, "*.pdf")
+                            Dim myDateien() As String = PdfDateien(Ausgabepfad & "Ueberweisung\" & myÜberweisung.GrpHdr.MsgId)
 
                             lstCreatedFiles.Add("Avisordner: ""Ausgabepfad""\Ueberweisung\" & myÜberweisung.GrpHdr.MsgId)
 
@@ -650,7 +650,7 @@ Module modSEPA
                         ' Avisse finden und anhängen
                         If IO.Directory.Exists(Ausgabepfad & "Ueberweisung\ERROR_" & myÜberweisung.GrpHdr.MsgId) = True Then
 
-                            Dim myDateien() As String = IO.Directory.GetFiles(Ausgabepfad & "Ueberweisung\ERROR_" & myÜberweisung.GrpHdr.MsgId, "*.pdf")
+                            Dim myDateien() As String = PdfDateien(Ausgabepfad & "Ueberweisung\ERROR_" & myÜberweisung.GrpHdr.MsgId)
 
                             lstCreatedFiles.Add("Avisordner: ""Ausgabepfad""\Ueberweisung\ERROR_" & myÜberweisung.GrpHdr.MsgId)
 
@@ -1578,6 +1578,11 @@ Module modSEPA
             WriteErrLog(ex)
         End Try
     End Sub
+
+    ' The advice PDFs of a message folder, as folder & "\" & name (Mono's GetFiles joins them with "/").
+    Private Function PdfDateien(ByVal Ordner As String) As String()
+        Return IO.Directory.GetFiles(Ordner, "*.pdf").Select(Function(f) Ordner & "\" & IO.Path.GetFileName(f)).ToArray()
+    End Function
 
     ' Text für SQL-Literale maskieren
     Private Function SqlWert(ByVal Wert As String) As String
