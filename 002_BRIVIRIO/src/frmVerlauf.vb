@@ -19,12 +19,6 @@ Public Class frmVerlauf
         lblVerarbeiten.Text = ""
     End Sub
 
-    ' Mono disables a form that was already open when its ShowDialog starts, as the run's closing
-    ' dialog is; enabled again, it can be closed.
-    Private Sub frmVerlauf_VisibleChanged(sender As Object, e As EventArgs) Handles Me.VisibleChanged
-        If Visible AndAlso Modal Then Enabled = True
-    End Sub
-
     Public Sub einlesen(xBezeichnung As String)
         Try
             ' Text is a string; the late-bound addition converts it, so "3" becomes 4.

@@ -29,6 +29,12 @@ Namespace DevExpress.XtraEditors
 
     Public Class XtraForm
         Inherits Form
+
+        ' Mono leaves a form disabled when it was shown before and then opens with ShowDialog.
+        Protected Overrides Sub OnVisibleChanged(e As EventArgs)
+            If Visible AndAlso Modal Then Enabled = True
+            MyBase.OnVisibleChanged(e)
+        End Sub
     End Class
 
     Public Class XtraMessageBox
