@@ -27,15 +27,20 @@ Public Class SepaTests
         Return If(MyConnection.DBType = enDBType.SQL, CType(MyConnection.DBConnSQL, IDbConnection), MyConnection.DBConnACC)
     End Function
 
+    Private Shared Function Command(ByVal c As IDbConnection, ByVal sql As String, ParamArray values() As Object) As IDbCommand
+        Dim cmd = c.CreateCommand()
+        cmd.CommandText = sql
+        For i = 0 To values.Length - 1
+            Dim p = cmd.CreateParameter()
+            p.ParameterName = "@p" & (i + 1)
+            p.Value = values(i)
+            cmd.Parameters.Add(p)
+        Next
+        Return cmd
+    End Function
+
     Private Shared Sub Exec(ByVal c As IDbConnection, ByVal sql As String, ParamArray values() As Object)
-        Using cmd = c.CreateCommand()
-            cmd.CommandText = sql
-            For i = 0 To values.Length - 1
-                Dim p = cmd.CreateParameter()
-                p.ParameterName = "@p" & (i + 1)
-                p.Value = values(i)
-                cmd.Parameters.Add(p)
-            Next
+        Using cmd = Command(c, sql, values)
             cmd.ExecuteNonQuery()
         End Using
     End Sub
@@ -76,7 +81,11 @@ Public Class SepaTests
     End Function
 
     Private Function Tx(ByVal nr As String) As DataRow
-        Return Query("SELECT * FROM Transaktion WHERE Transaktions_Nr = '" & nr & "'")(0)
+        Using cmd = Command(Conn(), "SELECT * FROM Transaktion WHERE Transaktions_Nr = @p1", nr)
+            Dim t As New DataTable
+            t.Load(cmd.ExecuteReader())
+            Return t.Rows(0)
+        End Using
     End Function
 
     Private Function Files(ByVal folder As String, ByVal pattern As String) As String()
