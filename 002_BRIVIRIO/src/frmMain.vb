@@ -7,7 +7,7 @@ Public Class frmMain
 
     Public Sub New()
         Text = MyConnection.ConnString
-        ClientSize = New Size(340, 380)
+        ClientSize = New Size(440, 380)
         StartPosition = FormStartPosition.CenterScreen
         Controls.Add(pJobs)
         AddJob("SEPA-Lastschriften CORE", Sub() SEPALauf(Sub() ErstelleLastschrift(clSEPA.clPmtTpInfLS.enLclInstrmCd.CORE)))
@@ -24,7 +24,7 @@ Public Class frmMain
     End Sub
 
     Private Sub AddJob(ByVal Caption As String, ByVal Job As Action)
-        Dim btn As New SimpleButton With {.Text = Caption, .Size = New Size(300, 34)}
+        Dim btn As New SimpleButton With {.Text = Caption, .Size = New Size(400, 34)}
         AddHandler btn.Click, Sub() Job()
         pJobs.Controls.Add(btn)
     End Sub
