@@ -1,8 +1,8 @@
 ' Stands in for Microsoft SQL Server: a small TDS 7.4 server on 127.0.0.1 that answers PRELOGIN
-' (no encryption), LOGIN7, SQL batches, sp_executesql calls (commands with parameters), transaction-manager
-' requests and attention, and runs each
-' statement on MariaDB (session sql_mode MSSQL, no backslash escapes) through MySqlConnector, after the few rewrites the
-' program's own T-SQL needs. The TDS login is handed on as the MariaDB login.
+' (no encryption), LOGIN7, SQL batches, sp_executesql calls (commands with parameters), transaction-
+' manager requests and attention, and runs each statement on MariaDB (session sql_mode MSSQL, no
+' backslash escapes) through MySqlConnector, after the few rewrites the program's own T-SQL needs.
+' The TDS login is handed on as the MariaDB login.
 ' Settings: port as first argument or SQLSERVER_PORT (default 1433); MARIADB_HOST (127.0.0.1), MARIADB_PORT (3306).
 Public Module TdsServer
     Sub Main(args As String())
