@@ -390,6 +390,10 @@ Partial Public Class frmUmstellung
     ''' Shows or prints an earlier protocol chosen by date and program. The chosen date must match
     ''' the stored puDatum exactly.
     ''' </summary>
+    Private Sub btnClose_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnClose.ItemClick
+        Me.Close()
+    End Sub
+
     Private Sub btnPrintProtokoll_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnPrintProtokoll.ItemClick
         Try
 

@@ -30,6 +30,12 @@ Namespace DevExpress.XtraEditors
     Public Class XtraForm
         Inherits Form
 
+        ' An 8.25 pt sans serif, as DevExpress forms draw; Liberation Sans measures like the designer's
+        ' 6 x 13 base, where Mono's default font would enlarge every form past its maximum size.
+        Public Sub New()
+            Font = New Font("Liberation Sans", 8.25F)
+        End Sub
+
         ' Mono leaves a form disabled when it was shown before and then opens with ShowDialog.
         Protected Overrides Sub OnVisibleChanged(e As EventArgs)
             If Visible AndAlso Modal Then Enabled = True
