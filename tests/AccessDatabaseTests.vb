@@ -14,12 +14,7 @@ Public Class AccessDatabaseTests
         MyConnection.CloseDB()
 
         MyConnection = New clDatabase(dir & "\")
-        Dim t As New DataTable
-        MyConnection.SelektionAusfuehren("SELECT DBVERSION FROM systbl", t)
-        Assert.Equal("1.0.0.40", Assert.Single(t.Rows)(0))
-        t = New DataTable
-        MyConnection.SelektionAusfuehren("SELECT Kennung FROM grundeinstellungen", t)
-        Assert.Equal(2, t.Rows.Count)
+        AssertCurrentVersion()
         Assert.Equal("C:\Daten\O'Brien\", getGrundeinstellung(enGrundeinstellungen.Sicherungspfad))
         MyConnection.CloseDB()
     End Sub

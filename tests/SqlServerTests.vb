@@ -17,12 +17,7 @@ Public Class SqlServerTests
         MyConnection.CloseDB()
 
         MyConnection = New clDatabase(SqlServer, SqlUser, SqlPassword)
-        Dim t As New DataTable
-        MyConnection.SelektionAusfuehren("SELECT DBVERSION FROM systbl", t)
-        Assert.Equal("1.0.0.40", Assert.Single(t.Rows)(0))
-        t = New DataTable
-        MyConnection.SelektionAusfuehren("SELECT Kennung FROM grundeinstellungen", t)
-        Assert.Equal(2, t.Rows.Count)
+        AssertCurrentVersion()
         Assert.Equal("C:\SEPA\O'Brien\", getGrundeinstellung(enGrundeinstellungen.Ausgabepfad))
         Assert.Equal("", getGrundeinstellung(enGrundeinstellungen.Sicherungspfad))
     End Sub

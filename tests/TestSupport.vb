@@ -12,6 +12,18 @@ Friend Module TestSupport
     End Function
 
     ''' <summary>
+    ''' The program's own database (MyConnection) is at its latest version, with its two settings.
+    ''' </summary>
+    Friend Sub AssertCurrentVersion()
+        Dim t As New DataTable
+        MyConnection.SelektionAusfuehren("SELECT DBVERSION FROM systbl", t)
+        Assert.Equal("1.0.0.40", Assert.Single(t.Rows)(0))
+        t = New DataTable
+        MyConnection.SelektionAusfuehren("SELECT Kennung FROM grundeinstellungen", t)
+        Assert.Equal(2, t.Rows.Count)
+    End Sub
+
+    ''' <summary>
     ''' Calls a private method of a form, as its button's handler does.
     ''' </summary>
     Friend Function CallPrivate(ByVal target As Object, ByVal name As String, ParamArray args() As Object) As Object

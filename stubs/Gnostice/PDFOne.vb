@@ -161,17 +161,7 @@ Namespace Gnostice.PDFOne
         End Sub
 
         Public Sub Save(fileName As String)
-            PdfFonts.Install()
-            Using doc As New PdfSharp.Pdf.PdfDocument
-                For Each p In Pages
-                    Dim pg = doc.AddPage()
-                    pg.Size = PdfSharp.PageSize.A4
-                    Using g = XGraphics.FromPdfPage(pg)
-                        p.Draws.ForEach(Sub(d) d(g))
-                    End Using
-                Next
-                doc.Save(fileName)
-            End Using
+            PdfFonts.SaveA4(fileName, Pages.Select(Function(p) New Action(Of XGraphics)(Sub(g) p.Draws.ForEach(Sub(d) d(g)))))
         End Sub
 
         Public Sub Close()

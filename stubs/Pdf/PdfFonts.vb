@@ -1,5 +1,6 @@
 ' Shared by the DevExpress XtraPrinting and Gnostice PDFOne stand-ins (linked into both): a PDFsharp
-' font resolver that maps every family the code asks for to Liberation Sans (Debian fonts-liberation).
+' font resolver that maps every family the code asks for to Liberation Sans (Debian fonts-liberation),
+' and the writing of A4 pages to a PDF file.
 Imports PdfSharp.Fonts
 
 Friend Class PdfFonts
@@ -12,6 +13,21 @@ Friend Class PdfFonts
         SyncLock GetType(GlobalFontSettings)
             If GlobalFontSettings.FontResolver Is Nothing Then GlobalFontSettings.FontResolver = New PdfFonts
         End SyncLock
+    End Sub
+
+    ''' <summary>Writes one A4 page for each drawing action.</summary>
+    Public Shared Sub SaveA4(fileName As String, pages As IEnumerable(Of Action(Of PdfSharp.Drawing.XGraphics)))
+        Install()
+        Using doc As New PdfSharp.Pdf.PdfDocument
+            For Each draw In pages
+                Dim pg = doc.AddPage()
+                pg.Size = PdfSharp.PageSize.A4
+                Using g = PdfSharp.Drawing.XGraphics.FromPdfPage(pg)
+                    draw(g)
+                End Using
+            Next
+            doc.Save(fileName)
+        End Using
     End Sub
 
     Public Function ResolveTypeface(familyName As String, bold As Boolean, italic As Boolean) As FontResolverInfo Implements IFontResolver.ResolveTypeface
