@@ -149,6 +149,11 @@ Public Class SepaTests
         Assert.True(f.ceCRMVersenden.Checked)
         Assert.Equal("CRM", f.txtCRMODBC.Text)
         Universal4.FileIO.INISWrite("CRM", "Versenden", "False")
+
+        ' The clerk deleted with DEL and saved is gone from Avisdaten.
+        CallPrivate(f, "gcSachbearbeiter_EmbeddedNavigator_ButtonClick", f, New DevExpress.XtraEditors.NavigatorButtonClickEventArgs(f.gcSachbearbeiter.EmbeddedNavigator.CustomButtons(1)))
+        WithDialogsClosed(Sub() CallPrivate(f, "saveData"))
+        Assert.Empty(Query("SELECT * FROM Avisdaten"))
     End Sub
 
     <Theory, InlineData(False, 1), InlineData(True, 1), InlineData(True, 2)>
@@ -182,8 +187,9 @@ Public Class SepaTests
     Public Sub CreditTransfersMakeOneMessagePerCompany(ByVal sql As Boolean)
         NewDatabase(sql)
         Orders()
+        Order("Z9", "UW", 2, 0, {"T9", 64, 5, Ok, 1})
         Assert.Equal({"Vorschau", "Überweisung"}, WithDialogsClosed(AddressOf ErstelleÜberweisung))
-        Assert.Equal("Z1=0 Z2=0 Z3=0 Z4=DONE Z5=FAIL", Status())
+        Assert.Equal("Z1=0 Z2=0 Z3=0 Z4=DONE Z5=FAIL Z9=0", Status())
         Dim uw = Out & "Ueberweisung\", msg = Files(uw, "MIDF1A*.xml").Single, avis = Tx("T6")("AVIS_Kennung").ToString
         Assert.Equal({"RT5-1 300.00/", avis}, CheckMessage(uw & msg, "pain.001.002.03", {5, 300D}, {9, 12.36D}))
         Assert.Single(Files(uw & Path.GetFileNameWithoutExtension(msg), "AVIS_KT6_*.pdf"))
@@ -275,13 +281,20 @@ Public Class SepaTests
     Public Sub StatusKeepsDoneAndFailedCollectionsOutOfTheNextRun()
         NewDatabase(False)
         Orders()
+        ' A good collection of company 2 beside its bad Z2, and one of company 3 without mandate date.
+        Order("Z9", "LS", 2, 1, {"T9", 64, 5, Ok, 1})
+        Order("Z6", "LS", 3, 1, {"T0", 6, 5, Ok, 1})
+        Exec(Conn(), "UPDATE Transaktion SET LS_MandatsStartDatum = NULL WHERE Transaktions_Nr = @p1", "T0")
         WithDialogsClosed(Sub() ErstelleLastschrift(clSEPA.clPmtTpInfLS.enLclInstrmCd.CORE))
+        Assert.Equal("Z1=DONE Z2=FAIL Z3=0 Z4=0 Z5=0 Z6=FAIL Z9=0", Status())
+        Assert.Contains("DtOfSgntr entspricht nicht", File.ReadAllText(Out & "Lastschrift\" & Files(Out & "Lastschrift", "ERROR_MIDF3A*.xml").Single))
         Dim before = Files(Out & "Lastschrift", "*.xml")
         Order("Z8", "LS", 1, 1, {"T8", 8, 5, Ok, 1})
         WithDialogsClosed(Sub() ErstelleLastschrift(clSEPA.clPmtTpInfLS.enLclInstrmCd.CORE))
-        Assert.Equal("Z1=DONE Z2=FAIL Z3=0 Z4=0 Z5=0 Z8=DONE", Status())
-        Dim added = Files(Out & "Lastschrift", "*.xml").Except(before).Single
-        CheckMessage(Out & "Lastschrift\" & added, "pain.008.002.02", {5, 8D})
+        Assert.Equal("Z1=DONE Z2=FAIL Z3=0 Z4=0 Z5=0 Z6=FAIL Z8=DONE Z9=DONE", Status())
+        Dim added = Files(Out & "Lastschrift", "*.xml").Except(before).ToArray()
+        CheckMessage(Out & "Lastschrift\" & added(0), "pain.008.002.02", {5, 8D})
+        CheckMessage(Out & "Lastschrift\" & added(1), "pain.008.002.02", {5, 64D})
     End Sub
 
     <Fact>

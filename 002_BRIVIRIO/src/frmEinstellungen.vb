@@ -139,6 +139,21 @@ Public Class frmEinstellungen
                 MyConnection.AbfageAusfuehren(mySQL)
             End If
 
+            'Mit DEL entfernte Sachbearbeiter löschen
+            Dim dtAvis As New DataTable
+            MyConnection.SelektionAusfuehren("SELECT Firmennummer FROM Avisdaten", dtAvis)
+            For Each drAvis As DataRow In dtAvis.Rows
+                If Not Sachbearbeiter.Exists(Function(m) m.Firma = drAvis("Firmennummer")) Then
+                    Dim cmdLoeschen As IDbCommand = If(MyConnection.DBType = clDatabase.enDBType.SQL, CType(MyConnection.DBConnSQL, IDbConnection), MyConnection.DBConnACC).CreateCommand()
+                    cmdLoeschen.CommandText = "DELETE FROM Avisdaten WHERE Firmennummer = " & If(MyConnection.DBType = clDatabase.enDBType.SQL, "@Firma", "?")
+                    Dim parFirma As IDbDataParameter = cmdLoeschen.CreateParameter()
+                    parFirma.ParameterName = "@Firma"
+                    parFirma.Value = drAvis("Firmennummer")
+                    cmdLoeschen.Parameters.Add(parFirma)
+                    cmdLoeschen.ExecuteNonQuery()
+                End If
+            Next
+
             'Sachbearbeiter speichern
             For Each Mitarbeiter As clSEPA.clSachbearbeiter In Sachbearbeiter
                 mySQL = "SELECT * FROM Avisdaten WHERE Firmennummer = " & Mitarbeiter.Firma

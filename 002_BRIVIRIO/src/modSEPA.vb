@@ -293,7 +293,7 @@ Module modSEPA
 
                         ' The status is written per collection number. The selection query
                         ' excludes DONE and FAIL, so a marked collection is not picked up again by
-                        ' a later run.
+                        ' a later run. Good blocks of an ERROR_ message stay open for the next run.
                         If myLastschrift.PmtInf.Item(iCounter).ErrorOccured = True Then
                             mySQL = "UPDATE Zahlungsdaten SET Status = 'FAIL' WHERE Zahlungsdaten_Nr = '" & SqlWert(myLastschrift.PmtInf.Item(iCounter).Zahlungsdaten_Nr) & "' "
                             myConnection.AbfageAusfuehren(mySQL)
@@ -308,7 +308,7 @@ Module modSEPA
                                 My.Computer.FileSystem.RenameDirectory(Ausgabepfad & "Lastschrift\" & myLastschrift.GrpHdr.MsgId, "ERROR_" & myLastschrift.GrpHdr.MsgId)
                             End If
                             verlauf.addFehler()
-                        Else
+                        ElseIf Not myLastschrift.ErrorOccured Then
                             mySQL = "UPDATE Zahlungsdaten SET Status = 'DONE' WHERE Zahlungsdaten_Nr = '" & SqlWert(myLastschrift.PmtInf.Item(iCounter).Zahlungsdaten_Nr) & "' "
                             myConnection.AbfageAusfuehren(mySQL)
                         End If
@@ -622,7 +622,7 @@ Module modSEPA
                                 My.Computer.FileSystem.RenameDirectory(Ausgabepfad & "Ueberweisung\" & myÜberweisung.GrpHdr.MsgId, "ERROR_" & myÜberweisung.GrpHdr.MsgId)
                             End If
                             verlauf.addFehler()
-                        Else
+                        ElseIf Not myÜberweisung.ErrorOccured Then
                             mySQL = "UPDATE Zahlungsdaten SET Status = 'DONE' WHERE Zahlungsdaten_Nr = '" & SqlWert(myÜberweisung.PmtInf.Item(iCounter).Zahlungsdaten_Nr) & "'"
                             myConnection.AbfageAusfuehren(mySQL)
                         End If

@@ -91,15 +91,12 @@ Public Class clMndtRltdInf
                 myElement.AppendChild(errNode)
                 pErrorOccured = True
             End If
-            ' Reads characters 1–4, 6–7 and the last two as year, month and day, which assumes
-            ' yyyy-MM-dd. Non-numeric parts or an impossible date throw, and the Catch then
-            ' returns Nothing for the whole node, so the ISODate check below never runs for such
-            ' input.
+            ' A date that is not yyyy-MM-dd is left to the ISODate check below.
             If Me.DtOfSgntr.Length > 0 Then
                 'Prüfen, ob das Datum in der Zukunft liegt!
-                Dim ckDate As New Date(CInt(Left(Me.DtOfSgntr, 4)), CInt(Mid(Me.DtOfSgntr, 6, 2)), CInt(Right(Me.DtOfSgntr, 2)))
+                Dim ckDate As Date
                 ' Compares only against today's date, so a signature dated today passes.
-                If ckDate > Now.Date Then
+                If Date.TryParseExact(Me.DtOfSgntr, "yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, ckDate) AndAlso ckDate > Now.Date Then
                     errNode = MyErrorDoc.CreateElement("Error")
                     errNode.InnerText = "@ERROR: Das Startdatum des Mandats darf nicht in der Zukunft liegen."
                     myElement.AppendChild(errNode)
