@@ -136,6 +136,9 @@ Public Class LibraryTests
         Assert.True(iban.ValidateIBAN(GoodIBAN))
         Assert.True(iban.ValidateIBAN("GB82WEST12345698765432"))
         Assert.False(iban.ValidateIBAN("DE89370400440532013001"))
+        ' IBAN registry examples: Austria's bank code has 5 digits, the Netherlands' 4 letters.
+        Assert.Equal("AT611904300234573201", New clSEPA.IBAN("AT", "19043", "234573201").GetIBAN())
+        Assert.Equal("NL91ABNA0417164300", New clSEPA.IBAN("NL", "ABNA", "417164300").GetIBAN())
     End Sub
 
     <Fact>

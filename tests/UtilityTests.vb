@@ -46,6 +46,8 @@ Public Class UtilityTests
             Assert.Equal(CObj(42), Universal4.FileIO.INIRead(ini, "Umstellung", "Anzahl", 0))
             Assert.Equal(CObj(True), Universal4.FileIO.INIRead(ini, "Sync", "SyncActive", False))
             Assert.Equal("-", Universal4.FileIO.INIRead(ini, "Sync", "Anzahl", "-"))
+            Assert.Equal({"Umstellung", "Sync"}, Universal4.FileIO.INIGetSections(ini).Cast(Of String))
+            Assert.Equal({"ACCESS"}, Universal4.FileIO.INIGetValues(ini, "DBTypFIBU").Cast(Of String))
         Finally
             File.Delete(ini)
         End Try

@@ -194,11 +194,11 @@ Public Class IBAN
                 Case enLaendercode.MC
                     tmplengIID = 5
                 Case enLaendercode.NL
-                    tmplengIID = 5
+                    tmplengIID = 4
                 Case enLaendercode.NO
                     tmplengIID = 4
                 Case enLaendercode.AT
-                    tmplengIID = 4
+                    tmplengIID = 5
                 Case enLaendercode.PL
                     tmplengIID = 7
                 Case enLaendercode.PT
@@ -285,9 +285,9 @@ Public Class IBAN
                 Case enLaendercode.NL
                     tmpLengBAN = 10
                 Case enLaendercode.NO
-                    tmpLengBAN = 8
+                    tmpLengBAN = 7
                 Case enLaendercode.AT
-                    tmpLengBAN = 12
+                    tmpLengBAN = 11
                 Case enLaendercode.PL
                     tmpLengBAN = 16
                 Case enLaendercode.PT

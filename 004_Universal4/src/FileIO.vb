@@ -629,11 +629,10 @@ Public Class FileIO
     Try
       Dim al As New ArrayList
       Dim Line As String = String.Empty
-      ' Line feeds are removed and the text is split on carriage returns, so CRLF and CR-only
-      ' files split per line while LF-only files become one line. A missing file reads as "",
-      ' giving an empty list. A read failure gives Nothing, Replace then throws, and the handler
-      ' returns Nothing.
-      Dim dotResults As String() = FileRead(File, 0, Encoding, AutoDetectEncoding).Replace(vbLf, String.Empty).Split(New Char() {vbCr})
+      ' The text is split on carriage returns and line feeds, so CRLF, LF and CR files split per
+      ' line. A missing file reads as "", giving an empty list. A read failure gives Nothing,
+      ' Split then throws, and the handler returns Nothing.
+      Dim dotResults As String() = FileRead(File, 0, Encoding, AutoDetectEncoding).Split(New Char() {vbCr, vbLf})
 
       For i As Integer = 0 To dotResults.Length - 1
         Line = dotResults(i).Trim
@@ -671,7 +670,7 @@ Optional ByVal AutoDetectEncoding As Boolean = True) _
     Try
       Dim al As New ArrayList
       Dim Line As String = String.Empty
-      Dim dotResults As String() = FileRead(File, 0, Encoding, AutoDetectEncoding).Replace(vbLf, String.Empty).Split(New Char() {vbCr})
+      Dim dotResults As String() = FileRead(File, 0, Encoding, AutoDetectEncoding).Split(New Char() {vbCr, vbLf})
 
       For i As Integer = 0 To dotResults.Length - 1
         Line = dotResults(i).Trim
