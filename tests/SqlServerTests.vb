@@ -47,4 +47,15 @@ Public Class SqlServerTests
         Assert.True(Database.DBRead(db, t, "SELECT FFFIRMA, FFNAME FROM FIBFIRM WHERE FFFIRMA = 99"))
         Assert.Equal("Test & Co", Assert.Single(t.Rows)("FFNAME"))
     End Sub
+
+    <Fact>
+    Public Sub AccountingRowIsInsertedWithParametersThroughUniversal4()
+        Assert.Equal(Database.EnumConnectionType.SQL, Database.DBSConnect(SqlServer, "FIBU", SqlUser, SqlPassword, Database.EnumConnectionType.SQL))
+        Database.DBSExecute("DELETE FROM FIBFIRM WHERE FFFIRMA = 98")
+        Dim p As New ArrayList
+        Database.DBSParameterAdd(p, 98, "FFFIRMA", Database.GetOleDbType(Database.EnumFieldType._Integer))
+        Database.DBSParameterAdd(p, "Müller & Söhne", "FFNAME", Database.GetOleDbType(Database.EnumFieldType._Char), 100)
+        Assert.Equal("1", Database.DBSInsert("FIBFIRM", p))
+        Assert.Equal("Müller & Söhne", Database.DBSGetValue("FIBFIRM", "FFNAME", "FFFIRMA = 98"))
+    End Sub
 End Class

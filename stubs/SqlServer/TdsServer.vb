@@ -82,7 +82,12 @@ Class TdsSession
                     Case &H12 : W.Write(New Byte() {0, 0, 11, 0, 6, 1, 0, 17, 0, 1, &HFF, 15, 0, 0, 0, 0, 0, 2})
                     Case &H10 : Login(data)
                     Case 1 : Batch(Encoding.Unicode.GetString(data, SkipHeaders(data), data.Length - SkipHeaders(data)))
-                    Case 3 : Rpc(data)
+                    Case 3
+                        Try
+                            Rpc(data)
+                        Catch ex As Exception
+                            ErrorToken(If(TypeOf ex Is MySqlException, DirectCast(ex, MySqlException).Number, 50000), ex.Message, 16) : Done(2, 0)
+                        End Try
                     Case &HE : Transaction(data)
                     Case 6 : Done(&H20, 0)
                     Case Else : ErrorToken(50000, "Request type " & type & " is not supported.", 16) : Done(2, 0)
@@ -183,10 +188,11 @@ Class TdsSession
         Next
     End Sub
 
-    ''' <summary>sp_executesql as SqlClient sends a command with parameters: the statement, the declarations,
-    ''' then the values (NVARCHAR, INTN, BITN, FLTN, DATETIMN, DECIMALN/NUMERICN), run with MariaDB parameters.</summary>
+    ''' <summary>sp_executesql as SqlClient and FreeTDS send a command with parameters: the statement, the
+    ''' declarations, then the values (NVARCHAR/NCHAR, VARCHAR/CHAR in their collation's code page, TEXT/NTEXT,
+    ''' INTN, BITN, FLTN, DATETIMN, DECIMALN/NUMERICN; FreeTDS leaves them unnamed), run with MariaDB parameters.</summary>
     Private Sub Rpc(d As Byte())
-        Dim pos = SkipHeaders(d), k = 0, sql = "", prms As New List(Of MySqlParameter)
+        Dim pos = SkipHeaders(d), k = 0, sql = "", decl = "", prms As New List(Of MySqlParameter)
         Dim u16 = Function() As Integer
                       pos += 2
                       Return BitConverter.ToUInt16(d, pos - 2)
@@ -197,12 +203,18 @@ Class TdsSession
             Dim name = Encoding.Unicode.GetString(d, pos + 1, d(pos) * 2), type = d(pos + 2 + d(pos) * 2), v As Object = DBNull.Value
             pos += 3 + d(pos) * 2
             If type = &H6C Then type = DecN ' NUMERICN
-            If type = NVarChar Then
-                Dim max = u16(), ms As New MemoryStream
+            If type = &HEF OrElse type = &HAF Then type -= 8 ' NCHAR, CHAR: read as NVARCHAR, VARCHAR
+            If type = NVarChar OrElse type = &HA7 OrElse type = &H23 OrElse type = &H63 Then
+                Dim text = type = &H23 OrElse type = &H63, max = If(text, 0, u16()), ms As New MemoryStream
+                If text Then pos += 4
+                Dim enc = If(type = NVarChar OrElse type = &H63, Encoding.Unicode, Encoding.GetEncoding(New Globalization.CultureInfo(BitConverter.ToInt32(d, pos) And &HFFFFF).TextInfo.ANSICodePage))
                 pos += 5
-                If max <> &HFFFF Then
+                If text Then
+                    n = BitConverter.ToInt32(d, pos) : pos += 4
+                    If n >= 0 Then v = enc.GetString(d, pos, n) : pos += n
+                ElseIf max <> &HFFFF Then
                     n = u16()
-                    If n <> &HFFFF Then v = Encoding.Unicode.GetString(d, pos, n) : pos += n
+                    If n <> &HFFFF Then v = enc.GetString(d, pos, n) : pos += n
                 ElseIf BitConverter.ToInt64(d, pos) = -1 Then
                     pos += 8
                 Else
@@ -210,8 +222,10 @@ Class TdsSession
                     Do
                         n = BitConverter.ToInt32(d, pos) : ms.Write(d, pos + 4, n) : pos += 4 + n
                     Loop While n > 0
-                    v = Encoding.Unicode.GetString(ms.ToArray())
+                    v = enc.GetString(ms.ToArray())
                 End If
+            ElseIf Array.IndexOf({IntN, BitN, FltN, DateN, DecN}, CInt(type)) < 0 Then
+                Throw New NotSupportedException("Parameter type " & type & " is not supported.")
             Else
                 pos += If(type = DecN, 3, 1)
                 n = d(pos) : pos += 1
@@ -222,19 +236,20 @@ Class TdsSession
                         Case FltN : v = If(n = 4, BitConverter.ToSingle(d, pos), BitConverter.ToDouble(d, pos))
                         Case DateN : v = New DateTime(1900, 1, 1).AddDays(BitConverter.ToInt32(d, pos)).AddMilliseconds(Math.Round(BitConverter.ToUInt32(d, pos + 4) / 0.3))
                         Case DecN : v = New Decimal(BitConverter.ToInt32(d, pos + 1), If(n > 5, BitConverter.ToInt32(d, pos + 5), 0), If(n > 9, BitConverter.ToInt32(d, pos + 9), 0), d(pos) = 0, d(pos - 2))
-                        Case Else : Throw New NotSupportedException("Parameter type " & type & " is not supported.")
                     End Select
                 End If
                 pos += n
             End If
             k += 1
-            If k = 1 Then sql = CStr(v) Else If k > 2 Then prms.Add(New MySqlParameter(name, v))
+            If k = 1 Then
+                sql = CStr(v)
+            ElseIf k = 2 Then
+                decl = v.ToString
+            Else
+                prms.Add(New MySqlParameter(If(name = "", Regex.Matches(decl, "@\w+")(k - 3).Value, name), v))
+            End If
         End While
-        Try
-            Execute(Rewrite(sql), 0, prms)
-        Catch ex As Exception
-            ErrorToken(If(TypeOf ex Is MySqlException, DirectCast(ex, MySqlException).Number, 50000), ex.Message, 16) : Done(2, 0)
-        End Try
+        Execute(Rewrite(sql), 0, prms)
     End Sub
 
     Private Sub Transaction(data As Byte())
