@@ -31,4 +31,12 @@ Public Class AccessDatabaseTests
         Assert.Equal(1, Database.DBExecute(db, "UPDATE BLZtoBic SET BIC = 'TESTDEFFXXX' WHERE [Bank-leitzahl] = '37040044'"))
         Assert.Equal("TESTDEFFXXX", Database.DBGetValue(db, "BLZtoBic", "BIC", "[Bank-leitzahl] = '37040044'"))
     End Sub
+
+    <Fact>
+    Public Sub TableIsCopiedThroughUniversal4()
+        Dim file = Path.Combine(NewFolder(), "Kopie.mdb"), db As IDbConnection = Nothing
+        CreateObject("ADOX.Catalog").Create("Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" & file)
+        Assert.Equal(Database.EnumConnectionType.Access, Database.DBConnect(db, file))
+        AssertTableCopied(db)
+    End Sub
 End Class

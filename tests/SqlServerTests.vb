@@ -58,4 +58,12 @@ Public Class SqlServerTests
         Assert.Equal("1", Database.DBSInsert("FIBFIRM", p))
         Assert.Equal("Müller & Söhne", Database.DBSGetValue("FIBFIRM", "FFNAME", "FFFIRMA = 98"))
     End Sub
+
+    <Fact>
+    Public Sub TableIsCopiedThroughUniversal4()
+        Dim db As IDbConnection = Nothing
+        Assert.Equal(Database.EnumConnectionType.SQL, Database.DBConnect(db, SqlServer, "FIBU", SqlUser, SqlPassword, Database.EnumConnectionType.SQL))
+        Database.DBExecute(db, "DROP TABLE IF EXISTS Firmen, FirmenKopie")
+        AssertTableCopied(db)
+    End Sub
 End Class

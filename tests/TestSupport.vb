@@ -1,5 +1,5 @@
 ' Shared by the program's tests: the SQL Server stand-in's login (stubs/SqlServer/start.sh settings),
-' temp folders, the form code's private handlers, and closing the modal windows that a job opens.
+' temp folders, the form code's private handlers, closing the modal windows that a job opens, and a table copy.
 Friend Module TestSupport
     Friend ReadOnly SqlServer As String = "127.0.0.1," & If(Environment.GetEnvironmentVariable("SQLSERVER_PORT"), "1433")
     Friend ReadOnly SqlUser As String = If(Environment.GetEnvironmentVariable("SQLSERVER_USER"), "sa")
@@ -21,6 +21,22 @@ Friend Module TestSupport
         t = New DataTable
         MyConnection.SelektionAusfuehren("SELECT Kennung FROM grundeinstellungen", t)
         Assert.Equal(2, t.Rows.Count)
+    End Sub
+
+    ''' <summary>
+    ''' Universal4's DBCopy copies a small table's rows into a new table of the same columns; DBTables lists both.
+    ''' </summary>
+    Friend Sub AssertTableCopied(ByVal db As IDbConnection)
+        For Each t In {"Firmen", "FirmenKopie"}
+            Database.DBExecute(db, "CREATE TABLE " & t & " (Nr INT, Name VARCHAR(100))")
+        Next
+        Database.DBExecute(db, "INSERT INTO Firmen VALUES (1, 'Müller & Söhne')")
+        Database.DBExecute(db, "INSERT INTO Firmen VALUES (2, NULL)")
+        Assert.True(Database.DBCopy(db, "Firmen", "FirmenKopie"))
+        Assert.Subset(New HashSet(Of String)(Database.DBTables(db).Rows.Cast(Of DataRow).Select(Function(r) r("TABLE_NAME").ToString.ToLower)), New HashSet(Of String) From {"firmen", "firmenkopie"})
+        Dim copy As New DataTable
+        Database.DBRead(db, copy, "SELECT Nr, Name FROM FirmenKopie ORDER BY Nr")
+        Assert.Equal({"1|Müller & Söhne", "2|"}, copy.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)))
     End Sub
 
     ''' <summary>

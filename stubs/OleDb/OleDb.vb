@@ -12,8 +12,10 @@ Namespace Global.System.Data.OleDb
         SmallInt = 2
         [Integer] = 3
         [Double] = 5
+        [Boolean] = 11
         IUnknown = 13
         TinyInt = 16
+        BigInt = 20
         DBTimeStamp = 135
         VarChar = 200
         LongVarChar = 201
@@ -87,6 +89,59 @@ Namespace Global.System.Data.OleDb
 
         Protected Overrides Function CreateDbCommand() As Common.DbCommand
             Return New OleDbCommand With {.Connection = Me}
+        End Function
+
+        ''' <summary>The schema collections Universal4 reads: "Columns" of a table ({catalog, schema, table}) and
+        ''' "Tables" of a type ({catalog, schema, table, "TABLE"|"VIEW"}), Jet's from the SQLite file, SQLOLEDB's
+        ''' from the server's INFORMATION_SCHEMA. DATA_TYPE is an OleDbType value; DATE_CREATED stays empty (neither
+        ''' SQLite nor INFORMATION_SCHEMA keeps it).</summary>
+        Public Overrides Function GetSchema(ByVal collectionName As String, ByVal restrictionValues() As String) As DataTable
+            Dim columns As Boolean = collectionName = "Columns", t As New DataTable(collectionName)
+            Using cmd As Common.DbCommand = Inner.CreateCommand()
+                Dim p As Common.DbParameter = cmd.CreateParameter()
+                p.ParameterName = "@r"
+                p.Value = If(columns, restrictionValues(2), If(IsJet, restrictionValues(3).ToLower(), If(restrictionValues(3) = "TABLE", "BASE TABLE", restrictionValues(3))))
+                cmd.Parameters.Add(p)
+                If columns Then
+                    cmd.CommandText = If(IsJet, "SELECT name, type, NULLIF(CAST(substr(type, instr(type, '(') + 1) AS INTEGER), 0), CASE ""notnull"" WHEN 0 THEN 'YES' ELSE 'NO' END FROM pragma_table_info(@r)",
+                                         "SELECT COLUMN_NAME, DATA_TYPE, CHARACTER_MAXIMUM_LENGTH, IS_NULLABLE FROM INFORMATION_SCHEMA.COLUMNS WHERE TABLE_NAME = @r ORDER BY ORDINAL_POSITION")
+                    t.Columns.Add("COLUMN_NAME")
+                    t.Columns.Add("COLUMN_FLAGS", GetType(Integer))
+                    t.Columns.Add("IS_NULLABLE", GetType(Boolean))
+                    t.Columns.Add("DATA_TYPE", GetType(Integer))
+                    t.Columns.Add("CHARACTER_MAXIMUM_LENGTH", GetType(Long))
+                Else
+                    cmd.CommandText = If(IsJet, "SELECT name FROM sqlite_master WHERE type = @r", "SELECT TABLE_NAME FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_TYPE = @r")
+                    t.Columns.Add("TABLE_NAME")
+                    t.Columns.Add("TABLE_TYPE")
+                    t.Columns.Add("DATE_CREATED", GetType(Date))
+                End If
+                Using r As Common.DbDataReader = cmd.ExecuteReader()
+                    While r.Read()
+                        If columns Then
+                            Dim nullable As Boolean = CStr(r(3)) = "YES"
+                            t.Rows.Add(r(0), If(nullable, &H20, 0), nullable, CInt(ColumnType(CStr(r(1)))), r(2))
+                        Else
+                            t.Rows.Add(r(0), restrictionValues(3))
+                        End If
+                    End While
+                End Using
+            End Using
+            Return t
+        End Function
+
+        ' The OleDbType of a column's type name (as declared in the SQLite file, or SQL Server's DATA_TYPE).
+        Private Shared Function ColumnType(ByVal name As String) As OleDbType
+            Select Case Text.RegularExpressions.Regex.Match(name.ToUpper(), "BIGINT|SMALLINT|INT|LONG\b|CHAR|TEXT|DATE|TIME|BIT|FLOAT|DOUBLE|REAL|SINGLE|DEC|NUM").Value
+                Case "BIGINT" : Return OleDbType.BigInt
+                Case "SMALLINT" : Return OleDbType.SmallInt
+                Case "INT", "LONG" : Return OleDbType.Integer
+                Case "CHAR", "TEXT" : Return OleDbType.VarChar
+                Case "DATE", "TIME" : Return OleDbType.DBTimeStamp
+                Case "BIT" : Return OleDbType.Boolean
+                Case "" : Return OleDbType.IUnknown
+                Case Else : Return OleDbType.Double
+            End Select
         End Function
 
         Private Function MakeInner() As Common.DbConnection
@@ -261,8 +316,10 @@ Namespace Global.System.Data.OleDb
                 Select Case value
                     Case OleDb.OleDbType.SmallInt : DbType = Data.DbType.Int16
                     Case OleDb.OleDbType.Integer : DbType = Data.DbType.Int32
+                    Case OleDb.OleDbType.BigInt : DbType = Data.DbType.Int64
                     Case OleDb.OleDbType.TinyInt : DbType = Data.DbType.SByte
                     Case OleDb.OleDbType.Double : DbType = Data.DbType.Double
+                    Case OleDb.OleDbType.Boolean : DbType = Data.DbType.Boolean
                     Case OleDb.OleDbType.DBTimeStamp : DbType = Data.DbType.DateTime
                     Case OleDb.OleDbType.VarChar, OleDb.OleDbType.LongVarChar : DbType = Data.DbType.AnsiString
                     Case Else : DbType = Data.DbType.Object

@@ -28,6 +28,7 @@ Public Module TdsServer
         sql = Regex.Replace(sql, "^\s*IF\s+NOT\s+EXISTS\s*\(.*\)\s*CREATE\s+DATABASE\s+(\S+)\s*$", "CREATE DATABASE IF NOT EXISTS $1", ic Or RegexOptions.Singleline)
         sql = Regex.Replace(sql, "\bsys\.databases\b", "(SELECT schema_name AS name FROM information_schema.schemata) AS sys_databases", ic)
         sql = Regex.Replace(sql, "\bsys\.tables\b", "(SELECT table_name AS name FROM information_schema.tables WHERE table_schema = DATABASE() AND table_type = 'BASE TABLE') AS sys_tables", ic)
+        sql = Regex.Replace(sql, "\bINFORMATION_SCHEMA\.(COLUMNS|TABLES)\b", "(SELECT * FROM information_schema.$1 WHERE table_schema = DATABASE()) AS is_$1", ic) ' the current database's, as in SQL Server
         sql = Regex.Replace(sql, "\bIDENTITY\s*\(\s*1\s*,\s*1\s*\)", "AUTO_INCREMENT", ic)
         sql = Regex.Replace(sql, "\bSCOPE_IDENTITY\s*\(\s*\)", "LAST_INSERT_ID()", ic)
         sql = Regex.Replace(sql, "'(\d{4})(\d\d)(\d\d) (\d\d:\d\d:\d\d)'", "'$1-$2-$3 $4'")
