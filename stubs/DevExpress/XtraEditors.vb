@@ -143,6 +143,13 @@ Namespace DevExpress.XtraEditors
             MyBase.OnTextChanged(e)
             RaiseEvent EditValueChanged(Me, EventArgs.Empty)
         End Sub
+
+        ' Enter confirms the entry chosen with the arrow keys: kept from the text part, where Mono's ComboBox
+        ' would clear SelectedIndex on the key press.
+        Protected Overrides Sub OnKeyPress(e As KeyPressEventArgs)
+            MyBase.OnKeyPress(e)
+            If e.KeyChar = vbCr Then e.Handled = True
+        End Sub
     End Class
 
     ''' <summary>A drop-down list of ImageComboBoxItems; EditValue is the chosen item's Value.</summary>
