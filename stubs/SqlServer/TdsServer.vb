@@ -87,7 +87,7 @@ Class TdsSession
                         Try
                             Rpc(data)
                         Catch ex As Exception
-                            ErrorToken(If(TypeOf ex Is MySqlException, DirectCast(ex, MySqlException).Number, 50000), ex.Message, 16) : Done(2, 0)
+                            Failed(ex)
                         End Try
                     Case &HE : Transaction(data)
                     Case 6 : Done(&H20, 0)
@@ -176,6 +176,11 @@ Class TdsSession
         Done(0, 0)
     End Sub
 
+    ' The answer to a statement or request that failed: its error, then DONE with the error bit.
+    Private Sub Failed(ex As Exception)
+        ErrorToken(If(TypeOf ex Is MySqlException, DirectCast(ex, MySqlException).Number, 50000), ex.Message, 16) : Done(2, 0)
+    End Sub
+
     Private Sub Batch(sql As String)
         Dim parts = SplitBatch(sql)
         If parts.Count = 0 Then Done(0, 0)
@@ -183,7 +188,7 @@ Class TdsSession
             Try
                 Execute(Rewrite(parts(i)), If(i < parts.Count - 1, 1, 0))
             Catch ex As Exception
-                ErrorToken(If(TypeOf ex Is MySqlException, DirectCast(ex, MySqlException).Number, 50000), ex.Message, 16) : Done(2, 0)
+                Failed(ex)
                 Return
             End Try
         Next
