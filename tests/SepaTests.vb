@@ -223,6 +223,11 @@ Public Class SepaTests
                    End Function
         Answering(pick, Sub() CallPrivate(main, "SEPALauf", New Action(Sub() ErstelleLastschrift(clSEPA.clPmtTpInfLS.enLclInstrmCd.CORE))))
         Answering(pick, Sub() CallPrivate(main, "SEPALauf", New Action(AddressOf ErstelleÜberweisung)))
+        ' Abbrechen in the account dialog: the advice is written, no mail is queued, no error shows; the next run asks again.
+        Order("Z8", "LS", 1, 1, {"T8", 80, 5, Ok, 5})
+        Assert.Equal({"CRM-Mailkonto", "Vorschau", "Lastschrift"}, WithDialogsClosed(Sub() CallPrivate(main, "SEPALauf", New Action(Sub() ErstelleLastschrift(clSEPA.clPmtTpInfLS.enLclInstrmCd.CORE)))))
+        Assert.Single(Files(Out & "Lastschrift\" & Path.GetFileNameWithoutExtension(Files(Out & "Lastschrift", "MIDF*.xml").Last), "AVIS_KT8_*.pdf"))
+        Assert.True(CRMVerbindung)
         Universal4.FileIO.INISWrite("CRM", "Versenden", "False")
         VerbindeCRM()
 

@@ -246,6 +246,8 @@ Namespace DevExpress.XtraGrid.Views.Grid
                 col.DefaultCellStyle.Format = c.DisplayFormat.FormatString
                 g.Columns.Add(col)
             Next
+            ' A new context, so the same list bound again gets a new CurrencyManager, not one whose position lies past its end.
+            g.BindingContext = New BindingContext
             g.DataSource = ds
             If SortInfo.Count = 0 OrElse Not TypeOf g.DataSource Is DataTable AndAlso Not TypeOf g.DataSource Is DataView Then Return
             Dim sc = g.Columns.Cast(Of DataGridViewColumn).FirstOrDefault(Function(c) c.DataPropertyName = SortInfo(0).Column.FieldName)
