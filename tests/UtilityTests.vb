@@ -23,6 +23,38 @@ Public Class UtilityTests
         Assert.Equal("UPDATE T SET Name='x', Nr=1 WHERE ID=1", f.CreateQuery(SELDARIO_Database4.DBFields.QueryType.UPDATE, Universal4.Database.EnumConnectionType.SQLServer, "T", "ID=1"))
     End Sub
 
+    ' A new Access file (stubs/OleDb) with one table, opened through Universal4.
+    Private Shared Function NewAccessTable() As IDbConnection
+        Dim file = Path.Combine(NewFolder(), "Daten.mdb"), db As IDbConnection = Nothing
+        CreateObject("ADOX.Catalog").Create("Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" & file)
+        Universal4.Database.DBConnect(db, file)
+        Universal4.Database.DBExecute(db, "CREATE TABLE T (ID INT, Name VARCHAR(40), Notiz MEMO, Datum DATETIME)")
+        Return db
+    End Function
+
+    <Fact>
+    Public Sub UpdateWithAnUnsetLastDateRuns()
+        Dim db = NewAccessTable()
+        Universal4.Database.DBExecute(db, "INSERT INTO T (ID, Name) VALUES (21, 'alt')")
+        Dim f As New SELDARIO_Database4.DBFields
+        f.Add("Name", "ohne Datum")
+        f.Add("Datum", "", SELDARIO_Database4.DBFieldArray.DatenTyp.Datum)
+        Dim n As Integer
+        Assert.Empty(WithDialogsClosed(Sub() n = Universal4.Database.DBExecute(db, f.CreateQuery(SELDARIO_Database4.DBFields.QueryType.UPDATE, Universal4.Database.EnumConnectionType.Access, "T", "ID=21"))))
+        Assert.Equal(1, n)
+        Assert.Equal("ohne Datum", Universal4.Database.DBGetValue(db, "T", "Name", "ID=21"))
+    End Sub
+
+    <Fact>
+    Public Sub OleDbTypeAndSizeFollowTheColumnsOfAnAccessFile()
+        Dim cols = Universal4.Database.DBColumns(NewAccessTable(), "T")
+        Assert.Equal("VarChar", Universal4.Database.GetOleDbType(cols, "Name").ToString)
+        Assert.Equal(40, Universal4.Database.GetOleDbSize(cols, "Name"))
+        Assert.Equal("LongVarChar", Universal4.Database.GetOleDbType(cols, "Notiz").ToString)
+        Assert.Equal(0, Universal4.Database.GetOleDbSize(cols, "Notiz"))
+        Assert.Equal("Integer", Universal4.Database.GetOleDbType(cols, "ID").ToString)
+    End Sub
+
     <Fact>
     Public Sub MaxIdFindAndWhereAreBuilt()
         Dim f As New SELDARIO_Database4.DBFields

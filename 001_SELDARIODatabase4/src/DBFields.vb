@@ -67,6 +67,7 @@ Public Class DBFields
                             If i <> FieldArray.Count - 1 Then strQuery &= ", "
                         End If
                     Next
+                    If strQuery.EndsWith(", ") Then strQuery = strQuery.Remove(strQuery.Length - 2)
 
                     If WhereConditionForUpdate.Length > 0 Then
                         If Not Trim(WhereConditionForUpdate).StartsWith("WHERE") Then

@@ -16,6 +16,8 @@ Namespace Global.System.Data.OleDb
         IUnknown = 13
         TinyInt = 16
         BigInt = 20
+        [Char] = 129
+        WChar = 130
         DBTimeStamp = 135
         VarChar = 200
         LongVarChar = 201
@@ -93,8 +95,8 @@ Namespace Global.System.Data.OleDb
 
         ''' <summary>The schema collections Universal4 reads: "Columns" of a table ({catalog, schema, table}) and
         ''' "Tables" of a type ({catalog, schema, table, "TABLE"|"VIEW"}), Jet's from the SQLite file, SQLOLEDB's
-        ''' from the server's INFORMATION_SCHEMA. DATA_TYPE is an OleDbType value; DATE_CREATED stays empty (neither
-        ''' SQLite nor INFORMATION_SCHEMA keeps it).</summary>
+        ''' from the server's INFORMATION_SCHEMA. DATA_TYPE is the OleDbType the real provider reports; DATE_CREATED stays
+        ''' empty (neither SQLite nor INFORMATION_SCHEMA keeps it).</summary>
         Public Overrides Function GetSchema(ByVal collectionName As String, ByVal restrictionValues() As String) As DataTable
             Dim columns As Boolean = collectionName = "Columns", t As New DataTable(collectionName)
             Using cmd As Common.DbCommand = Inner.CreateCommand()
@@ -120,7 +122,7 @@ Namespace Global.System.Data.OleDb
                     While r.Read()
                         If columns Then
                             Dim nullable As Boolean = CStr(r(3)) = "YES"
-                            t.Rows.Add(r(0), If(nullable, &H20, 0), nullable, CInt(ColumnType(CStr(r(1)))), r(2))
+                            t.Rows.Add(r(0), If(nullable, &H20, 0), nullable, CInt(ColumnType(CStr(r(1)), IsJet)), r(2))
                         Else
                             t.Rows.Add(r(0), restrictionValues(3))
                         End If
@@ -130,13 +132,14 @@ Namespace Global.System.Data.OleDb
             Return t
         End Function
 
-        ' The OleDbType of a column's type name (as declared in the SQLite file, or SQL Server's DATA_TYPE).
-        Private Shared Function ColumnType(ByVal name As String) As OleDbType
-            Select Case Text.RegularExpressions.Regex.Match(name.ToUpper(), "BIGINT|SMALLINT|INT|LONG\b|CHAR|TEXT|DATE|TIME|BIT|FLOAT|DOUBLE|REAL|SINGLE|DEC|NUM").Value
+        ' The OleDbType of a column's type name (as declared in the SQLite file, or SQL Server's DATA_TYPE): Jet reports
+        ' text and memo columns as WChar, SQLOLEDB char/varchar/text as Char and nchar/nvarchar/ntext as WChar.
+        Private Shared Function ColumnType(ByVal name As String, ByVal jet As Boolean) As OleDbType
+            Select Case Text.RegularExpressions.Regex.Match(name.ToUpper(), "BIGINT|SMALLINT|INT|LONG\b|CHAR|TEXT|MEMO|DATE|TIME|BIT|FLOAT|DOUBLE|REAL|SINGLE|DEC|NUM").Value
                 Case "BIGINT" : Return OleDbType.BigInt
                 Case "SMALLINT" : Return OleDbType.SmallInt
                 Case "INT", "LONG" : Return OleDbType.Integer
-                Case "CHAR", "TEXT" : Return OleDbType.VarChar
+                Case "CHAR", "TEXT", "MEMO" : Return If(jet OrElse name.StartsWith("N", StringComparison.OrdinalIgnoreCase), OleDbType.WChar, OleDbType.Char)
                 Case "DATE", "TIME" : Return OleDbType.DBTimeStamp
                 Case "BIT" : Return OleDbType.Boolean
                 Case "" : Return OleDbType.IUnknown
@@ -321,7 +324,8 @@ Namespace Global.System.Data.OleDb
                     Case OleDb.OleDbType.Double : DbType = Data.DbType.Double
                     Case OleDb.OleDbType.Boolean : DbType = Data.DbType.Boolean
                     Case OleDb.OleDbType.DBTimeStamp : DbType = Data.DbType.DateTime
-                    Case OleDb.OleDbType.VarChar, OleDb.OleDbType.LongVarChar : DbType = Data.DbType.AnsiString
+                    Case OleDb.OleDbType.VarChar, OleDb.OleDbType.LongVarChar, OleDb.OleDbType.Char : DbType = Data.DbType.AnsiString
+                    Case OleDb.OleDbType.WChar : DbType = Data.DbType.String
                     Case Else : DbType = Data.DbType.Object
                 End Select
             End Set
