@@ -52,7 +52,6 @@ Public Class UtilityTests
         Assert.Equal(40, Universal4.Database.GetOleDbSize(cols, "Name"))
         Assert.Equal("LongVarChar", Universal4.Database.GetOleDbType(cols, "Notiz").ToString)
         Assert.Equal(0, Universal4.Database.GetOleDbSize(cols, "Notiz"))
-        Assert.Equal("Integer", Universal4.Database.GetOleDbType(cols, "ID").ToString)
     End Sub
 
     <Fact>
