@@ -34,9 +34,6 @@ Public Class AccessDatabaseTests
 
     <Fact>
     Public Sub TableIsCopiedThroughUniversal4()
-        Dim file = Path.Combine(NewFolder(), "Kopie.mdb"), db As IDbConnection = Nothing
-        CreateObject("ADOX.Catalog").Create("Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" & file)
-        Assert.Equal(Database.EnumConnectionType.Access, Database.DBConnect(db, file))
-        AssertTableCopied(db)
+        AssertTableCopied(NewAccessFile(Path.Combine(NewFolder(), "Kopie.mdb")))
     End Sub
 End Class

@@ -9,8 +9,7 @@ Public Class AdressExImTests
             Database.DBExecute(db, "CREATE DATABASE " & name)
             Database.DBConnect(db, SqlServer, name, SqlUser, SqlPassword, Database.EnumConnectionType.SQL)
         Else
-            CreateObject("ADOX.Catalog").Create("Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" & name)
-            Database.DBConnect(db, name)
+            db = NewAccessFile(name)
         End If
         For Each s In statements
             Database.DBExecute(db, s)

@@ -12,6 +12,16 @@ Friend Module TestSupport
     End Function
 
     ''' <summary>
+    ''' A new, empty Access file (stubs/OleDb), opened through Universal4.
+    ''' </summary>
+    Friend Function NewAccessFile(ByVal file As String) As IDbConnection
+        Dim db As IDbConnection = Nothing
+        CreateObject("ADOX.Catalog").Create("Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" & file)
+        Assert.Equal(Database.EnumConnectionType.Access, Database.DBConnect(db, file))
+        Return db
+    End Function
+
+    ''' <summary>
     ''' The program's own database (MyConnection) is at its latest version, with its two settings.
     ''' </summary>
     Friend Sub AssertCurrentVersion()

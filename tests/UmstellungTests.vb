@@ -62,9 +62,7 @@ Public Class UmstellungTests
     Public Sub FibuConversionOnAccessWritesBicIbanProtocolAndPdf()
         Dim dir = NewFolder(), file = Path.Combine(dir, "fibu.mdb")
         MyConnection = New clDatabase(dir & "\")
-        CreateObject("ADOX.Catalog").Create("Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" & file)
-        Dim db As IDbConnection = Nothing
-        Database.DBConnect(db, file)
+        Dim db = NewAccessFile(file)
         Dim slots = String.Join(",", Enumerable.Range(1, 10).Select(Function(i) String.Format("FAKONTONR{0} BIGINT, FABLZ{0} INT, FAIBAN{0} VARCHAR(34), FABIC{0} VARCHAR(11)", If(i = 1, "", CStr(i)))))
         Database.DBExecute(db, "CREATE TABLE FIBFIRM (FFFIRMA INT, FFNAME VARCHAR(100))")
         Database.DBExecute(db, "CREATE TABLE FIBADR (FAFIRMA INT, FAKULI INT, FANAME1 VARCHAR(100), " & slots & ")")

@@ -23,11 +23,9 @@ Public Class UtilityTests
         Assert.Equal("UPDATE T SET Name='x', Nr=1 WHERE ID=1", f.CreateQuery(SELDARIO_Database4.DBFields.QueryType.UPDATE, Universal4.Database.EnumConnectionType.SQLServer, "T", "ID=1"))
     End Sub
 
-    ' A new Access file (stubs/OleDb) with one table, opened through Universal4.
+    ' A new Access file with one table.
     Private Shared Function NewAccessTable() As IDbConnection
-        Dim file = Path.Combine(NewFolder(), "Daten.mdb"), db As IDbConnection = Nothing
-        CreateObject("ADOX.Catalog").Create("Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" & file)
-        Universal4.Database.DBConnect(db, file)
+        Dim db = NewAccessFile(Path.Combine(NewFolder(), "Daten.mdb"))
         Universal4.Database.DBExecute(db, "CREATE TABLE T (ID INT, Name VARCHAR(40), Notiz MEMO, Datum DATETIME)")
         Return db
     End Function
