@@ -4,23 +4,32 @@ Public Class UtilityTests
 
     <Fact>
     Public Sub QueriesAreBuiltPerType()
-        Dim f As New SELDARIO_Database4.DBFields
-        f.Add("Name", "O'Brien")
-        f.Add("Anzahl", "12", SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
-        f.Add("Betrag", 2.5, SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlDBL)
-        f.Add("Datum", Stamp, SELDARIO_Database4.DBFieldArray.DatenTyp.Datum)
-        Const sqlVals = "'O''Brien', 12, 2.5, '20240305 14:05:09'"
-        Assert.Equal("INSERT INTO T (Name, Anzahl, Betrag, Datum) VALUES (" & sqlVals & ")", f.CreateQuery(SELDARIO_Database4.DBFields.QueryType.INSERT, Universal4.Database.EnumConnectionType.SQLServer, "T"))
-        Assert.Equal("INSERT INTO T (Name, Anzahl, Betrag, Datum) VALUES ('O''Brien', 12, 2.5, #03/05/2024 14:05:09#)", f.CreateQuery(2, Universal4.Database.EnumConnectionType.Access, "T"))
-        Assert.Equal("UPDATE T SET Name='O''Brien', Anzahl=12, Betrag=2.5, Datum='20240305 14:05:09' WHERE ID=1", f.CreateQuery(SELDARIO_Database4.DBFields.QueryType.UPDATE, Universal4.Database.EnumConnectionType.SQLServer, "T", "ID=1"))
-        Assert.Equal("UPDATE T SET Name='O''Brien', Anzahl=12, Betrag=2.5, Datum=#03/05/2024 14:05:09# WHERE ID=1", f.CreateQuery(SELDARIO_Database4.DBFields.QueryType.UPDATE, Universal4.Database.EnumConnectionType.Access, "T", "WHERE ID=1"))
-        Assert.Equal("DELETE FROM T WHERE Name='O''Brien' AND Anzahl=12 AND Betrag=2.5 AND Datum='20240305 14:05:09'", f.CreateQuery(SELDARIO_Database4.DBFields.QueryType.DELETE, Universal4.Database.EnumConnectionType.SQLServer, "T"))
-        ' An unset date (before 1800) is left out of an UPDATE.
-        f.Clear()
-        f.Add("Name", "x")
-        f.Add("Datum", Date.MinValue, SELDARIO_Database4.DBFieldArray.DatenTyp.Datum)
-        f.Add("Nr", 1, SELDARIO_Database4.DBFieldArray.DatenTyp.Numeric)
-        Assert.Equal("UPDATE T SET Name='x', Nr=1 WHERE ID=1", f.CreateQuery(SELDARIO_Database4.DBFields.QueryType.UPDATE, Universal4.Database.EnumConnectionType.SQLServer, "T", "ID=1"))
+        ' The same texts under the users' culture (de-DE: decimal comma).
+        Dim before = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            For Each culture In {before, New Globalization.CultureInfo("de-DE")}
+                Threading.Thread.CurrentThread.CurrentCulture = culture
+                Dim f As New SELDARIO_Database4.DBFields
+                f.Add("Name", "O'Brien")
+                f.Add("Anzahl", "12", SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
+                f.Add("Betrag", 2.5, SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlDBL)
+                f.Add("Datum", Stamp, SELDARIO_Database4.DBFieldArray.DatenTyp.Datum)
+                Const sqlVals = "'O''Brien', 12, 2.5, '20240305 14:05:09'"
+                Assert.Equal("INSERT INTO T (Name, Anzahl, Betrag, Datum) VALUES (" & sqlVals & ")", f.CreateQuery(SELDARIO_Database4.DBFields.QueryType.INSERT, Universal4.Database.EnumConnectionType.SQLServer, "T"))
+                Assert.Equal("INSERT INTO T (Name, Anzahl, Betrag, Datum) VALUES ('O''Brien', 12, 2.5, #03/05/2024 14:05:09#)", f.CreateQuery(2, Universal4.Database.EnumConnectionType.Access, "T"))
+                Assert.Equal("UPDATE T SET Name='O''Brien', Anzahl=12, Betrag=2.5, Datum='20240305 14:05:09' WHERE ID=1", f.CreateQuery(SELDARIO_Database4.DBFields.QueryType.UPDATE, Universal4.Database.EnumConnectionType.SQLServer, "T", "ID=1"))
+                Assert.Equal("UPDATE T SET Name='O''Brien', Anzahl=12, Betrag=2.5, Datum=#03/05/2024 14:05:09# WHERE ID=1", f.CreateQuery(SELDARIO_Database4.DBFields.QueryType.UPDATE, Universal4.Database.EnumConnectionType.Access, "T", "WHERE ID=1"))
+                Assert.Equal("DELETE FROM T WHERE Name='O''Brien' AND Anzahl=12 AND Betrag=2.5 AND Datum='20240305 14:05:09'", f.CreateQuery(SELDARIO_Database4.DBFields.QueryType.DELETE, Universal4.Database.EnumConnectionType.SQLServer, "T"))
+                ' An unset date (before 1800) is left out of an UPDATE.
+                f.Clear()
+                f.Add("Name", "x")
+                f.Add("Datum", Date.MinValue, SELDARIO_Database4.DBFieldArray.DatenTyp.Datum)
+                f.Add("Nr", 1, SELDARIO_Database4.DBFieldArray.DatenTyp.Numeric)
+                Assert.Equal("UPDATE T SET Name='x', Nr=1 WHERE ID=1", f.CreateQuery(SELDARIO_Database4.DBFields.QueryType.UPDATE, Universal4.Database.EnumConnectionType.SQLServer, "T", "ID=1"))
+            Next
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = before
+        End Try
     End Sub
 
     ' A new Access file with one table.

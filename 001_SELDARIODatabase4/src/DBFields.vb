@@ -45,7 +45,7 @@ Public Class DBFields
                             Case DBFieldArray.DatenTyp.ZahlINT
                                 strQuery &= Universal4.Database.NINS(FieldArray(i).FieldName, "", "") & "=" & Universal4.Database.NINI(FieldArray(i).FieldValue, 0, 0)
                             Case DBFieldArray.DatenTyp.ZahlDBL
-                                strQuery &= Universal4.Database.NINS(FieldArray(i).FieldName, "", "") & "=" & Universal4.Database.NIND(FieldArray(i).FieldValue, 0, 0)
+                                strQuery &= Universal4.Database.NINS(FieldArray(i).FieldName, "", "") & "=" & Universal4.Database.NIND(FieldArray(i).FieldValue, 0, 0).ToString.Replace(",", ".")
                             Case DBFieldArray.DatenTyp.Datum
 
                                 If IsDate(FieldArray(i).FieldValue) Then
@@ -100,7 +100,7 @@ Public Class DBFields
                             Case DBFieldArray.DatenTyp.ZahlINT
                                 strQuery &= Universal4.Database.NINI(FieldArray(i).FieldValue, 0, 0)
                             Case DBFieldArray.DatenTyp.ZahlDBL
-                                strQuery &= Universal4.Database.NIND(FieldArray(i).FieldValue, 0, 0)
+                                strQuery &= Universal4.Database.NIND(FieldArray(i).FieldValue, 0, 0).ToString.Replace(",", ".")
                             Case DBFieldArray.DatenTyp.Datum
                                 If DatabaseType = Universal4.Database.EnumConnectionType.Access Then
                                     strQuery &= "#" & CType(FieldArray(i).FieldValue, Date).Month.ToString.PadLeft(2, "0"c) & "/" & CType(FieldArray(i).FieldValue, Date).Day.ToString.PadLeft(2, "0"c) & "/" & CType(FieldArray(i).FieldValue, Date).Year & " " & CType(FieldArray(i).FieldValue, Date).Hour.ToString.PadLeft(2, "0"c) & ":" & CType(FieldArray(i).FieldValue, Date).Minute.ToString.PadLeft(2, "0"c) & ":" & CType(FieldArray(i).FieldValue, Date).Second.ToString.PadLeft(2, "0"c) & "#"
@@ -134,7 +134,7 @@ Public Class DBFields
                                 FIRST = False
 
                             Case DBFieldArray.DatenTyp.ZahlDBL
-                                strQuery &= IIf(FIRST = False, " AND ", "") & Universal4.Database.NINS(FieldArray(i).FieldName, "", "") & "=" & Universal4.Database.NIND(FieldArray(i).FieldValue, 0, 0)
+                                strQuery &= IIf(FIRST = False, " AND ", "") & Universal4.Database.NINS(FieldArray(i).FieldName, "", "") & "=" & Universal4.Database.NIND(FieldArray(i).FieldValue, 0, 0).ToString.Replace(",", ".")
                                 FIRST = False
 
                             Case DBFieldArray.DatenTyp.Datum
@@ -204,7 +204,7 @@ Public Class DBFields
                     Case DBFieldArray.DatenTyp.ZahlINT
                         strQuery &= Universal4.Database.NINI(FieldArray(i).FieldValue, 0, 0)
                     Case DBFieldArray.DatenTyp.ZahlDBL
-                        strQuery &= Universal4.Database.NIND(FieldArray(i).FieldValue, 0, 0)
+                        strQuery &= Universal4.Database.NIND(FieldArray(i).FieldValue, 0, 0).ToString.Replace(",", ".")
                     Case DBFieldArray.DatenTyp.Datum
                         If DatabaseType = Universal4.Database.EnumConnectionType.Access Then
                             strQuery &= "#" & CType(FieldArray(i).FieldValue, Date).Month.ToString.PadLeft(2, "0"c) & "/" & CType(FieldArray(i).FieldValue, Date).Day.ToString.PadLeft(2, "0"c) & "/" & CType(FieldArray(i).FieldValue, Date).Year & " " & CType(FieldArray(i).FieldValue, Date).Hour.ToString.PadLeft(2, "0"c) & ":" & CType(FieldArray(i).FieldValue, Date).Minute.ToString.PadLeft(2, "0"c) & ":" & CType(FieldArray(i).FieldValue, Date).Second.ToString.PadLeft(2, "0"c) & "#"
@@ -255,7 +255,7 @@ Public Class DBFields
                     Case DBFieldArray.DatenTyp.ZahlINT
                         strQuery &= Universal4.Database.NINI(FieldArray(i).FieldValue, 0, 0)
                     Case DBFieldArray.DatenTyp.ZahlDBL
-                        strQuery &= Universal4.Database.NIND(FieldArray(i).FieldValue, 0, 0)
+                        strQuery &= Universal4.Database.NIND(FieldArray(i).FieldValue, 0, 0).ToString.Replace(",", ".")
                     Case DBFieldArray.DatenTyp.Datum
                         If DatabaseType = Universal4.Database.EnumConnectionType.Access Then
                             strQuery &= "#" & CType(FieldArray(i).FieldValue, Date).Month.ToString.PadLeft(2, "0"c) & "/" & CType(FieldArray(i).FieldValue, Date).Day.ToString.PadLeft(2, "0"c) & "/" & CType(FieldArray(i).FieldValue, Date).Year & " " & CType(FieldArray(i).FieldValue, Date).Hour.ToString.PadLeft(2, "0"c) & ":" & CType(FieldArray(i).FieldValue, Date).Minute.ToString.PadLeft(2, "0"c) & ":" & CType(FieldArray(i).FieldValue, Date).Second.ToString.PadLeft(2, "0"c) & "#"
@@ -333,7 +333,7 @@ Public Class DBFields
                         First = False
 
                     Case DBFieldArray.DatenTyp.ZahlDBL
-                        strQuery &= IIf(First = False, " AND ", "") & Universal4.Database.NINS(FieldArray(i).FieldName, "", "") & "=" & Universal4.Database.NIND(FieldArray(i).FieldValue, 0, 0)
+                        strQuery &= IIf(First = False, " AND ", "") & Universal4.Database.NINS(FieldArray(i).FieldName, "", "") & "=" & Universal4.Database.NIND(FieldArray(i).FieldValue, 0, 0).ToString.Replace(",", ".")
                         First = False
 
                     Case DBFieldArray.DatenTyp.Datum
