@@ -53,13 +53,16 @@ Public Class AdressExImTests
         f.txtCServer.Text = login(0) : f.txtCUser.Text = login(1) : f.txtCPasswort.Text = login(2)
         Dim titles = WithDialogsClosed(Sub()
                                            CallPrivate(f, "btnFTesten_Click", f, EventArgs.Empty)
-                                           f.icbFFirma.EditValue = 3
                                            CallPrivate(f, "btnFSpeichern_Click", f, EventArgs.Empty)
                                            CallPrivate(f, "btnCTesten_Click", f, EventArgs.Empty)
                                            CallPrivate(f, "btnCSpeichern_Click", f, EventArgs.Empty)
+                                           ' Saved and started with no company chosen: the start says so.
+                                           CallPrivate(f, "btnStart_Click", f, EventArgs.Empty)
+                                           f.icbFFirma.EditValue = 3
+                                           CallPrivate(f, "btnFSpeichern_Click", f, EventArgs.Empty)
                                            CallPrivate(f, "btnStart_Click", f, EventArgs.Empty)
                                        End Sub)
-        Assert.Equal({"Verbindung erfolgreich", "OK", "Verbindung erfolgreich", "OK"}, titles)
+        Assert.Equal({"Verbindung erfolgreich", "OK", "Verbindung erfolgreich", "OK", "Keine Firma-ID gefunden", "OK"}, titles)
         Assert.Equal(2, f.icbFFirma.Properties.Items.Count)
         Assert.Equal({"1001|O´Neil|Bau|O´Neil|Weg 1|11111|Alt|D|a@x.de", "1002|Beta||Beta|Weg 2|22222|Neu|D|b@x.de"},
                      Rows(crm, "SELECT * FROM Adressenstamm ORDER BY Kunden_Nr"))

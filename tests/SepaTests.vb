@@ -308,6 +308,8 @@ Public Class SepaTests
         Order("Z1", "LS", 1, 1, {"A4", 40, 5, Ok, 4}, {"A5", 50, 5, Ok, 5}, {"B2", 20, 5, Ok, 2}, {"B3", 30, 5, Ok, 3})
         Dim vz = Function(nr As String) CStr(CallModule("GetVerwendugnszweckByTxID", nr, "LS", "M1"))
         Assert.Equal("RA4-1 10.00/RA4-2 10.00/RA4-3 10.00/RA4-4 10.00/", vz("A4"))
+        ' A name that a file name cannot hold as it is.
+        Exec(Conn(), "UPDATE Transaktion SET tr_Name = @p1 WHERE Transaktions_Nr = @p2", "Meyer/Partner", "A5")
         Assert.StartsWith("AVI", vz("A5"))
         Exec(Conn(), "UPDATE LayoutVZ SET KundennummerInVZ = @p1, Brutto_BetragInVZ = @p1, Skonto_BetragInVZ = @p1", True)
         Assert.Equal("KB2 RB2-1 10.00 0.00 10.00/KB2 RB2-2 10.00 0.00 10.00/", vz("B2"))

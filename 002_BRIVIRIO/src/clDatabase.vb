@@ -450,8 +450,9 @@ Public Class clDatabase
         '----------
         'Speichern der DB-Version in Systabelle
         strSql = "INSERT INTO systbl (DBVERSION) VALUES ('1.0.0.00')"
-        ' For the INSERT, a successful run reports one row written.
-        If AbfageAusfuehren(strSql) = 0 Then
+        ' For the INSERT, a successful run reports one row written; a failure reports 0 (SQL) or
+        ' -1 (Access).
+        If AbfageAusfuehren(strSql) <= 0 Then
             Return False
         Else
             Return True
@@ -738,13 +739,17 @@ Public Class clDatabase
             Dim strSql As String = String.Empty
             Dim dbVersion As DataTable = New DataTable
             Dim exit_do As Boolean = False
+            Dim lastVersion As String = Nothing
             'SQL: alle tabellen prüfen, oder DBVERSION gelesen?
             'Ja dann Abfragen und Abbrechen
             Do Until exit_do
                 strSql = "SELECT DBVERSION FROM systbl"
                 dbVersion = New DataTable
                 SelektionAusfuehren(strSql, dbVersion)
-                If dbVersion IsNot Nothing AndAlso dbVersion.Rows.Count > 0 Then
+                ' A step whose version UPDATE failed leaves the version as it was: the loop ends
+                ' instead of running that step again.
+                If dbVersion IsNot Nothing AndAlso dbVersion.Rows.Count > 0 AndAlso NINS(dbVersion.Rows(0)("DBVERSION"), "", "") <> lastVersion Then
+                    lastVersion = NINS(dbVersion.Rows(0)("DBVERSION"), "", "")
                     'Aktualisieren nach Version
                     Select Case NINS(dbVersion.Rows(0)("DBVERSION"), "", "")
                         '======================================================

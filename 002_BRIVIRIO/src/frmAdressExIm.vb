@@ -356,26 +356,26 @@ Public Class frmAdressExIm
                     FibuSvr = CType(INISRead("SyncFIBU", "SQLServer", "", TextEncodings.Default, True, False), String)
                     FibuUsr = CType(INISRead("SyncFIBU", "SQLUser", "", TextEncodings.Default, True, False), String)
                     FibuPwd = CType(INISRead("SyncFIBU", "SQLPass", "", TextEncodings.Default, True, False), String)
-                    FibuFirmaID = CInt(INISRead("SyncFIBU", "SQLFirmaID", "-1", TextEncodings.Default, True, False))
+                    FibuFirmaID = NINI(INISRead("SyncFIBU", "SQLFirmaID", "-1", TextEncodings.Default, True, False), -1)
                     If Not DBConnect(FC, FibuSvr, FibuDB, FibuUsr, FibuPwd, Database.EnumConnectionType.SQL_OLEDB, False) = Database.EnumConnectionType.SQL_OLEDB Then
                         DevExpress.XtraEditors.XtraMessageBox.Show("Es konnte keine Verbindung mit dem FIBU-Datenbankserver hergestellt werden." & vbNewLine & "Bitte überprüfen Sie, ob alle Einstellungen korrekt sind und gespeichert wurden.", "FIBU-DB-Verbindung fehlgeschlagen", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                        Exit Sub
-                    End If
-                    ' Only the SQL Server type is checked for a chosen company. The stored default
-                    ' of -1 and a company listed as 0 both end here.
-                    If FibuFirmaID < 1 Then
-                        DevExpress.XtraEditors.XtraMessageBox.Show("Für diese FIBU-Datenbankverbindung wurde keine Firma gewählt." & vbNewLine & "Bitte wählen Sie eine Firma aus der Liste und speichern Sie die Verbindung erneut.", "Keine Firma-ID gefunden", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Exit Sub
                     End If
                 Case 1
                     FibuTyp = Database.EnumConnectionType.Access_OLEDB
                     FibuDB = CType(INISRead("SyncFIBU", "ACCDB", "", TextEncodings.Default, True, False), String)
-                    FibuFirmaID = CInt(INISRead("SyncFIBU", "ACCFirmaID", "", TextEncodings.Default, True, False))
+                    FibuFirmaID = NINI(INISRead("SyncFIBU", "ACCFirmaID", "-1", TextEncodings.Default, True, False), -1)
                     If Not DBConnect(FC, "", FibuDB, "", "", Database.EnumConnectionType.Access_OLEDB, False) = Database.EnumConnectionType.Access_OLEDB Then
                         DevExpress.XtraEditors.XtraMessageBox.Show("Es konnte keine Verbindung mit der FIBU-Datenbank hergestellt werden." & vbNewLine & "Bitte überprüfen Sie, ob alle Einstellungen korrekt sind und gespeichert wurden.", "FIBU-DB-Verbindung fehlgeschlagen", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Exit Sub
                     End If
             End Select
+            ' Both types need a chosen company. A missing or empty key (-1) and a company listed
+            ' as 0 both end here.
+            If FibuFirmaID < 1 Then
+                DevExpress.XtraEditors.XtraMessageBox.Show("Für diese FIBU-Datenbankverbindung wurde keine Firma gewählt." & vbNewLine & "Bitte wählen Sie eine Firma aus der Liste und speichern Sie die Verbindung erneut.", "Keine Firma-ID gefunden", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
+            End If
             Select Case cbCTyp.SelectedIndex
                 Case 0
                     CrmTyp = Database.EnumConnectionType.SQL_OLEDB
@@ -607,6 +607,7 @@ Public Class frmAdressExIm
 
             DBRead(FC, dt, tmpQuery, Nothing, False, True, Database.EnumConnectionType.None)
 
+            icbFFirma.Properties.Items.Clear()
             For Each DR As DataRow In dt.Rows
                 ' For example, FFFIRMA 3 with an empty street is shown as "3 - name (-, postcode,
                 ' town)". The item value is the number as Integer, a null FFFIRMA becomes 0, and

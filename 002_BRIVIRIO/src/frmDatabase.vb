@@ -31,7 +31,7 @@ Public Class frmDatabase
             beDatenbankordner.Text = FileIO.INISRead("ACCESS", "DatabaseFolder", Application.StartupPath & "\", FileIO.TextEncodings.Default, True, False)
             txtDatenbankserver.Text = FileIO.INISRead("SQL", "DatabaseServer", "", FileIO.TextEncodings.Default, True, False)
             txtDatenbankuser.Text = FileIO.INISRead("SQL", "DatabaseUser", "", FileIO.TextEncodings.Default, True, False)
-            txtDatenbankpasswort.Text = FileIO.INISRead("SQL", "DatabasePassword", "", FileIO.TextEncodings.Default, True, False)
+            txtDatenbankpasswort.Text = PasswortLesen(FileIO.INISRead("SQL", "DatabasePassword", "", FileIO.TextEncodings.Default, True, False))
 
         Catch ex As Exception
 
@@ -76,25 +76,26 @@ Public Class frmDatabase
     '*           Speichere Daten in die Ini-Datei
     '*
     '**********************************************************************
-    Private Sub saveData()
+    Private Function saveData() As Boolean
 
         Try
 
             ' Both the Access and SQL settings are written whatever type is chosen, so switching
-            ' the type back later restores the other values.
-            FileIO.INISWrite("DATABASE", "TYP", rgDBTyp.EditValue, FileIO.TextEncodings.Default, True, False)
-            FileIO.INISWrite("ACCESS", "DatabaseFolder", beDatenbankordner.Text, FileIO.TextEncodings.Default, True, False)
-            FileIO.INISWrite("SQL", "DatabaseServer", txtDatenbankserver.Text, FileIO.TextEncodings.Default, True, False)
-            FileIO.INISWrite("SQL", "DatabaseUser", txtDatenbankuser.Text, FileIO.TextEncodings.Default, True, False)
-            FileIO.INISWrite("SQL", "DatabasePassword", txtDatenbankpasswort.Text, FileIO.TextEncodings.Default, True, False)
+            ' the type back later restores the other values. True when every value was written.
+            Return FileIO.INISWrite("DATABASE", "TYP", rgDBTyp.EditValue, FileIO.TextEncodings.Default, True, False) _
+            And FileIO.INISWrite("ACCESS", "DatabaseFolder", beDatenbankordner.Text, FileIO.TextEncodings.Default, True, False) _
+            And FileIO.INISWrite("SQL", "DatabaseServer", txtDatenbankserver.Text, FileIO.TextEncodings.Default, True, False) _
+            And FileIO.INISWrite("SQL", "DatabaseUser", txtDatenbankuser.Text, FileIO.TextEncodings.Default, True, False) _
+            And FileIO.INISWrite("SQL", "DatabasePassword", PasswortSchuetzen(txtDatenbankpasswort.Text), FileIO.TextEncodings.Default, True, False)
 
         Catch ex As Exception
 
             WriteErrLog(ex, "", "\error", "errorlog.txt", False)
+            Return False
 
         End Try
 
-    End Sub
+    End Function
 
 
     '**********************************************************************
@@ -136,9 +137,12 @@ Public Class frmDatabase
 
         Try
 
-            saveData()
-            Me.DialogResult = Windows.Forms.DialogResult.OK
-            Me.Close()
+            If saveData() Then
+                Me.DialogResult = Windows.Forms.DialogResult.OK
+                Me.Close()
+            Else
+                DevExpress.XtraEditors.XtraMessageBox.Show("Fehler beim Speichern der Einstellungen." & vbNewLine & "Bitte versuchen Sie es erneut!", "Speichern fehlgeschlagen", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End If
 
 
         Catch ex As Exception

@@ -69,7 +69,8 @@ Public Class frmSelectProtokoll
             End If
             Me.Close()
         Catch ex As Exception
-
+            WriteErrLog(ex)
+            Me.DialogResult = DialogResult.Cancel
         End Try
     End Sub
 

@@ -317,7 +317,9 @@ Partial Public Class frmUmstellung
                 lcgWWSVerarbeiten.Enabled = False
             End If
         Catch ex As Exception
-
+            WriteErrLog(ex)
+            lcgWWSVerarbeiten.Enabled = False
+            DevExpress.XtraEditors.XtraMessageBox.Show("Verbindung zur WWS-Datenbank konnte nicht hergestellt werden!", "", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

@@ -436,7 +436,7 @@ Partial Public Class frmUmstellung
             End If
 
         Catch ex As Exception
-
+            WriteErrLog(ex)
         End Try
     End Sub
 

@@ -30,6 +30,25 @@ Module modMain
         End Get
     End Property
 
+    ''' <summary>
+    ''' The password as the ini file keeps it: protected for the Windows user (DPAPI), as Base64.
+    ''' </summary>
+    Public Function PasswortSchuetzen(ByVal Passwort As String) As String
+        Return Convert.ToBase64String(Security.Cryptography.ProtectedData.Protect(System.Text.Encoding.UTF8.GetBytes(Passwort), Nothing, Security.Cryptography.DataProtectionScope.CurrentUser))
+    End Function
+
+    ''' <summary>
+    ''' The password from its ini text; a text that PasswortSchuetzen did not write (saved before
+    ''' passwords were protected) is the password itself.
+    ''' </summary>
+    Public Function PasswortLesen(ByVal Wert As String) As String
+        Try
+            Return System.Text.Encoding.UTF8.GetString(Security.Cryptography.ProtectedData.Unprotect(Convert.FromBase64String(Wert), Nothing, Security.Cryptography.DataProtectionScope.CurrentUser))
+        Catch ex As Exception
+            Return Wert
+        End Try
+    End Function
+
     Public Sub WriteErrLog(ByVal aException As Exception, Optional ByVal aLogText As String = "", Optional ByVal aSubDir As String = "\error", Optional ByVal aFileName As String = "errorlog.txt", Optional aShowError As Boolean = False)
         Try
             ' erstmal schauen, ob das default Verzeichnis existiert

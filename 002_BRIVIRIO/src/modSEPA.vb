@@ -680,6 +680,7 @@ Module modSEPA
                 verlauf.ShowDialog()
             End If
         Catch ex As Exception
+            WriteErrLog(ex)
         End Try
     End Sub
 
@@ -1396,11 +1397,12 @@ Module modSEPA
                         IO.Directory.CreateDirectory(Ausgabepfad & "Lastschrift\" & MsgId & "\")
                     End If
                     ' The file is named AVIS_customer number_name_advice number.pdf inside the
-                    ' MsgId folder. This path is stored in dtMail and matched again by CRM_Email.
+                    ' MsgId folder, each character of the name that a file name cannot hold
+                    ' replaced by _. This path is stored in dtMail and matched again by CRM_Email.
                     SpeicherPfad = (Ausgabepfad & "Lastschrift\" & _
                                    MsgId & _
                                    "\AVIS_" & myAvis.Empfänger_KdNr & "_" & _
-                                   myAvis.Empfänger_Name & "_" & _
+                                   String.Join("_", myAvis.Empfänger_Name.Split(IO.Path.GetInvalidFileNameChars)) & "_" & _
                                    BatchBooking & ".pdf")
                     pdAvis.Save(SpeicherPfad)
                 Case "UW"
@@ -1411,7 +1413,7 @@ Module modSEPA
                     SpeicherPfad = (Ausgabepfad & "Ueberweisung\" & _
                                    MsgId & _
                                    "\AVIS_" & myAvis.Empfänger_KdNr & "_" & _
-                                   myAvis.Empfänger_Name & "_" & _
+                                   String.Join("_", myAvis.Empfänger_Name.Split(IO.Path.GetInvalidFileNameChars)) & "_" & _
                                    BatchBooking & ".pdf")
                     pdAvis.Save(SpeicherPfad)
             End Select
@@ -1429,6 +1431,7 @@ Module modSEPA
 
             Return myAvis.Avisnummer
         Catch ex As Exception
+            WriteErrLog(ex)
             Return ""
         End Try
     End Function

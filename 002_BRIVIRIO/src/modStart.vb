@@ -7,7 +7,7 @@ Module modStart
         Application.EnableVisualStyles()
         If New frmDatabase().ShowDialog() <> DialogResult.OK Then Exit Sub
         If INISRead("DATABASE", "TYP", "ACCESS") = "SQL" Then
-            MyConnection = New clDatabase(INISRead("SQL", "DatabaseServer"), INISRead("SQL", "DatabaseUser"), INISRead("SQL", "DatabasePassword"))
+            MyConnection = New clDatabase(INISRead("SQL", "DatabaseServer"), INISRead("SQL", "DatabaseUser"), PasswortLesen(INISRead("SQL", "DatabasePassword")))
         Else
             MyConnection = New clDatabase(INISRead("ACCESS", "DatabaseFolder", Application.StartupPath & "\"))
         End If
