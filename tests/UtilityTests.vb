@@ -66,9 +66,17 @@ Public Class UtilityTests
         Dim f As New SELDARIO_Database4.DBFields
         f.Add("Notiz", "%Mahnung%", SELDARIO_Database4.DBFieldArray.DatenTyp.TextMemo)
         f.Add("Nr", 3, SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
-        Assert.Equal("INSERT INTO T (ID, Notiz, Nr) SELECT MAX(ID) + 1, '%Mahnung%', 3 FROM T", f.CreateQueryMaxID(Universal4.Database.EnumConnectionType.SQLServer, "T", "ID"))
+        Assert.Equal("INSERT INTO T (ID, Notiz, Nr) SELECT COALESCE(MAX(ID), 0) + 1, '%Mahnung%', 3 FROM T", f.CreateQueryMaxID(Universal4.Database.EnumConnectionType.SQLServer, "T", "ID"))
         Assert.Equal("SELECT ID FROM T WHERE Notiz LIKE '%Mahnung%' AND Nr = 3", f.CreateFindIDSelect(Universal4.Database.EnumConnectionType.Access, "T", "ID"))
         Assert.Equal(" WHERE Notiz='%Mahnung%' AND Nr=3", f.CreateWhereCondition(Universal4.Database.EnumConnectionType.SQLServer))
+        ' Into an empty table the first row gets ID 1, the next 2.
+        Dim db = NewAccessTable()
+        For Each name In {"erste", "zweite"}
+            f.Clear()
+            f.Add("Name", name)
+            Assert.Equal(1, Universal4.Database.DBExecute(db, f.CreateQueryMaxID(Universal4.Database.EnumConnectionType.Access, "T", "ID")))
+        Next
+        Assert.Equal(2, CInt(Universal4.Database.DBGetValue(db, "T", "ID", "Name='zweite'")))
     End Sub
 
     <Fact>

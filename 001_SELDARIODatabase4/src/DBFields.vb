@@ -70,7 +70,7 @@ Public Class DBFields
                     If strQuery.EndsWith(", ") Then strQuery = strQuery.Remove(strQuery.Length - 2)
 
                     If WhereConditionForUpdate.Length > 0 Then
-                        If Not Trim(WhereConditionForUpdate).StartsWith("WHERE") Then
+                        If Not Trim(WhereConditionForUpdate).StartsWith("WHERE", StringComparison.OrdinalIgnoreCase) Then
                             strQuery &= " WHERE "
                         Else
                             strQuery &= " "
@@ -194,7 +194,12 @@ Public Class DBFields
                 If i <> FieldArray.Count - 1 Then strQuery &= ", "
             Next
             strQuery &= ") "
-            strQuery &= "SELECT MAX(" & IDField & ") + 1, "
+            ' MAX of an empty table is NULL: the first row gets 1.
+            If DatabaseType = Universal4.Database.EnumConnectionType.Access Then
+                strQuery &= "SELECT IIF(MAX(" & IDField & ") IS NULL, 0, MAX(" & IDField & ")) + 1, "
+            Else
+                strQuery &= "SELECT COALESCE(MAX(" & IDField & "), 0) + 1, "
+            End If
 
             For i As Integer = 0 To FieldArray.Count - 1
 
@@ -283,7 +288,7 @@ Public Class DBFields
             Dim MaxID As Integer = -1
 
             If WhereCondition.Length > 0 Then
-                If Trim(WhereCondition).StartsWith("WHERE") Then
+                If Trim(WhereCondition).StartsWith("WHERE", StringComparison.OrdinalIgnoreCase) Then
                     strSQL &= " " & WhereCondition
                 Else
                     strSQL &= " WHERE " & WhereCondition
