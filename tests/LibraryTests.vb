@@ -67,6 +67,7 @@ Public Class LibraryTests
         Assert.Equal("CORE", x.SelectSingleNode("//p:PmtTpInf/p:LclInstrm/p:Cd", ns).InnerText)
         Assert.Equal("FRST", x.SelectSingleNode("//p:PmtTpInf/p:SeqTp", ns).InnerText)
         Assert.Equal("DE98ZZZ09999999999", x.SelectSingleNode("//p:CdtrSchmeId//p:Othr/p:Id", ns).InnerText)
+        Assert.Equal("DE", x.SelectSingleNode("//p:Cdtr/p:PstlAdr/p:Ctry", ns).InnerText)
         Dim amts = x.SelectNodes("//p:DrctDbtTxInf/p:InstdAmt", ns)
         Assert.Equal(2, amts.Count)
         Assert.Equal("100.50", amts(0).InnerText)
@@ -115,9 +116,11 @@ Public Class LibraryTests
     End Sub
 
     <Fact>
-    Public Sub InvalidIbanGoesToErrorFile()
+    Public Sub InvalidInputGoesToErrorFile()
         Dim d = NewDir(), ns As XmlNamespaceManager = Nothing
         Dim ls = NewLastschrift("DE88370400440532013000")
+        ls.PmtInf(0).ReqdColltnDt = "2030-02-30"
+        ls.PmtInf(0).DrctDbtTxInf(1).DrctDbtTx.MndtRltdInf.DtOfSgntr = "2025-02-30"
         ls.GenerateSEPAMessage(d & "/")
         Assert.True(ls.ErrorOccured)
         Dim f = Assert.Single(Directory.GetFiles(d, "*.xml", SearchOption.AllDirectories))
@@ -125,6 +128,15 @@ Public Class LibraryTests
         Dim x = Load(f, "pain.008.002.02", ns)
         Assert.Equal("@ERROR: Die IBAN konnte nicht validiert werden.", x.SelectSingleNode("//p:DbtrAcct/p:Id/p:IBAN/p:Error", ns).InnerText)
         Assert.Null(x.SelectSingleNode("//p:CdtrAcct//p:Error", ns))
+        Assert.NotNull(x.SelectSingleNode("//p:ReqdColltnDt/p:Error", ns))
+        Assert.Equal(1, x.SelectNodes("//p:DtOfSgntr/p:Error", ns).Count)
+        ' A transfer without initiator name and with a date lacking leading zeros.
+        Dim uw As New clSEPA.clÜberweisung(3)
+        uw.PmtInf.Add(New clSEPA.clPmtInfÜW With {.ReqdExctnDt = "2030-1-2"})
+        uw.GenerateSEPAMessage(d & "/")
+        x = Load(Assert.Single(Directory.GetFiles(d, "ERROR_*.xml", SearchOption.AllDirectories), Function(n) n.Contains("Ueberweisung")), "pain.001.002.03", ns)
+        Assert.NotNull(x.SelectSingleNode("//p:InitgPty/p:Nm/p:Error", ns))
+        Assert.NotNull(x.SelectSingleNode("//p:ReqdExctnDt/p:ErrorRegx", ns))
         Directory.Delete(d, True)
     End Sub
 
@@ -136,9 +148,10 @@ Public Class LibraryTests
         Assert.True(iban.ValidateIBAN(GoodIBAN))
         Assert.True(iban.ValidateIBAN("GB82WEST12345698765432"))
         Assert.False(iban.ValidateIBAN("DE89370400440532013001"))
-        ' IBAN registry examples: Austria's bank code has 5 digits, the Netherlands' 4 letters.
+        ' IBAN registry examples: Austria's bank code has 5 digits, the Netherlands' 4 letters, Iceland's 4 digits.
         Assert.Equal("AT611904300234573201", New clSEPA.IBAN("AT", "19043", "234573201").GetIBAN())
         Assert.Equal("NL91ABNA0417164300", New clSEPA.IBAN("NL", "ABNA", "417164300").GetIBAN())
+        Assert.Equal("IS140159260076545510730339", New clSEPA.IBAN("IS", "159", "260076545510730339").GetIBAN())
     End Sub
 
     <Fact>
@@ -146,5 +159,10 @@ Public Class LibraryTests
         Dim ci As New clSEPA.CreditorIdentifier
         Assert.True(ci.ValidateCI("DE98ZZZ09999999999"))
         Assert.False(ci.ValidateCI("DE97ZZZ09999999999"))
+    End Sub
+
+    <Fact>
+    Public Sub SequenceTypeIsChecked()
+        Assert.False(clSEPA.sharedFunctions.isValueOK("SeqTp", "FRSTX", clSEPA.sharedFunctions.enTypeRegEx.SequenceType1Code, ""))
     End Sub
 End Class

@@ -16,7 +16,8 @@ Public Class IBAN
         GB
         IE
         ''' <summary>
-        ''' IS is a reserved word in Visual Basic, so this member carries a leading underscore.
+        ''' IS is a reserved word in Visual Basic, so this member carries a leading underscore,
+        ''' which the length lookups drop when they compare it with Laendercode.
         ''' </summary>
         _IS
         IT
@@ -146,7 +147,7 @@ Public Class IBAN
         Dim selenLaendercode As enLaendercode
         Try
             For Each myCode As enLaendercode In System.Enum.GetValues(GetType(enLaendercode))
-                If myCode.ToString = Laendercode Then
+                If myCode.ToString.TrimStart("_"c) = Laendercode Then
                     selenLaendercode = myCode
                     Exit For
                 End If
@@ -236,7 +237,7 @@ Public Class IBAN
         Dim selenLaendercode As enLaendercode
         Try
             For Each myCode As enLaendercode In System.Enum.GetValues(GetType(enLaendercode))
-                If myCode.ToString = Laendercode Then
+                If myCode.ToString.TrimStart("_"c) = Laendercode Then
                     selenLaendercode = myCode
                     Exit For
                 End If

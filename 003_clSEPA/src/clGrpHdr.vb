@@ -7,7 +7,7 @@ Public Class clGrpHdr
     Private pCreDtTm As String
     Private pNbOfTxs As Integer
     Private pCtrlSum As Decimal
-    Private pInitgPtyNm As String
+    Private pInitgPtyNm As String = String.Empty
     Private pErrorOccured As Boolean = False
 
     Property MsgId() As String
@@ -106,8 +106,7 @@ Public Class clGrpHdr
         End Get
     End Property
     ''' <summary>
-    ''' InitgPtyNm starts as Nothing. If it was never set, its Length throws here after the earlier
-    ''' fields are built, and the whole header error node comes back as Nothing.
+    ''' InitgPtyNm starts empty, so a name that was never set is reported as missing.
     ''' </summary>
     Function GetErrorNode(ByVal MyErrorDoc As Xml.XmlDocument) As Xml.XmlNode
         Try
@@ -192,6 +191,12 @@ Public Class clGrpHdr
             myElement = MyErrorDoc.CreateElement("Nm")
             myElement.InnerText = Me.InitgPtyNm
             MyNode.AppendChild(myElement)
+            If Me.InitgPtyNm.Length = 0 Then
+                errNode = MyErrorDoc.CreateElement("Error")
+                errNode.InnerText = "@ERROR: Der Name des Auftraggebers muss gefüllt sein."
+                myElement.AppendChild(errNode)
+                pErrorOccured = True
+            End If
             If Me.InitgPtyNm.Length > 70 Then
                 errNode = MyErrorDoc.CreateElement("Error")
                 errNode.InnerText = "@ERROR: Der Name des Auftragsgebers ist auf 70 Zeichen beschränkt."

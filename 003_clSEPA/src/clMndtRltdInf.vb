@@ -91,12 +91,17 @@ Public Class clMndtRltdInf
                 myElement.AppendChild(errNode)
                 pErrorOccured = True
             End If
-            ' A date that is not yyyy-MM-dd is left to the ISODate check below.
+            ' A value that is not a real date in the form yyyy-MM-dd gets an error here.
             If Me.DtOfSgntr.Length > 0 Then
                 'Prüfen, ob das Datum in der Zukunft liegt!
                 Dim ckDate As Date
-                ' Compares only against today's date, so a signature dated today passes.
-                If Date.TryParseExact(Me.DtOfSgntr, "yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, ckDate) AndAlso ckDate > Now.Date Then
+                If Not Date.TryParseExact(Me.DtOfSgntr, "yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, ckDate) Then
+                    errNode = MyErrorDoc.CreateElement("Error")
+                    errNode.InnerText = "@ERROR: Das Mandat muss ein gültiges Startdatum enthalten."
+                    myElement.AppendChild(errNode)
+                    pErrorOccured = True
+                ElseIf ckDate > Now.Date Then
+                    ' Compares only against today's date, so a signature dated today passes.
                     errNode = MyErrorDoc.CreateElement("Error")
                     errNode.InnerText = "@ERROR: Das Startdatum des Mandats darf nicht in der Zukunft liegen."
                     myElement.AppendChild(errNode)

@@ -380,17 +380,16 @@ Public Class clPmtInfLS
             myTempNode.InnerText = ReqdColltnDt
             myErrorNode.AppendChild(myTempNode)
 
-            ' The date is read by position as yyyy-MM-dd: characters 1-4 are the year, 6-7 the
-            ' month and the last two the day. A value that is not numeric there or is not a real
-            ' date throws here, before the ISODate check below. The catch then makes the method
-            ' return Nothing.
+            ' A value that is not a real date in the form yyyy-MM-dd gets an error here.
             If ReqdColltnDt.Length > 0 Then
-                Dim oDocDt As New Date( _
-                                        Left(ReqdColltnDt, 4), _
-                                        Mid(ReqdColltnDt, 6, 2), _
-                                        Right(ReqdColltnDt, 2))
-                ' Compared with the local date without a time part, so today's date is accepted.
-                If oDocDt < Now.Date Then
+                Dim oDocDt As Date
+                If Not Date.TryParseExact(ReqdColltnDt, "yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, oDocDt) Then
+                    Dim myTempErrorNode As XmlNode = MyErrorDoc.CreateElement("Error")
+                    myTempErrorNode.InnerText = "@ERROR: Das Ausführungsdatum ist kein gültiges Datum."
+                    myTempNode.AppendChild(myTempErrorNode)
+                    pErrorOccured = True
+                ElseIf oDocDt < Now.Date Then
+                    ' Compared with the local date without a time part, so today's date is accepted.
                     Dim myTempErrorNode As XmlNode = MyErrorDoc.CreateElement("Error")
                     myTempErrorNode.InnerText = "@ERROR: Das Ausführungsdatum darf nicht in der Vergangenheit liegen."
                     myTempNode.AppendChild(myTempErrorNode)

@@ -72,6 +72,12 @@ Public Class clPstlAdr
             Dim MyNode As XmlNode = MyDocument.CreateElement("PstlAdr")
 
             Dim tmpNode As XmlNode
+            If Ctry.Length > 0 Then
+                tmpNode = MyDocument.CreateElement("Ctry")
+                tmpNode.InnerText = Me.Ctry
+                MyNode.AppendChild(tmpNode)
+            End If
+
             If AdrLine1.Length > 0 Then
                 tmpNode = MyDocument.CreateElement("AdrLine")
                 tmpNode.InnerText = Me.AdrLine1

@@ -454,10 +454,15 @@ Public Class clPmtInfÜW
             'Fehlerbehandlung
             If ReqdExctnDt.Length > 0 Then
                 'prüfen, ob das Ausführungsdatum in der Vergangenheit liegt
-                Dim dt As New Date(CInt(Left(ReqdExctnDt, 4)), CInt(Mid(ReqdExctnDt, 6, 2)), CInt(Right(ReqdExctnDt, 2)))
-                ' Compares against the local calendar date, so today is accepted and yesterday is
-                ' not.
-                If dt < Now.Date Then
+                Dim dt As Date
+                If Not Date.TryParseExact(ReqdExctnDt, "yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, dt) Then
+                    Error_Node = MyErrorDoc.CreateElement("Error")
+                    Error_Node.InnerText = "@ERROR: Das Ausführungsdatum ist kein gültiges Datum."
+                    childNode.AppendChild(Error_Node)
+                    pErrorOccured = True
+                ElseIf dt < Now.Date Then
+                    ' Compares against the local calendar date, so today is accepted and yesterday
+                    ' is not.
                     Error_Node = MyErrorDoc.CreateElement("Error")
                     Error_Node.InnerText = "@ERROR: Das Ausführungsdatum darf nicht in der Vergangenheit liegen."
                     childNode.AppendChild(Error_Node)

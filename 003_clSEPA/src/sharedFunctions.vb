@@ -269,7 +269,7 @@ Public Module sharedFunctions
                 Case enTypeRegEx.DocumentType3CodeSEPA
                     xRegEx = New Regex("^SCOR$") 'Structured Creditor Reference to Remittance Information
                 Case enTypeRegEx.SequenceType1Code
-                    xRegEx = New Regex("^FRST|RCUR|FNAL|OOFF$")
+                    xRegEx = New Regex("^(FRST|RCUR|FNAL|OOFF)$")
                 Case enTypeRegEx.ActiveOrHistoricCurrencyAndAmountSEPA
                     ' The amount needs a dot and exactly two decimals: "1234.50" passes, while
                     ' "1234.5" and "1234,50" fail.
