@@ -69,7 +69,7 @@ Public Class clAgt
             MyNode.AppendChild(myElement)
             ' BIC starts as an empty string, so an agent whose BIC was never set always fails
             ' here.
-            If BIC.Length < 8 Or BIC.Length > 11 Then
+            If BIC.Length <> 8 And BIC.Length <> 11 Then
                 errNode = MyErrorDoc.CreateElement("Error")
                 errNode.InnerText = "@ERROR: BIC kann nur 8 oder 11 Zeichen lang sein!"
                 myElement.AppendChild(errNode)

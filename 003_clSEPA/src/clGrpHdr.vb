@@ -52,16 +52,16 @@ Public Class clGrpHdr
 
     Sub New()
         MsgId = sharedFunctions.getNewID(sharedFunctions.enIdKind.MID)
-        ' Builds yyyy-MM-ddTHH:mm:ssZ with two-digit padding, so month 5 and hour 9 become "05"
-        ' and "09". The year is not padded.
-        pCreDtTm = Now.Year & "-" & Now.Month.ToString.PadLeft(2, "0") & "-" & Now.Day.ToString.PadLeft(2, "0") & "T" & Now.Hour.ToString.PadLeft(2, "0") & ":" & Now.Minute.ToString.PadLeft(2, "0") & ":" & Now.Second.ToString.PadLeft(2, "0") & "Z"
+        ' Builds yyyy-MM-ddTHH:mm:ssZ from one reading of the UTC clock, so month 5 and hour 9
+        ' become "05" and "09".
+        pCreDtTm = Date.UtcNow.ToString("yyyy-MM-dd'T'HH:mm:ss'Z'", Globalization.CultureInfo.InvariantCulture)
     End Sub
 
     Sub New(ByVal FirmID As Integer)
         ' Same as the parameterless constructor, except that FirmID is passed on to getNewID for
         ' the message ID.
         MsgId = sharedFunctions.getNewID(sharedFunctions.enIdKind.MID, FirmID)
-        pCreDtTm = Now.Year & "-" & Now.Month.ToString.PadLeft(2, "0") & "-" & Now.Day.ToString.PadLeft(2, "0") & "T" & Now.Hour.ToString.PadLeft(2, "0") & ":" & Now.Minute.ToString.PadLeft(2, "0") & ":" & Now.Second.ToString.PadLeft(2, "0") & "Z"
+        pCreDtTm = Date.UtcNow.ToString("yyyy-MM-dd'T'HH:mm:ss'Z'", Globalization.CultureInfo.InvariantCulture)
     End Sub
 
     Public Function GetXMLNode(ByVal MyDocument As Xml.XmlDocument) As Xml.XmlNode

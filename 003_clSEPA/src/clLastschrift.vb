@@ -128,13 +128,13 @@ Public Class clLastschrift
             ' The file name is MsgId.xml or ERROR_MsgId.xml. An existing file is overwritten, and
             ' UTF-8 is written without a byte order mark, matching the declaration.
             If ErrorOccured Then
-                Dim MyErrorWriter As New IO.StreamWriter(IIf(xPath.EndsWith("\"), xPath & "Lastschrift\", xPath & "\Lastschrift\") & "ERROR_" & GrpHdr.MsgId & ".xml", False, New System.Text.UTF8Encoding(False))
-                MyErrorDoc.Save(MyErrorWriter)
-                MyErrorWriter.Close()
+                Using MyErrorWriter As New IO.StreamWriter(IIf(xPath.EndsWith("\"), xPath & "Lastschrift\", xPath & "\Lastschrift\") & "ERROR_" & GrpHdr.MsgId & ".xml", False, New System.Text.UTF8Encoding(False))
+                    MyErrorDoc.Save(MyErrorWriter)
+                End Using
             Else
-                Dim MyWriter As New IO.StreamWriter(IIf(xPath.EndsWith("\"), xPath & "Lastschrift\", xPath & "\Lastschrift\") & GrpHdr.MsgId & ".xml", False, New System.Text.UTF8Encoding(False))
-                MyDoc.Save(MyWriter)
-                MyWriter.Close()
+                Using MyWriter As New IO.StreamWriter(IIf(xPath.EndsWith("\"), xPath & "Lastschrift\", xPath & "\Lastschrift\") & GrpHdr.MsgId & ".xml", False, New System.Text.UTF8Encoding(False))
+                    MyDoc.Save(MyWriter)
+                End Using
             End If
 
         Catch ex As Exception

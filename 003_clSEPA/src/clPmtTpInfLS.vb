@@ -123,6 +123,12 @@ Public Class clPmtTpInfLS
             lcLcInstrm = MyErrorDoc.CreateElement("Cd")
             lcLcInstrm.InnerText = LclInstrmCd.ToString
             myLclInstrNode.AppendChild(lcLcInstrm)
+            If LclInstrmCd <> enLclInstrmCd.CORE And LclInstrmCd <> enLclInstrmCd.B2B Then
+                Dim myTempErrorNode As XmlNode = MyErrorDoc.CreateElement("Error")
+                myTempErrorNode.InnerText = "@ERROR: Die Lastschriftart kann nur 'CORE' oder 'B2B' sein."
+                lcLcInstrm.AppendChild(myTempErrorNode)
+                pErrorOccured = True
+            End If
 
             myTempLvlNode = MyErrorDoc.CreateElement("SeqTp")
             myTempLvlNode.InnerText = SeqTp.ToString

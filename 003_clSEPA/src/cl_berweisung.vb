@@ -127,15 +127,15 @@ Public Class clÜberweisung
                 ' The file is named "ERROR_" plus MsgId, so a valid run and a failed run with the
                 ' same MsgId do not overwrite each other. An existing file with the same name is
                 ' overwritten (append is False).
-                Dim MyStreamWriter As StreamWriter = New StreamWriter(IIf(xPath.EndsWith("\"), xPath & "Ueberweisung\", xPath & "\Ueberweisung\") & "ERROR_" & Me.GrpHdr.MsgId & ".xml", False, New UTF8Encoding(False))
-                MyErrorDoc.Save(MyStreamWriter)
-                MyStreamWriter.Close()
+                Using MyStreamWriter As StreamWriter = New StreamWriter(IIf(xPath.EndsWith("\"), xPath & "Ueberweisung\", xPath & "\Ueberweisung\") & "ERROR_" & Me.GrpHdr.MsgId & ".xml", False, New UTF8Encoding(False))
+                    MyErrorDoc.Save(MyStreamWriter)
+                End Using
             Else
                 ' UTF8Encoding(False) writes no byte order mark, matching the UTF-8 declaration
                 ' inserted above.
-                Dim MyStreamWriter As StreamWriter = New StreamWriter(IIf(xPath.EndsWith("\"), xPath & "Ueberweisung\", xPath & "\Ueberweisung\") & Me.GrpHdr.MsgId & ".xml", False, New UTF8Encoding(False))
-                MyDocument.Save(MyStreamWriter)
-                MyStreamWriter.Close()
+                Using MyStreamWriter As StreamWriter = New StreamWriter(IIf(xPath.EndsWith("\"), xPath & "Ueberweisung\", xPath & "\Ueberweisung\") & Me.GrpHdr.MsgId & ".xml", False, New UTF8Encoding(False))
+                    MyDocument.Save(MyStreamWriter)
+                End Using
             End If
         Catch ex As Exception
             ' Any exception ends the whole run here: it is logged, and usually no transfer file is

@@ -129,15 +129,15 @@ Public Module sharedFunctions
 
             Select Case xType
                 Case enTypeRegEx.Max1025Text
-                    xRegEx = New Regex("^([A-Za-z0-9]|[\+|\?|/|\-|:|\(|\)|\.|,|'| ]){0,1025}$")
+                    xRegEx = New Regex("^([A-Za-z0-9]|[\+\?/\-:\(\)\.,' ]){0,1025}$")
                 Case enTypeRegEx.Max140Text
-                    xRegEx = New Regex("^([A-Za-z0-9]|[\+|\?|/|\-|:|\(|\)|\.|,|'| ]){0,140}$")
+                    xRegEx = New Regex("^([A-Za-z0-9]|[\+\?/\-:\(\)\.,' ]){0,140}$")
                 Case enTypeRegEx.Max15NumericText
                     xRegEx = New Regex("^[0-9]{1,15}$")
                 Case enTypeRegEx.Max35Text
-                    xRegEx = New Regex("^([A-Za-z0-9]|[\+|\?|/|\-|:|\(|\)|\.|,|'| ]){0,35}$")
+                    xRegEx = New Regex("^([A-Za-z0-9]|[\+\?/\-:\(\)\.,' ]){0,35}$")
                 Case enTypeRegEx.Max70Text
-                    xRegEx = New Regex("^([A-Za-z0-9]|[\+|\?|/|\-|:|\(|\)|\.|,|'| ]){0,70}$")
+                    xRegEx = New Regex("^([A-Za-z0-9]|[\+\?/\-:\(\)\.,' ]){0,70}$")
             End Select
             ' Each character is tested on its own, so the pattern only filters characters and its
             ' length limit never shortens the text. With Max70Text, "Müller & Co." becomes "Mller
@@ -246,24 +246,24 @@ Public Module sharedFunctions
                     ' any space makes it fail.
                     xRegEx = New Regex("^[A-Z]{2,2}[0-9]{2,2}[a-zA-Z0-9]{1,30}$")
                 Case enTypeRegEx.Max1025Text
-                    xRegEx = New Regex("^([A-Za-z0-9]|[\+|\?|/|\-|:|\(|\)|\.|,|'| ]){0,1025}$")
+                    xRegEx = New Regex("^([A-Za-z0-9]|[\+\?/\-:\(\)\.,' ]){0,1025}$")
                 Case enTypeRegEx.Max140Text
-                    xRegEx = New Regex("^([A-Za-z0-9]|[\+|\?|/|\-|:|\(|\)|\.|,|'| ]){0,140}$")
+                    xRegEx = New Regex("^([A-Za-z0-9]|[\+\?/\-:\(\)\.,' ]){0,140}$")
                 Case enTypeRegEx.Max15NumericText
                     xRegEx = New Regex("^[0-9]{1,15}$")
                 Case enTypeRegEx.Max35Text
-                    xRegEx = New Regex("^([A-Za-z0-9]|[\+|\?|/|\-|:|\(|\)|\.|,|'| ]){0,35}$")
+                    xRegEx = New Regex("^([A-Za-z0-9]|[\+\?/\-:\(\)\.,' ]){0,35}$")
                 Case enTypeRegEx.Max70Text
-                    xRegEx = New Regex("^([A-Za-z0-9]|[\+|\?|/|\-|:|\(|\)|\.|,|'| ]){0,70}$")
+                    xRegEx = New Regex("^([A-Za-z0-9]|[\+\?/\-:\(\)\.,' ]){0,70}$")
                 Case enTypeRegEx.RestrictedIdentificationSEPA1
-                    xRegEx = New Regex("^([A-Za-z0-9]|[\+|\?|/|\-|:|\(|\)|\.|,|'| ]){1,35}$")
+                    xRegEx = New Regex("^([A-Za-z0-9]|[\+\?/\-:\(\)\.,' ]){1,35}$")
                 Case enTypeRegEx.RestrictedIdentificationSEPA2
                     ' Same as SEPA1 but without the space character.
-                    xRegEx = New Regex("^([A-Za-z0-9]|[\+|\?|/|\-|:|\(|\)|\.|,|']){1,35}$")
+                    xRegEx = New Regex("^([A-Za-z0-9]|[\+\?/\-:\(\)\.,']){1,35}$")
                 Case enTypeRegEx.RestrictedPersonIdentifierSEPA
                     ' Expects two letters, two digits, three characters, then 1 to 28 more, 8 to
                     ' 35 characters in all.
-                    xRegEx = New Regex("^[a-zA-Z]{2,2}[0-9]{2,2}([A-Za-z0-9]|[\+|\?|/|\-|:|\(|\)|\.|,|']){3,3}([A-Za-z0-9]|[\+|\?|/|\-|:|\(|\)|\.|,|']){1,28}$")
+                    xRegEx = New Regex("^[a-zA-Z]{2,2}[0-9]{2,2}([A-Za-z0-9]|[\+\?/\-:\(\)\.,']){3,3}([A-Za-z0-9]|[\+\?/\-:\(\)\.,']){1,28}$")
                 Case enTypeRegEx.ChargeBearerTypeSEPACode
                     xRegEx = New Regex("^SLEV$") 'Service Level Code
                 Case enTypeRegEx.DocumentType3CodeSEPA
@@ -330,7 +330,7 @@ Public Module sharedFunctions
             'Unterverzeichnis einbeziehen
             If aSubDir.Length > 0 Then
                 'Unterverzeichnis erstellen falls es nicht existiert
-                If Not My.Computer.FileSystem.DirectoryExists(ErrPath & aSubDir) Then My.Computer.FileSystem.CreateDirectory(ErrPath & aSubDir)
+                If Not My.Computer.FileSystem.DirectoryExists(ErrPath & "\" & aSubDir.TrimStart("\"c)) Then My.Computer.FileSystem.CreateDirectory(ErrPath & "\" & aSubDir.TrimStart("\"c))
                 'korrekte Darstellung herstellen
                 If aSubDir.StartsWith("\") Then
                     If aSubDir.EndsWith("\") Then
