@@ -167,7 +167,7 @@ Public Class clDatabase
             Dim strSql As String = String.Empty
             '
             'DB noch nicht vorhanden also eine erstellen
-            DBConnSQL.ConnectionString = "Data Source=" & Datenbankserver & ";User Id=" & Datenbankbenutzer & ";Password=" & Datenbankpasswort & ";"
+            DBConnSQL.ConnectionString = (New SqlConnectionStringBuilder With {.DataSource = Datenbankserver, .UserID = Datenbankbenutzer, .Password = Datenbankpasswort}).ConnectionString
             Try
                 'Verbindung schließen und Datenbank erstellen
                 DBConnSQL.Open()
@@ -185,7 +185,7 @@ Public Class clDatabase
             If DBConnSQL.State = ConnectionState.Open Then DBConnSQL.Close()
             ' From here on the connection points at FIBSEPA, and this is set whether or not
             ' creation succeeded.
-            DBConnSQL.ConnectionString = "Data Source=" & Datenbankserver & ";Initial Catalog= 'FIBSEPA';User Id=" & Datenbankbenutzer & ";Password=" & Datenbankpasswort & ";"
+            DBConnSQL.ConnectionString = (New SqlConnectionStringBuilder With {.DataSource = Datenbankserver, .InitialCatalog = "FIBSEPA", .UserID = Datenbankbenutzer, .Password = Datenbankpasswort}).ConnectionString
             '
             Return ergebnis
         Catch ex As Exception
@@ -472,13 +472,14 @@ Public Class clDatabase
             '####################################################################################################
             ' SQL: verbinde mit dem SQL-Server
             DBConnSQL = New SqlConnection()
-            DBConnSQL.ConnectionString = "Data Source=" & Datenbankserver & ";Initial Catalog= 'FIBSEPA';User Id=" & Datenbankbenutzer & ";Password=" & Datenbankpasswort & ";"
+            DBConnSQL.ConnectionString = (New SqlConnectionStringBuilder With {.DataSource = Datenbankserver, .InitialCatalog = "FIBSEPA", .UserID = Datenbankbenutzer, .Password = Datenbankpasswort}).ConnectionString
             Try
                 DBConnSQL.Open()
                 If DBConnSQL.State = ConnectionState.Open Then
                     erfolgreich = True
                 End If
             Catch ex As Exception
+                WriteErrLog(ex, "", "\error", "errorlog.txt", False)
                 erfolgreich = False
             End Try
             '####################################################################################################
@@ -683,7 +684,7 @@ Public Class clDatabase
         Dim result As Boolean = False
         '####################################################################################################
         'SQL: Prüfen ob DB "FIBSEPA" auf Server vorhanden ist.
-        tempconn.ConnectionString = "Data Source=" & Datenbankserver & ";User Id=" & Datenbankbenutzer & ";Password=" & Datenbankpasswort & ";"
+        tempconn.ConnectionString = (New SqlConnectionStringBuilder With {.DataSource = Datenbankserver, .UserID = Datenbankbenutzer, .Password = Datenbankpasswort}).ConnectionString
         Dim dt As DataTable
         Try
             tempconn.Open()

@@ -151,6 +151,7 @@ Public Class frmAdressExIm
             txtFServer.Enabled = True
             txtFUser.Enabled = True
             btnFDBoeffnen.Enabled = True
+            btnFDBoeffnen.Visible = True
             Select Case cbFTyp.SelectedIndex
                 Case 0 'MSSQL
                     btnFDBoeffnen.Enabled = False
@@ -183,6 +184,7 @@ Public Class frmAdressExIm
             txtCServer.Enabled = True
             txtCUser.Enabled = True
             btnCDBoeffnen.Enabled = True
+            btnCDBoeffnen.Visible = True
             Select Case cbCTyp.SelectedIndex
                 Case 0 'MSSQL
                     btnCDBoeffnen.Enabled = False

@@ -107,16 +107,17 @@ Public Class frmDatabase
 
         Try
 
-            Dim fbd As New FolderBrowserDialog
-            ' Seeding the dialog with the current folder opens the browser at that location.
-            fbd.SelectedPath = beDatenbankordner.Text
-            If fbd.ShowDialog = Windows.Forms.DialogResult.OK Then
+            Using fbd As New FolderBrowserDialog
+                ' Seeding the dialog with the current folder opens the browser at that location.
+                fbd.SelectedPath = beDatenbankordner.Text
+                If fbd.ShowDialog = Windows.Forms.DialogResult.OK Then
 
-                ' SelectedPath has no trailing backslash. One is appended so the folder keeps the
-                ' same form as the startup-path default in loadData.
-                beDatenbankordner.Text = fbd.SelectedPath & "\"
+                    ' SelectedPath has no trailing backslash. One is appended so the folder keeps the
+                    ' same form as the startup-path default in loadData.
+                    beDatenbankordner.Text = fbd.SelectedPath & "\"
 
-            End If
+                End If
+            End Using
 
 
         Catch ex As Exception

@@ -229,9 +229,9 @@ Public Class frmEinstellungen
             Select Case e.Button.Tag
                 Case "ADD"
                     Dim tmpSachbearbeiter As New clSachbearbeiter
-                    tmpSachbearbeiter.Firma = InputBox("Bitte Firmennummer des Sachbearbeiters eingeben:", "Firmennummer", "1")
+                    tmpSachbearbeiter.Firma = NINI(InputBox("Bitte Firmennummer des Sachbearbeiters eingeben:", "Firmennummer", "1"), 0)
 
-                    ' A company number of zero or less is rejected.
+                    ' A company number of zero or less is rejected, as is a cancelled or non-numeric entry (0).
                     If tmpSachbearbeiter.Firma > 0 Then
                         Dim mySql As String = "SELECT * FROM Avisdaten WHERE Firmennummer = " & tmpSachbearbeiter.Firma
                         Dim dt As New DataTable

@@ -164,7 +164,9 @@ Partial Public Class frmUmstellung
 
 
         Catch ex As Exception
-
+            WriteErrLog(ex)
+            cbFirma.Enabled = False
+            XtraMessageBox.Show("Verbindung zur FIBAU-Datenbank konnte nicht hergestellt werden!", "", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

@@ -379,6 +379,8 @@ Partial Public Class frmUmstellung
             pdfHoehe += 10
             lbBrick.BorderColor = Color.Black
             e.Graph.DrawBrick(lbBrick)
+            objGraphics.Dispose()
+            objBitmap.Dispose()
 
         Catch ex As Exception
 

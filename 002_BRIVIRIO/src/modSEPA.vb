@@ -968,7 +968,7 @@ Module modSEPA
             Case "UW"
                     strReturn = "<html>" & vbCrLf & _
                                 "<head>" & vbCrLf & _
-                                "<title>Einzugsavis: " & AVIS_Kennung & "</title>" & vbCrLf & _
+                                "<title>Zahlungsavis: " & AVIS_Kennung & "</title>" & vbCrLf & _
                                 "</head>" & vbCrLf & _
                                 "<body>" & vbCrLf & _
                                 "<p>Sehr geehrte Damen und Herren,<br>" & vbCrLf & _
@@ -1077,7 +1077,8 @@ Module modSEPA
                 ' Each enabled field adds its width to iDummyPosition, and the limit is how many
                 ' invoices fit into 144 at that width. Example: invoice number 19 plus net amount
                 ' 13 gives 32, and Int(144 / 32) allows 4 invoices.
-                Limit_Anzahl_Positionen = Int(144 / iDummyPosition)
+                ' With every field switched off the limit stays 0, as without a LayoutVZ row.
+                If iDummyPosition > 0 Then Limit_Anzahl_Positionen = Int(144 / iDummyPosition)
             End If
 
             myTable = New DataTable
@@ -1548,6 +1549,8 @@ Module modSEPA
             MarginTopBottom += 10
             myLine.BorderColor = Color.Black
             e.Graph.DrawBrick(myLine)
+            measureGraphic.Dispose()
+            bmp.Dispose()
         Catch ex As Exception
         End Try
 
