@@ -34,7 +34,7 @@ Friend Module TestSupport
     End Sub
 
     ''' <summary>
-    ''' Universal4's DBCopy copies a small table's rows into a new table of the same columns; DBTables lists both.
+    ''' Universal4's DBCopy copies a small table's rows into a new table of the same columns, all or those a parameter list picks; DBTables lists both.
     ''' </summary>
     Friend Sub AssertTableCopied(ByVal db As IDbConnection)
         For Each t In {"Firmen", "FirmenKopie"}
@@ -43,10 +43,15 @@ Friend Module TestSupport
         Database.DBExecute(db, "INSERT INTO Firmen VALUES (1, 'Müller & Söhne')")
         Database.DBExecute(db, "INSERT INTO Firmen VALUES (2, NULL)")
         Assert.True(Database.DBCopy(db, "Firmen", "FirmenKopie"))
+        ' With a parameter list and an empty target (no row Nr 3 there yet).
+        Database.DBExecute(db, "INSERT INTO Firmen VALUES (3, 'Neu')")
+        Dim p As New ArrayList
+        Database.DBParameterAdd(db, p, 3, "Nr", Data.DbType.Int32)
+        Assert.Empty(WithDialogsClosed(Sub() Assert.True(Database.DBCopy(db, "Firmen", "FirmenKopie", p, True))))
         Assert.Subset(New HashSet(Of String)(Database.DBTables(db).Rows.Cast(Of DataRow).Select(Function(r) r("TABLE_NAME").ToString.ToLower)), New HashSet(Of String) From {"firmen", "firmenkopie"})
         Dim copy As New DataTable
         Database.DBRead(db, copy, "SELECT Nr, Name FROM FirmenKopie ORDER BY Nr")
-        Assert.Equal({"1|Müller & Söhne", "2|"}, copy.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)))
+        Assert.Equal({"1|Müller & Söhne", "2|", "3|Neu"}, copy.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)))
     End Sub
 
     ''' <summary>

@@ -94,9 +94,46 @@ Public Class UtilityTests
             Assert.Equal("-", Universal4.FileIO.INIRead(ini, "Sync", "Anzahl", "-"))
             Assert.Equal({"Umstellung", "Sync"}, Universal4.FileIO.INIGetSections(ini).Cast(Of String))
             Assert.Equal({"ACCESS"}, Universal4.FileIO.INIGetValues(ini, "DBTypFIBU").Cast(Of String))
+            ' Removing a key leaves the keys that start with its name.
+            Universal4.FileIO.INIWrite(ini, "Umstellung", "DBTyp", "SQL")
+            Assert.True(Universal4.FileIO.INIRemoveKey(ini, "Umstellung", "DBTyp"))
+            Assert.Equal({"[Umstellung]", "Anzahl = 42", "DBTypFIBU = ACCESS", "[Sync]", "SyncActive = True"}, File.ReadAllLines(ini))
         Finally
             File.Delete(ini)
         End Try
+        ' Encoded config values come back in the default's type; a missing key gives the default.
+        Dim app = Guid.NewGuid.ToString("N")
+        Universal4.FileIO.ConfigWrite(app, "S", "Anzahl", 42, Encrypt:=True)
+        Assert.Empty(WithDialogsClosed(Sub()
+                                           Assert.Equal(CObj(42), Universal4.FileIO.ConfigRead(app, "S", "Anzahl", 0, Decrypt:=True))
+                                           Assert.Equal("-", Universal4.FileIO.ConfigRead(app, "S", "Fehlt", "-", Decrypt:=True))
+                                       End Sub))
+        Directory.Delete(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), app), True)
+    End Sub
+
+    <Fact>
+    Public Sub SystemInformationKeepsTheCommandLine()
+        Assert.Equal(Environment.GetCommandLineArgs, Universal4.Functions.getSystemInformation.Appliction.CommandLineParameters.Cast(Of String))
+    End Sub
+
+    <Fact>
+    Public Sub WeeksAroundTheTurnOfTheYearBelongToTheirYear()
+        ' 1 January 2021 lies in week 53 of 2020, 30 December 2024 in week 1 of 2025; week 52 of 2022 begins 26 December 2022.
+        Assert.Equal("2020/53", Universal4.Functions.KW(#1/1/2021#, True))
+        Assert.Equal("1/2025", Universal4.Functions.KW(#12/30/2024#))
+        Assert.Equal("202053", Universal4.Functions.DBKW(#1/1/2021#))
+        Assert.Equal(#12/26/2022#, Universal4.Functions.DateOfWeek(52, 2022))
+    End Sub
+
+    <Fact>
+    Public Sub ParameterListsBeginAtTheStartIndex()
+        Dim db = NewAccessTable()
+        Dim l As New ArrayList
+        For Each n In {"Nr", "Name"}
+            Universal4.Database.DBParameterAdd(db, l, 1, n, Data.DbType.Int32)
+        Next
+        Assert.Equal("SET Name=?", Universal4.Database.DBParameter(l, False, 1).SetList)
+        Assert.Equal("WHERE [Name]=?", Universal4.Database.DBParameter(l, True, 1).WhereList)
     End Sub
 
     <Fact>

@@ -680,6 +680,8 @@ Public Class Database
                 DBConnection.Close()
             End If
             If Not DBCommand Is Nothing Then
+                'release the caller's parameters, so that its list can go into the next command
+                DBCommand.Parameters.Clear()
                 DBCommand.Dispose()
             End If
             DBAdapter = Nothing
@@ -1299,7 +1301,7 @@ Public Class Database
                     result.ValueList &= ",?"
                     If InsertBrackets = True Then
                         result.ParameterList &= ", " & MakeBrackets(temp.ParameterName)
-                        If i = 0 Then
+                        If i = jStart Then
                             result.SetList &= "SET " & MakeBrackets(temp.ParameterName) & "=?"
                             result.WhereList &= "WHERE " & MakeBrackets(temp.ParameterName) & "=?"
                             result.RealWhereList &= "SET " & MakeBrackets(temp.ParameterName) & "=" & MakeRealValue(temp)
@@ -1310,7 +1312,7 @@ Public Class Database
                         End If
                     Else
                         result.ParameterList &= ", " & temp.ParameterName
-                        If i = 0 Then
+                        If i = jStart Then
                             result.SetList &= "SET " & temp.ParameterName & "=?"
                             result.WhereList &= "WHERE " & temp.ParameterName & "=?"
                             result.RealWhereList &= "SET " & temp.ParameterName & "=" & MakeRealValue(temp)
@@ -1325,7 +1327,7 @@ Public Class Database
                     result.ValueList &= "," & temp.ParameterName
                     If InsertBrackets = True Then
                         result.ParameterList &= ", " & MakeBrackets(temp.ParameterName)
-                        If i = 0 Then
+                        If i = jStart Then
                             result.SetList &= "SET " & MakeBrackets(temp.ParameterName) & "=" & temp.ParameterName
                             result.WhereList &= "WHERE " & MakeBrackets(temp.ParameterName) & "=" & temp.ParameterName
                             result.RealWhereList &= "SET " & MakeBrackets(temp.ParameterName) & "=" & MakeRealValue(temp)
@@ -1336,7 +1338,7 @@ Public Class Database
                         End If
                     Else
                         result.ParameterList &= ", " & temp.ParameterName
-                        If i = 0 Then
+                        If i = jStart Then
                             result.SetList &= "SET " & temp.ParameterName & "=" & temp.ParameterName
                             result.WhereList &= "WHERE " & temp.ParameterName & "=" & temp.ParameterName
                             result.RealWhereList &= "SET " & temp.ParameterName & "=" & MakeRealValue(temp)

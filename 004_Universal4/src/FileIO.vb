@@ -534,9 +534,10 @@ Public Class FileIO
             myInput.Trim.ToUpper.EndsWith("]") Then myCurrentSection = myInput.Trim.ToUpper
           If myCurrentSection = "[" & Section.ToUpper & "]" Then
             If Key <> "" Then
-              ' A line is dropped when its trimmed text begins with Key, case-insensitive,
-              ' whatever follows. Keys that merely start with the same text go with it.
-              If Not myInput.Trim.ToUpper.StartsWith(Key.ToUpper) Then myWholeFile.Add(myInput)
+              ' A line is dropped when its trimmed text begins with Key and "=", with or without
+              ' a blank between as INIRead reads it, case-insensitive. Keys that merely start with
+              ' the same text stay.
+              If Not (myInput.Trim.ToUpper.StartsWith(Key.ToUpper & " =") Or myInput.Trim.ToUpper.StartsWith(Key.ToUpper & "=")) Then myWholeFile.Add(myInput)
             End If
           Else
             myWholeFile.Add(myInput)
@@ -777,7 +778,7 @@ Optional ByVal AutoDetectEncoding As Boolean = True) _
       End If
 
       ' The value is encoded here and INIWrite is called without Encrypt, so it is encoded exactly
-      ' once. ConfigRead likewise decodes outside INIRead.
+      ' once. ConfigRead has INIRead decode it.
       If Encrypt Then Value = TextToBase64(NINS(Value))
 
       ' Config.Dat holds the same INI-style lines as any file written by INIWrite.
@@ -825,8 +826,9 @@ Optional ByVal AutoDetectEncoding As Boolean = True) _
 
       If File.Exists(myConfigFolder) Then
         If Decrypt Then
-          ' Decoding wraps INIRead instead of passing Decrypt, mirroring ConfigWrite.
-          Return Base64ToText(NINS(INIRead(myConfigFolder, Section, Key, DefaultValue, Encoding, AutoDetectEncoding)))
+          ' INIRead decodes the stored text before converting it to DefaultValue's type, and a
+          ' missing key gives DefaultValue as it is.
+          Return INIRead(myConfigFolder, Section, Key, DefaultValue, Encoding, AutoDetectEncoding, Decrypt)
         Else
           Return INIRead(myConfigFolder, Section, Key, DefaultValue, Encoding, AutoDetectEncoding)
         End If

@@ -747,19 +747,20 @@ Public Class Functions
             ' Day and month are both 01, so the parse gives 1 January whichever order the current
             ' culture uses for them.
             d = Date.Parse("01.01." & Jahr.ToString)
-            ' Stepping seven days from 1 January lands in each following week once; 61 steps cover
+            ' The steps start at the year's first Thursday, which always lies in its week 1, and
+            ' a week belongs to the year of its Thursday.
+            d = DateAdd("d", (11 - Weekday(d, FirstDayOfWeek.Monday)) Mod 7, d)
+            ' Stepping seven days from there lands in each following week once; 61 steps cover
             ' 427 days, and a week number never met falls through to 1.1.1900. Example:
-            ' DateOfWeek(2, 2024) matches on the second step, 8 January 2024, already a Monday.
+            ' DateOfWeek(2, 2024) matches on the second step, Thursday 11 January 2024.
             For z = 0 To 60
                 ' Monday as first day and the first four-day week is the same week rule KW and
                 ' DBKW use, so their results agree.
                 week = DatePart("ww", d, vbMonday, vbFirstFourDays)
                 If week = Kalenderwoche Then
                     ' Weekday with Monday first runs from 1 for Monday to 7 for Sunday, so
-                    ' subtracting one less steps back to that week's Monday. Week 52 or 53 can
-                    ' match on the very first step when 1 January still belongs to the last week
-                    ' of the previous year; the Monday returned then lies in December of that
-                    ' year.
+                    ' subtracting one less steps back to that week's Monday. For week 1 that
+                    ' Monday can lie in December of the previous year.
                     ret = DateAdd("d", 0 - (Weekday(d, FirstDayOfWeek.Monday) - 1), d)
                     Return ret
                 End If
@@ -780,6 +781,9 @@ Public Class Functions
     ''' <remarks></remarks>
     Public Shared Function KW(ByVal Datum As Date, Optional ByVal JahrZuerst As Boolean = False) As String
         Try
+            ' Year and week are those of the week's Thursday, so a week at the turn of the year
+            ' names the year it belongs to: 1 January 2021 gives "2020/53".
+            Datum = DateAdd("d", 4 - Weekday(Datum, FirstDayOfWeek.Monday), Datum)
             If JahrZuerst Then
                 ' Only this branch pads the week to two digits: "2006/05" here, "5/2006" in the
                 ' other branch.
@@ -827,7 +831,9 @@ Public Class Functions
     Public Shared Function DBKW(ByVal Datum As Date) As String
         Try
             ' This is the year followed by the two-digit week, the six-character format KW(String)
-            ' expects: 15 January 2024 lies in week 3 and gives "202403".
+            ' expects: 15 January 2024 lies in week 3 and gives "202403". Both are taken from the
+            ' week's Thursday, so 30 December 2024 gives "202501" and 1 January 2021 "202053".
+            Datum = DateAdd("d", 4 - Weekday(Datum, FirstDayOfWeek.Monday), Datum)
             Return Datum.Year.ToString & Right("0" & DatePart("ww", Datum, vbMonday, vbFirstFourDays).ToString, 2)
         Catch ex As Exception
             FileIO.WriteErrorLog(ex, Nothing, True, "ERROR.LOG", False)
@@ -874,7 +880,7 @@ Public Class Functions
             getSystemInformation.Machine.LifeTime = System.Environment.TickCount
             getSystemInformation.Machine.DomainName = System.Environment.UserDomainName
 
-            MyList.Clear()
+            MyList = New ArrayList
             For Each MyEnvironmentVariables In System.Environment.GetEnvironmentVariables
                 MyList.Add(MyEnvironmentVariables.Key.ToString & "=" & MyEnvironmentVariables.Value.ToString)
             Next

@@ -339,6 +339,8 @@ Namespace Global.System.Data.OleDb
         Public Overrides Property SourceColumnNullMapping As Boolean
         Public Overrides Property SourceVersion As DataRowVersion = DataRowVersion.Current
         Public Overrides Property Value As Object
+        ' The collection that holds it: as with OleDb, a parameter belongs to one command at a time.
+        Friend Parent As OleDbParameterCollection
 
         Public Overrides Sub ResetDbType()
             pDbType = Nothing
@@ -363,6 +365,8 @@ Namespace Global.System.Data.OleDb
         End Property
 
         Public Overrides Function Add(ByVal value As Object) As Integer
+            If DirectCast(value, OleDbParameter).Parent IsNot Nothing Then Throw New ArgumentException("The OleDbParameter is already contained by another OleDbParameterCollection.")
+            DirectCast(value, OleDbParameter).Parent = Me
             L.Add(DirectCast(value, Common.DbParameter))
             Return L.Count - 1
         End Function
@@ -374,6 +378,7 @@ Namespace Global.System.Data.OleDb
         End Sub
 
         Public Overrides Sub Clear()
+            L.ForEach(Sub(p) DirectCast(p, OleDbParameter).Parent = Nothing)
             L.Clear()
         End Sub
 
