@@ -1901,7 +1901,7 @@ Public Class Database
             End If
             Return result
         Catch ex As Exception
-            WriteErrorLog(ex, CStr(Not DBQuiet), True, "ERROR.LOG", False)
+            WriteErrorLog(ex, Nothing, Not DBQuiet, "ERROR.LOG", False)
             Return Nothing
         End Try
     End Function

@@ -49,7 +49,7 @@ Public Class FileIO
         ' Zeit!
         objStreamWriter.WriteLine(Now.ToString & ": " & Replace(NINS(.ToString), vbCrLf, vbCrLf & Spaces))
         ' TargetSite is Nothing for an exception that was created but never thrown, so that line
-        ' is written only when present.
+        ' is written only when present, and the dialog then has no title.
         If Not .TargetSite Is Nothing Then
           objStreamWriter.WriteLine(Spaces & Replace(NINS(.TargetSite.ToString), vbCrLf, vbCrLf & Spaces))
         End If
@@ -59,7 +59,7 @@ Public Class FileIO
         If ShowErrorMessage Then
           ' The entry is flushed only when Finally closes the writer, which happens after the
           ' dialog is dismissed.
-          MessageBox.Show(.Message, .TargetSite.Name, MessageBoxButtons.OK, MessageBoxIcon.Error)
+          MessageBox.Show(.Message, If(.TargetSite Is Nothing, "", .TargetSite.Name), MessageBoxButtons.OK, MessageBoxIcon.Error)
         End If
       End With
       Return True
@@ -106,7 +106,9 @@ Public Class FileIO
       End If
       Return True
     Catch ex As Exception
-      MessageBox.Show("Fehler beim Schreiben von " & sExceptionFile, "WriteErrorLog", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+      If ShowErrorMessage Then
+        MessageBox.Show("Fehler beim Schreiben von " & sExceptionFile, "WriteErrorLog", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+      End If
       Return False
     Finally
       If objStreamWriter IsNot Nothing Then objStreamWriter.Close()
@@ -459,7 +461,8 @@ Public Class FileIO
 
               ' The return type follows DefaultValue. A stored "42" comes back as Integer 42 when
               ' DefaultValue is 0 and as String "42" when it is "". Text that cannot be converted
-              ' throws, so the handler logs it and the caller gets Nothing, not the default.
+              ' throws, so the handler logs it and the caller gets Nothing, not the default;
+              ' Finally closes the file.
               Select Case DefaultValue.GetType.ToString
                 Case "System.String" : INIRead = CType(myInput, String)
                 Case "System.Double" : INIRead = CType(myInput, Double)
@@ -480,6 +483,8 @@ Public Class FileIO
       ' Failures return Nothing rather than DefaultValue, so callers with a numeric or Boolean
       ' default can receive Nothing.
       Return Nothing
+    Finally
+      If objStreamReader IsNot Nothing Then objStreamReader.Close()
     End Try
 
   End Function
