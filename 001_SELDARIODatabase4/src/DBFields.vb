@@ -26,7 +26,7 @@ Public Class DBFields
 
         Try
             Dim strQuery As String = ""
-            Dim dat As Boolean = False
+            Dim skipped As Boolean = False
 
             If FieldArray.Count = 0 Then
                 Return strQuery
@@ -38,7 +38,7 @@ Public Class DBFields
 
                     For i As Integer = 0 To FieldArray.Count - 1
 
-                        dat = False
+                        skipped = False
                         Select Case FieldArray(i).FieldType
                             Case DBFieldArray.DatenTyp.Text, DBFieldArray.DatenTyp.TextMemo
                                 strQuery &= Universal4.Database.NINS(FieldArray(i).FieldName, "", "") & "='" & Universal4.Database.NINS(FieldArray(i).FieldValue, "", "").Replace("'", "''") & "'"
@@ -57,13 +57,13 @@ Public Class DBFields
                                             strQuery &= Universal4.Database.NINS(FieldArray(i).FieldName, "", "") & "='" & CType(FieldArray(i).FieldValue, Date).Year.ToString.PadLeft(4, "0"c) & CType(FieldArray(i).FieldValue, Date).Month.ToString.PadLeft(2, "0"c) & CType(FieldArray(i).FieldValue, Date).Day.ToString.PadLeft(2, "0"c) & " " & CType(FieldArray(i).FieldValue, Date).Hour.ToString.PadLeft(2, "0"c) & ":" & CType(FieldArray(i).FieldValue, Date).Minute.ToString.PadLeft(2, "0"c) & ":" & CType(FieldArray(i).FieldValue, Date).Second.ToString.PadLeft(2, "0"c) & "'"
                                         End If
                                     Else
-                                        dat = True
+                                        skipped = True
                                     End If
                                 Else
-                                    dat = True
+                                    skipped = True
                                 End If
                         End Select
-                        If Not dat Then
+                        If Not skipped Then
                             If i <> FieldArray.Count - 1 Then strQuery &= ", "
                         End If
                     Next
@@ -122,8 +122,6 @@ Public Class DBFields
 
                     For i As Integer = 0 To FieldArray.Count - 1
 
-                        dat = False
-
                         Select Case FieldArray(i).FieldType
                             Case DBFieldArray.DatenTyp.Text, DBFieldArray.DatenTyp.TextMemo
                                 strQuery &= IIf(FIRST = False, " AND ", "") & Universal4.Database.NINS(FieldArray(i).FieldName, "", "") & "='" & Universal4.Database.NINS(FieldArray(i).FieldValue, "", "").Replace("'", "''") & "'"
@@ -151,11 +149,7 @@ Public Class DBFields
                                             strQuery &= Universal4.Database.NINS(FieldArray(i).FieldName, "", "") & "='" & CType(FieldArray(i).FieldValue, Date).Year.ToString.PadLeft(4, "0"c) & CType(FieldArray(i).FieldValue, Date).Month.ToString.PadLeft(2, "0"c) & CType(FieldArray(i).FieldValue, Date).Day.ToString.PadLeft(2, "0"c) & " " & CType(FieldArray(i).FieldValue, Date).Hour.ToString.PadLeft(2, "0"c) & ":" & CType(FieldArray(i).FieldValue, Date).Minute.ToString.PadLeft(2, "0"c) & ":" & CType(FieldArray(i).FieldValue, Date).Second.ToString.PadLeft(2, "0"c) & "'"
                                             FIRST = False
                                         End If
-                                    Else
-                                        dat = True
                                     End If
-                                Else
-                                    dat = True
                                 End If
 
                         End Select
@@ -175,7 +169,6 @@ Public Class DBFields
     Public Function CreateQueryMaxID(ByVal DatabaseType As Universal4.Database.EnumConnectionType, ByVal TableName As String, ByVal IDField As String) As String
         Try
             Dim strQuery As String = ""
-            Dim dat As Boolean = False
 
             If IDField.Length = 0 Then Return ""
             If FieldArray.Count = 0 Then
@@ -234,7 +227,6 @@ Public Class DBFields
     Public Function CreateFindIDSelect(ByVal DatabaseType As Universal4.Database.EnumConnectionType, ByVal TableName As String, ByVal IDField As String) As String
         Try
             Dim strQuery As String = ""
-            Dim dat As Boolean = False
 
             If IDField.Length = 0 Then Return ""
             If FieldArray.Count = 0 Then
@@ -285,7 +277,6 @@ Public Class DBFields
         Try
             Dim strSQL As String = "SELECT MAX(" & IDField & ") AS MaxID FROM " & TableName
             Dim datTemp As New DataTable
-            Dim MaxID As Integer = -1
 
             If WhereCondition.Length > 0 Then
                 If Trim(WhereCondition).StartsWith("WHERE", StringComparison.OrdinalIgnoreCase) Then
@@ -298,8 +289,7 @@ Public Class DBFields
             ExecuteSelect.FillTable(datTemp, strSQL, True)
 
             If datTemp.Rows.Count > 0 Then
-                MaxID = Universal4.Database.NINI(datTemp.Rows(0)("MaxID"), 0, 0)
-                Return MaxID + 1
+                Return Universal4.Database.NINI(datTemp.Rows(0)("MaxID"), 0, 0) + 1
             Else
                 Return -1
             End If
@@ -319,14 +309,11 @@ Public Class DBFields
 
         Try
             Dim strQuery As String = ""
-            Dim dat As Boolean = False
             Dim First As Boolean = True
 
             strQuery = " WHERE "
 
             For i As Integer = 0 To FieldArray.Count - 1
-
-                dat = False
 
                 Select Case FieldArray(i).FieldType
                     Case DBFieldArray.DatenTyp.Text, DBFieldArray.DatenTyp.TextMemo
@@ -355,11 +342,7 @@ Public Class DBFields
                                     strQuery &= Universal4.Database.NINS(FieldArray(i).FieldName, "", "") & "='" & CType(FieldArray(i).FieldValue, Date).Year.ToString.PadLeft(4, "0"c) & CType(FieldArray(i).FieldValue, Date).Month.ToString.PadLeft(2, "0"c) & CType(FieldArray(i).FieldValue, Date).Day.ToString.PadLeft(2, "0"c) & " " & CType(FieldArray(i).FieldValue, Date).Hour.ToString.PadLeft(2, "0"c) & ":" & CType(FieldArray(i).FieldValue, Date).Minute.ToString.PadLeft(2, "0"c) & ":" & CType(FieldArray(i).FieldValue, Date).Second.ToString.PadLeft(2, "0"c) & "'"
                                     First = False
                                 End If
-                            Else
-                                dat = True
                             End If
-                        Else
-                            dat = True
                         End If
 
                 End Select
