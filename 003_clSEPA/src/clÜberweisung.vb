@@ -413,8 +413,7 @@ Public Class clPmtInfÜW
             childNode = MyErrorDoc.CreateElement("NbOfTxs")
             childNode.InnerText = CStr(NbOfTxs)
             PmtInf.AppendChild(childNode)
-            Dim iTmp As Integer = NbOfTxs
-            If iTmp.ToString.Length > 15 Then
+            If NbOfTxs.ToString.Length > 15 Then
                 Error_Node = MyErrorDoc.CreateElement("Error")
                 Error_Node.InnerText = "@ERROR: Es sind zu viele Einzelbuchungen in diesem Payment-Block enthalten."
                 childNode.AppendChild(Error_Node)
