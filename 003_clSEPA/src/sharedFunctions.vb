@@ -125,7 +125,6 @@ Public Module sharedFunctions
         Dim outString As String = xValue
         Try
             Dim xRegEx As Regex = New Regex("")
-            Dim xMessage As String = String.Empty
 
             Select Case xType
                 Case enTypeRegEx.Max1025Text
@@ -223,7 +222,6 @@ Public Module sharedFunctions
         Try
 
             Dim xRegEx As Regex = New Regex("")
-            Dim xMessage As String = String.Empty
 
             Select Case xType
                 Case enTypeRegEx.AnyBICIdentifier
