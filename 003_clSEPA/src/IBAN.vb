@@ -376,13 +376,13 @@ Public Class IBAN
                 xIBAN = Replace(xIBAN, xKey.ToString, xKey)
             Next
 
-            Dim xDummy As String = ""
+            Dim xZahl As String = ""
             Dim xRest As String = ""
 
             Do While xIBAN.Length > 0
                 xIBAN = xRest & xIBAN
-                xDummy = Left(xIBAN, 9)
-                xRest = CDec(xDummy) Mod 97
+                xZahl = Left(xIBAN, 9)
+                xRest = CDec(xZahl) Mod 97
                 xIBAN = Mid(xIBAN, 10)
             Loop
 
