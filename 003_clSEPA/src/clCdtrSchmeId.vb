@@ -31,9 +31,9 @@ Public Class clCdtrSchmeId
             MyIdElement.AppendChild(MyPrvtIdElement)
             Dim MyOthrElement As Xml.XmlNode = MyDocument.CreateElement("Othr")
             MyPrvtIdElement.AppendChild(MyOthrElement)
-            Dim MyIdAttribut As Xml.XmlNode = MyDocument.CreateElement("Id")
-            MyIdAttribut.InnerText = Id
-            MyOthrElement.AppendChild(MyIdAttribut)
+            Dim MyOthrIdElement As Xml.XmlNode = MyDocument.CreateElement("Id")
+            MyOthrIdElement.InnerText = Id
+            MyOthrElement.AppendChild(MyOthrIdElement)
             Dim MySchmeNmElement As Xml.XmlNode = MyDocument.CreateElement("SchmeNm")
             MyOthrElement.AppendChild(MySchmeNmElement)
             Dim PrtryElement As Xml.XmlNode = MyDocument.CreateElement("Prtry")
@@ -70,9 +70,9 @@ Public Class clCdtrSchmeId
             MyIdElement.AppendChild(MyPrvtIdElement)
             Dim MyOthrElement As Xml.XmlNode = MyErrorDoc.CreateElement("Othr")
             MyPrvtIdElement.AppendChild(MyOthrElement)
-            Dim MyIdAttribut As Xml.XmlNode = MyErrorDoc.CreateElement("Id")
-            MyIdAttribut.InnerText = Id
-            MyOthrElement.AppendChild(MyIdAttribut)
+            Dim MyOthrIdElement As Xml.XmlNode = MyErrorDoc.CreateElement("Id")
+            MyOthrIdElement.InnerText = Id
+            MyOthrElement.AppendChild(MyOthrIdElement)
 
             Dim MyErrorMessage As String = String.Empty
             Dim xElement As Xml.XmlNode
@@ -81,7 +81,7 @@ Public Class clCdtrSchmeId
             If Not CI.ValidateCI(Id) Then
                 xElement = MyErrorDoc.CreateElement("Error")
                 xElement.InnerText = "@ERROR: Die Gläubiger-ID konnte nicht validiert werden."
-                MyIdAttribut.AppendChild(xElement)
+                MyOthrIdElement.AppendChild(xElement)
                 ' The flag is never reset, so a later call with a valid Id still reports the
                 ' earlier error.
                 pErrorOccured = True
@@ -91,7 +91,7 @@ Public Class clCdtrSchmeId
             If Not isValueOK("Id", Id, enTypeRegEx.RestrictedPersonIdentifierSEPA, MyErrorMessage) Then
                 xElement = MyErrorDoc.CreateElement("ErrorRegx")
                 xElement.InnerText = "@ERROR: " & MyErrorMessage
-                MyIdAttribut.AppendChild(xElement)
+                MyOthrIdElement.AppendChild(xElement)
                 pErrorOccured = True
             End If
 
