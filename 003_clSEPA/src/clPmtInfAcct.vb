@@ -79,8 +79,8 @@ Public Class clPmtInfAcct
                 pErrorOccured = True
             End If
 
-            Dim MyIBAN2 As New IBAN(Me.IBAN)
-            If Not MyIBAN2.ValidateIBAN(Me.IBAN) Then
+            Dim oIBAN As New IBAN(Me.IBAN)
+            If Not oIBAN.ValidateIBAN(Me.IBAN) Then
                 MyNode = MyErrorDoc.CreateElement("Error")
                 MyNode.InnerText = "@ERROR: Die IBAN konnte nicht validiert werden."
                 MyIBAN.AppendChild(MyNode)
