@@ -65,7 +65,7 @@ Public Class clPmtTpInfLS
         Try
             Dim myNode As XmlNode = MyDocument.CreateElement("PmtTpInf")
 
-            Dim lcLcInstrm As XmlNode, myTempLvlNode As XmlNode
+            Dim myLclInstrNode As XmlNode, myTempLvlNode As XmlNode
 
             Dim myTempNode As XmlNode = MyDocument.CreateElement("SvcLvl")
             myNode.AppendChild(myTempNode)
@@ -74,12 +74,12 @@ Public Class clPmtTpInfLS
             myTempLvlNode.InnerText = SvcLvlCd
             myTempNode.AppendChild(myTempLvlNode)
 
-            lcLcInstrm = MyDocument.CreateElement("LclInstrm")
-            myNode.AppendChild(lcLcInstrm)
+            myLclInstrNode = MyDocument.CreateElement("LclInstrm")
+            myNode.AppendChild(myLclInstrNode)
 
             myTempLvlNode = MyDocument.CreateElement("Cd")
             myTempLvlNode.InnerText = LclInstrmCd.ToString
-            lcLcInstrm.AppendChild(myTempLvlNode)
+            myLclInstrNode.AppendChild(myTempLvlNode)
 
             myTempLvlNode = MyDocument.CreateElement("SeqTp")
             myTempLvlNode.InnerText = SeqTp.ToString
@@ -108,7 +108,7 @@ Public Class clPmtTpInfLS
             Dim myErrorNode As XmlNode = MyErrorDoc.CreateElement("PmtTpInf")
             Dim myReturn As String = String.Empty
             Dim myLclInstrNode As XmlNode
-            Dim lcLcInstrm As XmlNode, myTempLvlNode As XmlNode
+            Dim myLclInstrCdNode As XmlNode, myTempLvlNode As XmlNode
 
             Dim myTempNode As XmlNode = MyErrorDoc.CreateElement("SvcLvl")
             myErrorNode.AppendChild(myTempNode)
@@ -120,13 +120,13 @@ Public Class clPmtTpInfLS
             myLclInstrNode = MyErrorDoc.CreateElement("LclInstrm")
             myErrorNode.AppendChild(myLclInstrNode)
 
-            lcLcInstrm = MyErrorDoc.CreateElement("Cd")
-            lcLcInstrm.InnerText = LclInstrmCd.ToString
-            myLclInstrNode.AppendChild(lcLcInstrm)
+            myLclInstrCdNode = MyErrorDoc.CreateElement("Cd")
+            myLclInstrCdNode.InnerText = LclInstrmCd.ToString
+            myLclInstrNode.AppendChild(myLclInstrCdNode)
             If LclInstrmCd <> enLclInstrmCd.CORE And LclInstrmCd <> enLclInstrmCd.B2B Then
                 Dim myTempErrorNode As XmlNode = MyErrorDoc.CreateElement("Error")
                 myTempErrorNode.InnerText = "@ERROR: Die Lastschriftart kann nur 'CORE' oder 'B2B' sein."
-                lcLcInstrm.AppendChild(myTempErrorNode)
+                myLclInstrCdNode.AppendChild(myTempErrorNode)
                 pErrorOccured = True
             End If
 
