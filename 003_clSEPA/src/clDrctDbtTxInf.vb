@@ -146,7 +146,7 @@ Public Class clDrctDbtTxInf
     Public Function GetErrorNode(ByVal MyErrorDoc As XmlDocument) As XmlNode
         Try
             Dim myErrorNode As XmlNode = MyErrorDoc.CreateElement("DrctDbtTxInf")
-            Dim myReturn As String = String.Empty
+            Dim errMsg As String = String.Empty
 
             myErrorNode.AppendChild(PmtId.GetErrorNode(MyErrorDoc))
 
@@ -169,9 +169,9 @@ Public Class clDrctDbtTxInf
             ' Tests the formatted two-decimal text, not the raw Decimal. Extra decimal places are
             ' already rounded away here.
             If sharedFunctions.isValueOK("InstdAmt", Format(InstdAmt, "#0.00").Replace(",", "."), _
-                                         sharedFunctions.enTypeRegEx.ActiveOrHistoricCurrencyAndAmountSEPA, myReturn) = False Then
+                                         sharedFunctions.enTypeRegEx.ActiveOrHistoricCurrencyAndAmountSEPA, errMsg) = False Then
                 Dim myTempErrorNode As XmlNode = MyErrorDoc.CreateElement("ErrorRegx")
-                myTempErrorNode.InnerText = "@ERROR: " & myReturn
+                myTempErrorNode.InnerText = "@ERROR: " & errMsg
                 myTempNode.AppendChild(myTempErrorNode)
                 pErrorOccured = True
             End If

@@ -286,7 +286,7 @@ Public Class clPmtInfLS
         Try
             Dim oTX As clDrctDbtTxInf
             Dim myErrorNode As XmlNode = MyErrorDoc.CreateElement("PmtInf")
-            Dim myReturn As String = String.Empty
+            Dim errMsg As String = String.Empty
 
             Dim myTempNode As XmlNode = MyErrorDoc.CreateElement("PmtInfId")
             myTempNode.InnerText = PmtInfId
@@ -305,9 +305,9 @@ Public Class clPmtInfLS
                 pErrorOccured = True
             End If
             If sharedFunctions.isValueOK("PmtInfId", PmtInfId, _
-                                         sharedFunctions.enTypeRegEx.RestrictedIdentificationSEPA1, myReturn) = False Then
+                                         sharedFunctions.enTypeRegEx.RestrictedIdentificationSEPA1, errMsg) = False Then
                 Dim myTempErrorNode As XmlNode = MyErrorDoc.CreateElement("ErrorRegx")
-                myTempErrorNode.InnerText = "@ERROR: " & myReturn
+                myTempErrorNode.InnerText = "@ERROR: " & errMsg
                 myTempNode.AppendChild(myTempErrorNode)
                 pErrorOccured = True
             End If
@@ -347,9 +347,9 @@ Public Class clPmtInfLS
             End If
 
             If sharedFunctions.isValueOK("NbOfTxs", NbOfTxs.ToString, _
-                                         sharedFunctions.enTypeRegEx.Max15NumericText, myReturn) = False Then
+                                         sharedFunctions.enTypeRegEx.Max15NumericText, errMsg) = False Then
                 Dim myTempErrorNode As XmlNode = MyErrorDoc.CreateElement("ErrorRegx")
-                myTempErrorNode.InnerText = "@ERROR: " & myReturn
+                myTempErrorNode.InnerText = "@ERROR: " & errMsg
                 myTempNode.AppendChild(myTempErrorNode)
                 pErrorOccured = True
             End If
@@ -404,9 +404,9 @@ Public Class clPmtInfLS
 
             ' Also runs on an empty value, which then carries two error children.
             If sharedFunctions.isValueOK("ReqdColltnDt", ReqdColltnDt, _
-                                         sharedFunctions.enTypeRegEx.ISODate, myReturn) = False Then
+                                         sharedFunctions.enTypeRegEx.ISODate, errMsg) = False Then
                 Dim myTempErrorNode As XmlNode = MyErrorDoc.CreateElement("ErrorRegx")
-                myTempErrorNode.InnerText = "@ERROR: " & myReturn
+                myTempErrorNode.InnerText = "@ERROR: " & errMsg
                 myTempNode.AppendChild(myTempErrorNode)
                 pErrorOccured = True
             End If

@@ -106,7 +106,7 @@ Public Class clPmtTpInfLS
     Public Function GetErrorNode(ByVal MyErrorDoc As XmlDocument) As XmlNode
         Try
             Dim myErrorNode As XmlNode = MyErrorDoc.CreateElement("PmtTpInf")
-            Dim myReturn As String = String.Empty
+            Dim errMsg As String = String.Empty
             Dim myLclInstrNode As XmlNode
             Dim myLclInstrCdNode As XmlNode, myTempLvlNode As XmlNode
 
@@ -136,9 +136,9 @@ Public Class clPmtTpInfLS
 
             ' The check runs on the text form of SeqTp, so an unset value is tested as "0".
             If sharedFunctions.isValueOK("SeqTp", SeqTp.ToString, _
-                                         sharedFunctions.enTypeRegEx.SequenceType1Code, myReturn) = False Then
+                                         sharedFunctions.enTypeRegEx.SequenceType1Code, errMsg) = False Then
                 Dim myTempErrorNode As XmlNode = MyErrorDoc.CreateElement("ErrorRegx")
-                myTempErrorNode.InnerText = "@ERROR: " & myReturn
+                myTempErrorNode.InnerText = "@ERROR: " & errMsg
                 myTempLvlNode.AppendChild(myTempErrorNode)
                 pErrorOccured = True
             End If
