@@ -91,11 +91,11 @@ Public Class clPmtInfLS
         Get
             ' Summed again on every read from the unrounded InstdAmt values. An empty list gives
             ' 0, which GetErrorNode flags.
-            Dim oTX As clDrctDbtTxInf, pCtrl As Decimal = 0
+            Dim oTX As clDrctDbtTxInf, Summe As Decimal = 0
             For Each oTX In DrctDbtTxInf
-                pCtrl += oTX.InstdAmt
+                Summe += oTX.InstdAmt
             Next
-            Return pCtrl
+            Return Summe
         End Get
     End Property
 
