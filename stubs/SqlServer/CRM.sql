@@ -1,6 +1,6 @@
 -- Stands in for the merchandise/CRM program's SQL Server database (addresses, contacts, licence)
 -- and its CRM mail tables: one database, as modSEPA's CRM connection reads both. Only the tables and
--- columns that the program's SQL names (modSEPA, frmCRMMailKonto, frmAdressExIm, frmUmstellung.4).
+-- columns that the program's SQL names (modSEPA, frmCRMMailKonto, frmAdressExIm, frmUmstellung.WWSConversion.Protocol).
 -- Loaded into MariaDB by start.sh.
 CREATE DATABASE IF NOT EXISTS CRM;
 USE CRM;

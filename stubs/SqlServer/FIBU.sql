@@ -1,5 +1,6 @@
 -- Stands in for the accounting program's (FIBU) SQL Server database: only the tables and columns
--- that the program's SQL names (frmUmstellung.2/.3, frmAdressExIm). Loaded into MariaDB by start.sh.
+-- that the program's SQL names (frmUmstellung.FIBUConnection, frmUmstellung.FIBUConversion.WWSConnection,
+-- frmAdressExIm). Loaded into MariaDB by start.sh.
 CREATE DATABASE IF NOT EXISTS FIBU;
 USE FIBU;
 CREATE TABLE IF NOT EXISTS FIBFIRM (

@@ -1,6 +1,0 @@
-Imports DevExpress.Utils
-
-Partial Class frmUmstellung
-    Inherits DevExpress.XtraEditors.XtraForm
-
-End Class
