@@ -47,12 +47,12 @@ Partial Public Class frmUmstellung
 
     Private Sub btnPfadBICMDB_ButtonClick(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonPressedEventArgs) Handles btnPfadBICMDB.ButtonClick
         Try
-            Dim ofdresxx As New OpenFileDialog
+            Dim ofd As New OpenFileDialog
             ' The filter matches only a file named exactly BLZtoBIC.mdb.
-            ofdresxx.Filter = "BIC-Datenbank|BLZtoBIC.mdb"
-            ofdresxx.FileName = Application.StartupPath & "\Resourcen\"
-            If ofdresxx.ShowDialog = Windows.Forms.DialogResult.OK Then
-                btnPfadBICMDB.Text = ofdresxx.FileName
+            ofd.Filter = "BIC-Datenbank|BLZtoBIC.mdb"
+            ofd.FileName = Application.StartupPath & "\Resourcen\"
+            If ofd.ShowDialog = Windows.Forms.DialogResult.OK Then
+                btnPfadBICMDB.Text = ofd.FileName
             End If
         Catch ex As Exception
 
@@ -90,10 +90,10 @@ Partial Public Class frmUmstellung
             ' does nothing.
             Select Case gbFIBUDBTyp.EditValue
                 Case "ACCESS"
-                    Dim ofdresxx As New OpenFileDialog
-                    ofdresxx.Filter = "ACCESS-Datenbank|*.mdb"
-                    If ofdresxx.ShowDialog = Windows.Forms.DialogResult.OK Then
-                        beFIBUDBServer.Text = ofdresxx.FileName
+                    Dim ofd As New OpenFileDialog
+                    ofd.Filter = "ACCESS-Datenbank|*.mdb"
+                    If ofd.ShowDialog = Windows.Forms.DialogResult.OK Then
+                        beFIBUDBServer.Text = ofd.FileName
                     End If
             End Select
 
@@ -139,14 +139,14 @@ Partial Public Class frmUmstellung
                     ' is only loaded when the BIC file exists and opens, so a missing BIC file
                     ' leaves the list empty even if FIBU connected.
                     Dim strSQL As String = "SELECT FFFIRMA, FFNAME FROM FIBFIRM"
-                    Dim ds As New DataTable
-                    DBRead(dbFIBU, ds, strSQL, Nothing, False, True, EnumConnectionType.SqlClient)
+                    Dim dtFirmen As New DataTable
+                    DBRead(dbFIBU, dtFirmen, strSQL, Nothing, False, True, EnumConnectionType.SqlClient)
 
                     ' With no rows, earlier items stay in the list, and cbFirma keeps the state
                     ' set by the FIBU check above.
-                    If ds IsNot Nothing AndAlso ds.Rows.Count > 0 Then
+                    If dtFirmen IsNot Nothing AndAlso dtFirmen.Rows.Count > 0 Then
                         cbFirma.Properties.Items.Clear()
-                        For Each row As DataRow In ds.Rows
+                        For Each row As DataRow In dtFirmen.Rows
                             ' Items are built as "<FFFIRMA>|| <FFNAME>". cbFirma_EditValueChanged
                             ' depends on this exact separator to get the company number back.
                             cbFirma.Properties.Items.Add(NINI(row("FFFIRMA"), 0, 0) & "|| " & NINS(row("FFNAME"), "", ""))
