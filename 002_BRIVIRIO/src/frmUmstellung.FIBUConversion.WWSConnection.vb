@@ -27,7 +27,7 @@ Partial Public Class frmUmstellung
             Dim todDatum As Date = Now
             Dim strError As String = String.Empty
             Dim bolBIC As Boolean = False
-            Dim intKontoNr As String = ""
+            Dim strSpaltenSuffix As String = ""
 
             Dim intDurchlaufNr As Integer
             ' With no company set, nothing is converted, but the protocol is still queried and
@@ -51,13 +51,13 @@ Partial Public Class frmUmstellung
                     If intDurchlaufNr = 1 Then
 
                         strText = "SELECT FAKULI,FANAME1,FAKONTONR AS xKONTO,FABLZ AS xBLZ,FAIBAN AS xIBAN,FABIC AS xBIC FROM FIBADR WHERE FAKONTONR <> 0 AND FABLZ <> 0 AND FAFIRMA = " & FIBUFIRMA
-                        intKontoNr = ""
+                        strSpaltenSuffix = ""
                     Else
                         strText = "SELECT FAKULI,FANAME1,FAKONTONR" & intDurchlaufNr & " AS xKONTO,FABLZ" & intDurchlaufNr & " AS xBLZ,FAIBAN" & intDurchlaufNr & " AS xIBAN,FABIC" & intDurchlaufNr & "  AS xBIC FROM FIBADR WHERE FAKONTONR" & intDurchlaufNr & " <> 0 AND FABLZ" & intDurchlaufNr & " <> 0 AND FAFIRMA = " & FIBUFIRMA
-                        ' intKontoNr holds the column suffix ("" for pass 1, "2" to "10" after),
+                        ' strSpaltenSuffix holds the column suffix ("" for pass 1, "2" to "10" after),
                         ' which the UPDATE statements append to FABIC and FAIBAN so each pass
                         ' writes back into the columns it read.
-                        intKontoNr = intDurchlaufNr.ToString
+                        strSpaltenSuffix = intDurchlaufNr.ToString
                     End If
 
                     '... Fortschritt errechnen
@@ -105,7 +105,7 @@ Partial Public Class frmUmstellung
 
                                     If strBIC.Trim.Length > 0 Then
                                         '... BIC updaten
-                                        strText = "UPDATE FIBADR SET FABIC" & intKontoNr & " = '" & strBIC.Replace("'", "''") & "' WHERE FAKULI = " & Database.NINI(objRow("FAKULI"), 0, 0) & " AND FAFIRMA = " & FIBUFIRMA
+                                        strText = "UPDATE FIBADR SET FABIC" & strSpaltenSuffix & " = '" & strBIC.Replace("'", "''") & "' WHERE FAKULI = " & Database.NINI(objRow("FAKULI"), 0, 0) & " AND FAFIRMA = " & FIBUFIRMA
                                         DBExecute(dbFIBU, strText, Nothing, False, True, EnumConnectionType.Default, Nothing)
                                         bolBIC = True
                                     Else
@@ -149,7 +149,7 @@ Partial Public Class frmUmstellung
                                     ' Blanks are stripped from bank code and account number before
                                     ' building the German IBAN.
                                     strIBAN = New IBAN("DE", Database.NINS(objRow("xBLZ"), String.Empty, String.Empty).Replace(" ", ""), Database.NINS(objRow("xKONTO"), String.Empty, String.Empty).Replace(" ", "")).GetIBAN
-                                    strText = "UPDATE FIBADR SET FAIBAN" & intKontoNr & " = '" & strIBAN.Replace("'", "''") & "' WHERE FAKULI = " & Database.NINI(objRow("FAKULI"), 0, 0) & " AND FAFIRMA = " & FIBUFIRMA
+                                    strText = "UPDATE FIBADR SET FAIBAN" & strSpaltenSuffix & " = '" & strIBAN.Replace("'", "''") & "' WHERE FAKULI = " & Database.NINI(objRow("FAKULI"), 0, 0) & " AND FAFIRMA = " & FIBUFIRMA
                                     DBExecute(dbFIBU, strText, Nothing, False, True, EnumConnectionType.Default, Nothing)
                                 Else
                                     strIBAN = "Bereits vorhanden"
