@@ -58,9 +58,9 @@ Partial Public Class frmUmstellung
             ' Taken once per run. Every protocol row of this run gets this exact timestamp, and
             ' the protocol is read back by equality on puDatum, so it must not be renewed inside
             ' the loop.
-            Dim dtPDMDatum As DateTime = Now
+            Dim dtLaufDatum As DateTime = Now
 
-            Dim MultiBankVorhanden As Boolean = False
+            Dim bolBIC As Boolean = False
 
             lcgWWSDBEinstellungen.Enabled = False
             btnWWSUmstellungStarten.Enabled = False
@@ -97,7 +97,7 @@ Partial Public Class frmUmstellung
                         strBIC11 = ""
                         strIBAN = ""
 
-                        MultiBankVorhanden = False
+                        bolBIC = False
                         pbWWSVerarbeitet.Text += 1
                         ' The error bar's maximum follows the processed count, which includes the
                         ' slot passes, so it shows errors against all steps so far.
@@ -122,16 +122,16 @@ Partial Public Class frmUmstellung
                                     'BIC in WWS Adressenstamm eintragen 
                                     strSelect = "UPDATE Adressenstamm SET SWIFT" & i.ToString & " = '" & SqlText(strBIC11) & "' WHERE Kunden_Nr = '" & SqlText(Database.NINS(dtRowAdressen.Item("Kunden_Nr"))) & "'"
                                     Database.DBExecute(dbWWS, strSelect)
-                                    MultiBankVorhanden = True
+                                    bolBIC = True
                                 Else
-                                    MultiBankVorhanden = False
+                                    bolBIC = False
                                     'Fehler
                                     strFehler += "Fehler BIC: Zur BLZ """ & Database.NINS(dtRowAdressen.Item("xBLZ")) & """ konnte keine passende BIC gefunden werden." & vbNewLine
                                 End If
 
                             Else
 
-                                MultiBankVorhanden = False
+                                bolBIC = False
                                 'Fehler
                                 strFehler += "Fehler BIC: Zur BLZ """ & Database.NINS(dtRowAdressen.Item("xBLZ")) & """ konnte keine passende BIC gefunden werden." & vbNewLine
 
@@ -150,10 +150,10 @@ Partial Public Class frmUmstellung
                                 ' BIC is trimmed. An 8-character BIC stored for a bank whose
                                 ' lookup gives 11 characters counts as a mismatch.
                                 If Database.NINS(dtRowAdressen.Item("xBIC")).Trim = Database.NINS(dtBICs.Rows(0).Item("newBIC")) Then
-                                    MultiBankVorhanden = True
+                                    bolBIC = True
                                 Else
                                     'Fehler
-                                    MultiBankVorhanden = False
+                                    bolBIC = False
                                     strFehler += "Fehler BIC: Bereits eingetragene BIC """ & Database.NINS(dtRowAdressen.Item("xBIC")).Trim & """ passt nicht zur BLZ """ & Database.NINS(dtRowAdressen.Item("xBLZ")) & """." & vbNewLine
                                 End If
 
@@ -164,7 +164,7 @@ Partial Public Class frmUmstellung
                         ' An IBAN is only built when the BIC was found or confirmed. Every other
                         ' outcome, including a mismatching BIC, gets the "keine deutsche
                         ' Bankverbindung" text.
-                        If MultiBankVorhanden = True Then
+                        If bolBIC = True Then
 
                             If Database.NINS(dtRowAdressen.Item("xIBAN")).Trim = "" Then
                                 '----------------------------------------
@@ -202,10 +202,10 @@ Partial Public Class frmUmstellung
                             ' The date literal is formatted per database type. The Select after
                             ' the loop must format it the same way to find these rows again.
                             Case clDatabase.enDBType.MSSQL
-                                strSelect &= Database.DBDateTime(dtPDMDatum, Database.EnumConnectionType.SqlClient) & ","
+                                strSelect &= Database.DBDateTime(dtLaufDatum, Database.EnumConnectionType.SqlClient) & ","
 
                             Case clDatabase.enDBType.MSAccess
-                                strSelect &= Database.DBDateTime(dtPDMDatum, Database.EnumConnectionType.OleDBAccess) & ","
+                                strSelect &= Database.DBDateTime(dtLaufDatum, Database.EnumConnectionType.OleDBAccess) & ","
 
                         End Select
 
@@ -250,9 +250,9 @@ Partial Public Class frmUmstellung
             strSelect = "SELECT * FROM Protokoll_Umstellung WHERE puDatum = "
             Select Case MyConnection.DBType
                 Case clDatabase.enDBType.MSSQL
-                    strSelect &= Database.DBDateTime(dtPDMDatum, Database.EnumConnectionType.SqlClient)
+                    strSelect &= Database.DBDateTime(dtLaufDatum, Database.EnumConnectionType.SqlClient)
                 Case clDatabase.enDBType.MSAccess
-                    strSelect &= Database.DBDateTime(dtPDMDatum, Database.EnumConnectionType.OleDBAccess)
+                    strSelect &= Database.DBDateTime(dtLaufDatum, Database.EnumConnectionType.OleDBAccess)
             End Select
             strSelect &= " AND Programm = 'WWS' "
             ' Sorting by KDNR, then DurchlaufNr, keeps all slots of one customer together in the
@@ -298,7 +298,6 @@ Partial Public Class frmUmstellung
             Dim objBitmap As New Bitmap(1, 1)
             Dim objGraphics As Graphics = Graphics.FromImage(objBitmap)
             Dim lbBrick As New LineBrick
-            Dim strLine As String = String.Empty
             Dim txtBrick As New TextBrick()
 
             'Überschrift Gruppierungsfeld
@@ -388,14 +387,14 @@ Partial Public Class frmUmstellung
 
     End Sub
 
-    ''' <summary>
-    ''' Shows or prints an earlier protocol chosen by date and program. The chosen date must match
-    ''' the stored puDatum exactly.
-    ''' </summary>
     Private Sub btnClose_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnClose.ItemClick
         Me.Close()
     End Sub
 
+    ''' <summary>
+    ''' Shows or prints an earlier protocol chosen by date and program. The chosen date must match
+    ''' the stored puDatum exactly.
+    ''' </summary>
     Private Sub btnPrintProtokoll_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnPrintProtokoll.ItemClick
         Try
 
