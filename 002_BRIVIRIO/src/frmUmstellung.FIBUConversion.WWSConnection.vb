@@ -176,9 +176,9 @@ Partial Public Class frmUmstellung
                             ' The date literal syntax depends on the backend of the protocol
                             ' connection.
                             Select Case MyConnection.DBType
-                                Case enDBType.SQLServer
+                                Case enDBType.SQL
                                     strText &= DBDateTime(todDatum, EnumConnectionType.ADO, 0) & ","
-                                Case enDBType.Access
+                                Case enDBType.ACCESS
                                     strText &= DBDateTime(todDatum, EnumConnectionType.OLEDB, 0) & ","
                             End Select
 
@@ -207,9 +207,9 @@ Partial Public Class frmUmstellung
             ' Selects only this run's rows via the shared timestamp, company and program tag.
             strText = "SELECT * FROM Protokoll_Umstellung WHERE puDatum = "
             Select Case MyConnection.DBType
-                Case enDBType.SQLServer
+                Case enDBType.SQL
                     strText &= DBDateTime(todDatum, EnumConnectionType.ADO, 0)
-                Case enDBType.Access
+                Case enDBType.ACCESS
                     strText &= DBDateTime(todDatum, EnumConnectionType.OLEDB, 0)
             End Select
             strText &= " AND FIRMA = " & FIBUFIRMA

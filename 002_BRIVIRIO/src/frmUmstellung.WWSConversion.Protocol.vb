@@ -201,10 +201,10 @@ Partial Public Class frmUmstellung
                         Select Case MyConnection.DBType
                             ' The date literal is formatted per database type. The Select after
                             ' the loop must format it the same way to find these rows again.
-                            Case clDatabase.enDBType.MSSQL
+                            Case clDatabase.enDBType.SQL
                                 strSelect &= Database.DBDateTime(dtLaufDatum, Database.EnumConnectionType.SqlClient) & ","
 
-                            Case clDatabase.enDBType.MSAccess
+                            Case clDatabase.enDBType.ACCESS
                                 strSelect &= Database.DBDateTime(dtLaufDatum, Database.EnumConnectionType.OleDBAccess) & ","
 
                         End Select
@@ -249,9 +249,9 @@ Partial Public Class frmUmstellung
 
             strSelect = "SELECT * FROM Protokoll_Umstellung WHERE puDatum = "
             Select Case MyConnection.DBType
-                Case clDatabase.enDBType.MSSQL
+                Case clDatabase.enDBType.SQL
                     strSelect &= Database.DBDateTime(dtLaufDatum, Database.EnumConnectionType.SqlClient)
-                Case clDatabase.enDBType.MSAccess
+                Case clDatabase.enDBType.ACCESS
                     strSelect &= Database.DBDateTime(dtLaufDatum, Database.EnumConnectionType.OleDBAccess)
             End Select
             strSelect &= " AND Programm = 'WWS' "
@@ -409,9 +409,9 @@ Partial Public Class frmUmstellung
                 strSelect = "SELECT * FROM Protokoll_Umstellung WHERE puDatum = "
 
                 Select Case MyConnection.DBType
-                    Case clDatabase.enDBType.MSSQL
+                    Case clDatabase.enDBType.SQL
                         strSelect &= Database.DBDateTime(CDate(frmSelectProtokoll.selProtokoll), Database.EnumConnectionType.SqlClient)
-                    Case clDatabase.enDBType.MSAccess
+                    Case clDatabase.enDBType.ACCESS
                         strSelect &= Database.DBDateTime(CDate(frmSelectProtokoll.selProtokoll), Database.EnumConnectionType.OleDBAccess)
                 End Select
 
