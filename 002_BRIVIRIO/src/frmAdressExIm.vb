@@ -7,7 +7,6 @@ Public Class frmAdressExIm
 
     Private FC As IDbConnection     'Verbindung FIBU-DB
     Private CC As IDbConnection     'Verbindung CRM-DB
-    Private CCSQL As New SqlClient.SqlConnection
 
     Public Sub New()
         InitializeComponent()
@@ -216,7 +215,7 @@ Public Class frmAdressExIm
         End Try
     End Sub
 
-    Private Sub cbctyp_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbCTyp.SelectedIndexChanged
+    Private Sub cbCTyp_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbCTyp.SelectedIndexChanged
         Try
             CRMSettings()
         Catch ex As Exception
@@ -332,12 +331,11 @@ Public Class frmAdressExIm
 
             'Initieren der Verbindungsdaten
             Dim FibuDB, CrmDB, FibuSvr, CrmSvr, FibuUsr, CrmUsr, FibuPwd, CrmPwd As String
-            Dim FibuTyp, FibuFirmaID, CrmTyp As Integer
+            Dim FibuFirmaID, CrmTyp As Integer
             FibuSvr = ""
             FibuDB = ""
             FibuUsr = ""
             FibuPwd = ""
-            FibuTyp = -1
             FibuFirmaID = -1
             CrmSvr = ""
             CrmDB = ""
@@ -353,7 +351,6 @@ Public Class frmAdressExIm
 
             Select Case cbFTyp.SelectedIndex
                 Case 0
-                    FibuTyp = Database.EnumConnectionType.SQL_OLEDB
                     FibuDB = CType(INISRead("SyncFIBU", "SQLDB", "", TextEncodings.Default, True, False), String)
                     FibuSvr = CType(INISRead("SyncFIBU", "SQLServer", "", TextEncodings.Default, True, False), String)
                     FibuUsr = CType(INISRead("SyncFIBU", "SQLUser", "", TextEncodings.Default, True, False), String)
@@ -364,7 +361,6 @@ Public Class frmAdressExIm
                         Exit Sub
                     End If
                 Case 1
-                    FibuTyp = Database.EnumConnectionType.Access_OLEDB
                     FibuDB = CType(INISRead("SyncFIBU", "ACCDB", "", TextEncodings.Default, True, False), String)
                     FibuFirmaID = NINI(INISRead("SyncFIBU", "ACCFirmaID", "-1", TextEncodings.Default, True, False), -1)
                     If Not DBConnect(FC, "", FibuDB, "", "", Database.EnumConnectionType.Access_OLEDB, False) = Database.EnumConnectionType.Access_OLEDB Then
@@ -405,7 +401,7 @@ Public Class frmAdressExIm
             Dim dbFields As New DBFields
             Dim existing As Boolean = False
             Dim Fehler_Aufgetreten As Integer = 0   'Zählvariable für auftretende Fehler bei der Synchronisierung
-            Dim LocRetVal As Integer = -1
+            Dim RowsAffected As Integer = -1
 
             Status1("Ermittle vorhandene und zu synchronisierende Daten")
             ' Doppelt is a constant 0 column that lives only in the local table. It lets rows
@@ -443,7 +439,7 @@ Public Class frmAdressExIm
                 For Each F As DataRow In dtFIBUAdresse.Rows
                     Try
                         Query = ""
-                        LocRetVal = -123
+                        RowsAffected = -123
                         existing = False
 
                         'Anlegen / Überschreiben der Datensätze in der AdressenStamm:
@@ -461,8 +457,8 @@ Public Class frmAdressExIm
                         dbFields.Add("Haupt_Email", NINS(F("FAEMAIL"), "", ""), DBFieldArray.DatenTyp.String)
 
                         'Prüfen ob der Eintrag bereits existiert
-                        Dim tmpDataRow As DataRow() = dtAdressenStamm.Select("Kunden_Nr = '" & NINS(F("FAKULI"), "", "").Replace("'", "''") & "'")
-                        If tmpDataRow.Length > 0 Then existing = True
+                        Dim existingRows As DataRow() = dtAdressenStamm.Select("Kunden_Nr = '" & NINS(F("FAKULI"), "", "").Replace("'", "''") & "'")
+                        If existingRows.Length > 0 Then existing = True
 
                         If existing Then
                             ' Rows loaded from the CRM carry Doppelt 0 and are updated every time
@@ -470,7 +466,7 @@ Public Class frmAdressExIm
                             ' customer number that occurs twice in the FIBU result is therefore
                             ' inserted once; the second time Query stays empty and the zero-length
                             ' query is logged.
-                            If Not (tmpDataRow(0).Item("Doppelt") = 1) Then
+                            If Not (existingRows(0).Item("Doppelt") = 1) Then
                                 'Nur einmal bearbeiten, dann auf doppelt setzen!
                                 Query = dbFields.CreateQuery(DBFields.QueryType.Update, CrmTyp, "Adressenstamm", "Kunden_Nr='" & Trim(NINS(F("FAKULI"), "", "")).Replace("'", "''") & "'", "")
                             End If
@@ -492,10 +488,10 @@ Public Class frmAdressExIm
                         If DEBUGMODE Then WriteErrorLog("Q: " & Query, "AdressImpEx", "", False, "debugQ.log", False)
 
                         If Not Query.Length = 0 Then
-                            LocRetVal = DBExecute(CC, Query, Nothing, False, True, Database.EnumConnectionType.None, Nothing)
+                            RowsAffected = DBExecute(CC, Query, Nothing, False, True, Database.EnumConnectionType.None, Nothing)
                             ' A result other than 1 is only logged. It does not raise
                             ' Fehler_Aufgetreten, which counts exceptions alone.
-                            If Not LocRetVal = 1 Then
+                            If Not RowsAffected = 1 Then
                                 'Fehler...
                                 WriteErrorLog("Query-Fehler: " & Query & vbNewLine, "Import", "", False, "ERROR_Q_log.txt", False)
                             End If
