@@ -41,7 +41,7 @@ Public Class frmCRMMailKonto
             DBRead(CRMConn, tblMails, sql, Nothing, False, False, EnumConnectionType.Standard)
             If Not tblMails Is Nothing AndAlso tblMails.Rows.Count > 0 Then
                 Me.lblÜberschrift.Text = "CRM-Mailkonto:"
-                Me.LabelControl1.Text = "Bitte wählen Sie über welches Mailkonto des CRMs" & Chr(13) & Chr(10) & "Sie die Avisen versenden möchten."
+                Me.LabelControl1.Text = "Bitte wählen Sie über welches Mailkonto des CRMs" & vbCrLf & "Sie die Avisen versenden möchten."
 
                 Dim cic As New ImageComboBoxItem
                 For i As Integer = 0 To tblMails.Rows.Count - 1
