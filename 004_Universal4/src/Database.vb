@@ -813,9 +813,9 @@ Public Class Database
                                 OleDbTypeColumn = NINI(DBColumns.Rows(iCol).Item(3))
                                 Select Case OleDbTypeColumn
                                     Case Data.OleDb.OleDbType.VarChar
-                                        DBParameterAdd(DBConnection, DBParameterListKopieren, dtSource.Rows(i).Item(DBColumns.Rows(iCol).Item(0)), CStr(DBColumns.Rows(iCol).Item(0)), CType(OleDbTypeColumn, System.Data.OleDb.OleDbType), NINI(DBColumns.Rows(iCol).Item(5)))
+                                        DBParameterAdd(DBConnection, DBParameterListKopieren, dtSource.Rows(i).Item(DBColumns.Rows(iCol).Item(0)), CStr(DBColumns.Rows(iCol).Item(0)), OleDbTypeColumn, NINI(DBColumns.Rows(iCol).Item(5)))
                                     Case Else
-                                        DBParameterAdd(DBConnection, DBParameterListKopieren, dtSource.Rows(i).Item(DBColumns.Rows(iCol).Item(0)), CStr(DBColumns.Rows(iCol).Item(0)), CType(OleDbTypeColumn, System.Data.OleDb.OleDbType))
+                                        DBParameterAdd(DBConnection, DBParameterListKopieren, dtSource.Rows(i).Item(DBColumns.Rows(iCol).Item(0)), CStr(DBColumns.Rows(iCol).Item(0)), OleDbTypeColumn)
                                 End Select
                             End If
                         End If
@@ -887,9 +887,9 @@ Public Class Database
                                 OleDbTypeColumn = NINI(DBColumns.Rows(iCol).Item(3))
                                 Select Case OleDbTypeColumn
                                     Case Data.OleDb.OleDbType.VarChar
-                                        DBParameterAdd(DBConnection, DBParameterListKopieren, dtSource.Rows(i).Item(DBColumns.Rows(iCol).Item(0)), CStr(DBColumns.Rows(iCol).Item(0)), CType(OleDbTypeColumn, System.Data.OleDb.OleDbType), NINI(DBColumns.Rows(iCol).Item(5)))
+                                        DBParameterAdd(DBConnection, DBParameterListKopieren, dtSource.Rows(i).Item(DBColumns.Rows(iCol).Item(0)), CStr(DBColumns.Rows(iCol).Item(0)), OleDbTypeColumn, NINI(DBColumns.Rows(iCol).Item(5)))
                                     Case Else
-                                        DBParameterAdd(DBConnection, DBParameterListKopieren, dtSource.Rows(i).Item(DBColumns.Rows(iCol).Item(0)), CStr(DBColumns.Rows(iCol).Item(0)), CType(OleDbTypeColumn, System.Data.OleDb.OleDbType))
+                                        DBParameterAdd(DBConnection, DBParameterListKopieren, dtSource.Rows(i).Item(DBColumns.Rows(iCol).Item(0)), CStr(DBColumns.Rows(iCol).Item(0)), OleDbTypeColumn)
                                 End Select
                             End If
                         End If
@@ -1359,10 +1359,10 @@ Public Class Database
                 result.ParameterList = result.ParameterList.Substring(2)
             End If
             If result.ValueList.Length > 1 Then
-                result.ValueList = CStr(result.ValueList.Substring(1))
+                result.ValueList = result.ValueList.Substring(1)
             End If
             If result.RealValueList.Length > 1 Then
-                result.RealValueList = CStr(result.RealValueList.Substring(1))
+                result.RealValueList = result.RealValueList.Substring(1)
             End If
             result.WhereList = result.WhereList.Replace("@", String.Empty)
             result.SetList = result.SetList.Replace("@", String.Empty)
@@ -1385,13 +1385,13 @@ Public Class Database
                     Case System.Data.DbType.String, System.Data.DbType.AnsiString, System.Data.DbType.StringFixedLength, System.Data.DbType.AnsiStringFixedLength
                         Return "'" & NINS(DBParameterItem.Value) & "'"
                     Case System.Data.DbType.Boolean
-                        Return CStr(NINS(DBParameterItem.Value))
+                        Return NINS(DBParameterItem.Value)
                     Case System.Data.DbType.Byte, System.Data.DbType.Decimal, System.Data.DbType.Double, System.Data.DbType.Int16, System.Data.DbType.Int32, System.Data.DbType.Int64, System.Data.DbType.SByte, System.Data.DbType.Single, System.Data.DbType.UInt16, System.Data.DbType.UInt32, System.Data.DbType.VarNumeric, System.Data.DbType.Currency
-                        Return CStr(NIND(DBParameterItem.Value).ToString).Replace(",", ".")
+                        Return NIND(DBParameterItem.Value).ToString.Replace(",", ".")
                     Case System.Data.DbType.DateTime, System.Data.DbType.Date, System.Data.DbType.Time
                         Return DBDate(NINT(DBParameterItem.Value))
                     Case Else
-                        Return CStr(NINS(DBParameterItem.Value))
+                        Return NINS(DBParameterItem.Value)
                 End Select
 
             Else
