@@ -1270,7 +1270,7 @@ Public Class Database
         Try
             Dim result As New DBParameterList
             Dim i, jStart, jEnd As Integer
-            Dim temp As IDataParameter
+            Dim DBParameterItem As IDataParameter
 
             'Check Start/End
             jStart = 0
@@ -1294,61 +1294,61 @@ Public Class Database
             result.RealWhereList = ""
             For i = jStart To jEnd
                 'get Param
-                temp = CType(DBArrayList.Item(i), System.Data.IDataParameter)
+                DBParameterItem = CType(DBArrayList.Item(i), System.Data.IDataParameter)
 
                 'fill lists
-                If TypeOf temp Is OleDbParameter OrElse TypeOf temp Is SAParameter OrElse TypeOf temp Is OdbcParameter Then
+                If TypeOf DBParameterItem Is OleDbParameter OrElse TypeOf DBParameterItem Is SAParameter OrElse TypeOf DBParameterItem Is OdbcParameter Then
                     result.ValueList &= ",?"
                     If InsertBrackets = True Then
-                        result.ParameterList &= ", " & MakeBrackets(temp.ParameterName)
+                        result.ParameterList &= ", " & MakeBrackets(DBParameterItem.ParameterName)
                         If i = jStart Then
-                            result.SetList &= "SET " & MakeBrackets(temp.ParameterName) & "=?"
-                            result.WhereList &= "WHERE " & MakeBrackets(temp.ParameterName) & "=?"
-                            result.RealWhereList &= "SET " & MakeBrackets(temp.ParameterName) & "=" & MakeRealValue(temp)
+                            result.SetList &= "SET " & MakeBrackets(DBParameterItem.ParameterName) & "=?"
+                            result.WhereList &= "WHERE " & MakeBrackets(DBParameterItem.ParameterName) & "=?"
+                            result.RealWhereList &= "SET " & MakeBrackets(DBParameterItem.ParameterName) & "=" & MakeRealValue(DBParameterItem)
                         Else
-                            result.SetList &= ", " & MakeBrackets(temp.ParameterName) & "=?"
-                            result.WhereList &= " AND " & MakeBrackets(temp.ParameterName) & "=?"
-                            result.RealWhereList &= ", " & MakeBrackets(temp.ParameterName) & "=" & MakeRealValue(temp)
+                            result.SetList &= ", " & MakeBrackets(DBParameterItem.ParameterName) & "=?"
+                            result.WhereList &= " AND " & MakeBrackets(DBParameterItem.ParameterName) & "=?"
+                            result.RealWhereList &= ", " & MakeBrackets(DBParameterItem.ParameterName) & "=" & MakeRealValue(DBParameterItem)
                         End If
                     Else
-                        result.ParameterList &= ", " & temp.ParameterName
+                        result.ParameterList &= ", " & DBParameterItem.ParameterName
                         If i = jStart Then
-                            result.SetList &= "SET " & temp.ParameterName & "=?"
-                            result.WhereList &= "WHERE " & temp.ParameterName & "=?"
-                            result.RealWhereList &= "SET " & temp.ParameterName & "=" & MakeRealValue(temp)
+                            result.SetList &= "SET " & DBParameterItem.ParameterName & "=?"
+                            result.WhereList &= "WHERE " & DBParameterItem.ParameterName & "=?"
+                            result.RealWhereList &= "SET " & DBParameterItem.ParameterName & "=" & MakeRealValue(DBParameterItem)
                         Else
-                            result.SetList &= ", " & temp.ParameterName & "=?"
-                            result.WhereList &= " AND " & temp.ParameterName & "=?"
-                            result.RealWhereList &= ", " & temp.ParameterName & "=" & MakeRealValue(temp)
+                            result.SetList &= ", " & DBParameterItem.ParameterName & "=?"
+                            result.WhereList &= " AND " & DBParameterItem.ParameterName & "=?"
+                            result.RealWhereList &= ", " & DBParameterItem.ParameterName & "=" & MakeRealValue(DBParameterItem)
                         End If
                     End If
-                    result.RealValueList &= "," & MakeRealValue(temp)
+                    result.RealValueList &= "," & MakeRealValue(DBParameterItem)
                 Else
-                    result.ValueList &= "," & temp.ParameterName
+                    result.ValueList &= "," & DBParameterItem.ParameterName
                     If InsertBrackets = True Then
-                        result.ParameterList &= ", " & MakeBrackets(temp.ParameterName)
+                        result.ParameterList &= ", " & MakeBrackets(DBParameterItem.ParameterName)
                         If i = jStart Then
-                            result.SetList &= "SET " & MakeBrackets(temp.ParameterName) & "=" & temp.ParameterName
-                            result.WhereList &= "WHERE " & MakeBrackets(temp.ParameterName) & "=" & temp.ParameterName
-                            result.RealWhereList &= "SET " & MakeBrackets(temp.ParameterName) & "=" & MakeRealValue(temp)
+                            result.SetList &= "SET " & MakeBrackets(DBParameterItem.ParameterName) & "=" & DBParameterItem.ParameterName
+                            result.WhereList &= "WHERE " & MakeBrackets(DBParameterItem.ParameterName) & "=" & DBParameterItem.ParameterName
+                            result.RealWhereList &= "SET " & MakeBrackets(DBParameterItem.ParameterName) & "=" & MakeRealValue(DBParameterItem)
                         Else
-                            result.SetList &= ", " & MakeBrackets(temp.ParameterName) & "=" & temp.ParameterName
-                            result.WhereList &= " AND " & MakeBrackets(temp.ParameterName) & "=" & temp.ParameterName
-                            result.RealWhereList &= ", " & MakeBrackets(temp.ParameterName) & "=" & MakeRealValue(temp)
+                            result.SetList &= ", " & MakeBrackets(DBParameterItem.ParameterName) & "=" & DBParameterItem.ParameterName
+                            result.WhereList &= " AND " & MakeBrackets(DBParameterItem.ParameterName) & "=" & DBParameterItem.ParameterName
+                            result.RealWhereList &= ", " & MakeBrackets(DBParameterItem.ParameterName) & "=" & MakeRealValue(DBParameterItem)
                         End If
                     Else
-                        result.ParameterList &= ", " & temp.ParameterName
+                        result.ParameterList &= ", " & DBParameterItem.ParameterName
                         If i = jStart Then
-                            result.SetList &= "SET " & temp.ParameterName & "=" & temp.ParameterName
-                            result.WhereList &= "WHERE " & temp.ParameterName & "=" & temp.ParameterName
-                            result.RealWhereList &= "SET " & temp.ParameterName & "=" & MakeRealValue(temp)
+                            result.SetList &= "SET " & DBParameterItem.ParameterName & "=" & DBParameterItem.ParameterName
+                            result.WhereList &= "WHERE " & DBParameterItem.ParameterName & "=" & DBParameterItem.ParameterName
+                            result.RealWhereList &= "SET " & DBParameterItem.ParameterName & "=" & MakeRealValue(DBParameterItem)
                         Else
-                            result.SetList &= ", " & temp.ParameterName & "=" & temp.ParameterName
-                            result.WhereList &= " AND " & temp.ParameterName & "=" & temp.ParameterName
-                            result.RealWhereList &= ", " & temp.ParameterName & "=" & MakeRealValue(temp)
+                            result.SetList &= ", " & DBParameterItem.ParameterName & "=" & DBParameterItem.ParameterName
+                            result.WhereList &= " AND " & DBParameterItem.ParameterName & "=" & DBParameterItem.ParameterName
+                            result.RealWhereList &= ", " & DBParameterItem.ParameterName & "=" & MakeRealValue(DBParameterItem)
                         End If
                     End If
-                    result.RealValueList &= "," & MakeRealValue(temp)
+                    result.RealValueList &= "," & MakeRealValue(DBParameterItem)
                 End If
             Next
 
@@ -1496,9 +1496,9 @@ Public Class Database
 
     Public Shared Function DBSConnect(ByVal Server As String, ByVal SybaseServername As String, ByVal Database As String, ByVal User As String, ByVal Password As String) As EnumConnectionType
         DB = Nothing
-        Dim temp As SAConnection = Nothing
-        DBSConnectionType = DBConnect(temp, Server, SybaseServername, Database, User, Password)
-        DB = temp
+        Dim SybaseConnection As SAConnection = Nothing
+        DBSConnectionType = DBConnect(SybaseConnection, Server, SybaseServername, Database, User, Password)
+        DB = SybaseConnection
         DBSConnectionParameter.Connection = DB
         DBSConnectionParameter.Server = Server
         DBSConnectionParameter.ServerName = SybaseServername
@@ -1886,12 +1886,12 @@ Public Class Database
     Public Shared Function DBValues(ByRef DBArrayList As ArrayList, Optional ByVal WithPrefix As Boolean = False) As String
         Try
             Dim result As String = String.Empty
-            Dim tmpDBParameter As IDbDataParameter
+            Dim DBParameterItem As IDbDataParameter
 
             If Not DBArrayList Is Nothing Then
                 For i As Integer = 0 To DBArrayList.Count - 1
-                    tmpDBParameter = CType(DBArrayList.Item(i), IDbDataParameter)
-                    result &= ", " & NINS(tmpDBParameter.Value)
+                    DBParameterItem = CType(DBArrayList.Item(i), IDbDataParameter)
+                    result &= ", " & NINS(DBParameterItem.Value)
                 Next
                 If WithPrefix = False Then
                     If result.Length > 2 Then result = result.Substring(2)
