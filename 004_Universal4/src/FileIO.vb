@@ -30,13 +30,11 @@ Public Class FileIO
                                        Optional ByVal BeginNewLog As Boolean = False) As Boolean
     Dim Spaces As String
     Dim objStreamWriter As StreamWriter = Nothing : Dim myExceptionFile As String = ""
-    Dim myErrorText As String : Dim myErrorTextNotShown As String
 
     Try
       ' Continuation lines are indented by the timestamp width plus two for ": ". With a
       ' 19-character timestamp, every wrapped line starts with 21 spaces and lines up under the
       ' text.
-      myErrorText = "" : myErrorTextNotShown = ""
       ' Zu jeder Zeile Anzahl Zeichen der Zeitangabe einfügen, um im Text bündig zu sein
       Spaces = Space(Now.ToString.Length + 2)
       With Exception
@@ -196,7 +194,7 @@ Public Class FileIO
         End Select
 
         ' If Lines = 0 => read entire File
-        If Val(Lines) = 0 Then
+        If Lines = 0 Then
           Return objStreamReader.ReadToEnd
         Else
           For myNextLine = 1 To Lines
@@ -396,7 +394,7 @@ Public Class FileIO
     ' Rückgabewert : im Typ des DEFAULTVALUE
     ' ------------------------------------------------------------------------------------------------------------
 
-    Dim myInput As String = Nothing
+    Dim myValue As String = Nothing
     Dim objStreamReader As StreamReader = Nothing
     Dim myCurrentSection As String
     Dim myLine As String = Nothing
@@ -453,22 +451,22 @@ Public Class FileIO
             ' trimmed, so a value may itself contain "=".
             If (myLine.Trim.ToUpper.StartsWith(Key.ToUpper & " =")) Or (myLine.Trim.ToUpper.StartsWith(Key.ToUpper & "=")) Then
               ' Gefunden, daher: Conversion Default Value to set correct return value
-              myInput = myLine.Substring(myLine.IndexOf("=") + 1).Trim
+              myValue = myLine.Substring(myLine.IndexOf("=") + 1).Trim
 
               ' Decoding happens before conversion, so a typed value is converted from its decoded
               ' text.
-              If Decrypt Then myInput = Base64ToText(myInput)
+              If Decrypt Then myValue = Base64ToText(myValue)
 
               ' The return type follows DefaultValue. A stored "42" comes back as Integer 42 when
               ' DefaultValue is 0 and as String "42" when it is "". Text that cannot be converted
               ' throws, so the handler logs it and the caller gets Nothing, not the default;
               ' Finally closes the file.
               Select Case DefaultValue.GetType.ToString
-                Case "System.String" : INIRead = CType(myInput, String)
-                Case "System.Double" : INIRead = CType(myInput, Double)
-                Case "System.Int32" : INIRead = CType(myInput, Integer)
-                Case "System.Boolean" : INIRead = CType(myInput, Boolean)
-                Case Else : INIRead = myInput
+                Case "System.String" : INIRead = myValue
+                Case "System.Double" : INIRead = CType(myValue, Double)
+                Case "System.Int32" : INIRead = CType(myValue, Integer)
+                Case "System.Boolean" : INIRead = CType(myValue, Boolean)
+                Case Else : INIRead = myValue
               End Select
               Exit Do
             End If
@@ -633,24 +631,24 @@ Public Class FileIO
   As ArrayList
 
     Try
-      Dim al As New ArrayList
+      Dim Sections As New ArrayList
       Dim Line As String = String.Empty
       ' The text is split on carriage returns and line feeds, so CRLF, LF and CR files split per
       ' line. A missing file reads as "", giving an empty list. A read failure gives Nothing,
       ' Split then throws, and the handler returns Nothing.
-      Dim dotResults As String() = FileRead(File, 0, Encoding, AutoDetectEncoding).Split(New Char() {vbCr, vbLf})
+      Dim FileLines As String() = FileRead(File, 0, Encoding, AutoDetectEncoding).Split(New Char() {vbCr, vbLf})
 
-      For i As Integer = 0 To dotResults.Length - 1
-        Line = dotResults(i).Trim
+      For i As Integer = 0 To FileLines.Length - 1
+        Line = FileLines(i).Trim
 
         ' Add Subsection if Line matches "[Subsection]"
         If Line.StartsWith("[") AndAlso Line.EndsWith("]") Then
           ' Brackets are stripped but case and inner spacing are kept. "[]" yields an empty name,
           ' and repeated headers appear more than once.
-          al.Add(Line.Substring(1, Line.Length - 2))
+          Sections.Add(Line.Substring(1, Line.Length - 2))
         End If
       Next
-      Return al
+      Return Sections
     Catch ex As Exception
       WriteErrorLog(ex.Message, "INIGetSections", File)
       Return Nothing
@@ -674,19 +672,19 @@ Optional ByVal AutoDetectEncoding As Boolean = True) _
     As ArrayList
 
     Try
-      Dim al As New ArrayList
+      Dim Values As New ArrayList
       Dim Line As String = String.Empty
-      Dim dotResults As String() = FileRead(File, 0, Encoding, AutoDetectEncoding).Split(New Char() {vbCr, vbLf})
+      Dim FileLines As String() = FileRead(File, 0, Encoding, AutoDetectEncoding).Split(New Char() {vbCr, vbLf})
 
-      For i As Integer = 0 To dotResults.Length - 1
-        Line = dotResults(i).Trim
+      For i As Integer = 0 To FileLines.Length - 1
+        Line = FileLines(i).Trim
 
         ' Add Value if Value/Key matches
         If Line.ToUpper.Trim.StartsWith(Key.ToUpper.Trim) AndAlso Line.Contains("=") Then
-          al.Add(Line.Substring(Line.IndexOf("=") + 1).Trim)
+          Values.Add(Line.Substring(Line.IndexOf("=") + 1).Trim)
         End If
       Next
-      Return al
+      Return Values
     Catch ex As Exception
       WriteErrorLog(ex.Message, "INIGetValues", File)
       Return Nothing
@@ -819,23 +817,23 @@ Optional ByVal AutoDetectEncoding As Boolean = True) _
      Optional ByVal Decrypt As Boolean = False) _
   As Object
     Try
-      Dim myConfigFolder As String
+      Dim myConfigFile As String
 
       If PrivateConfig Then
         ' Reading never creates the folder. A missing Config.Dat returns DefaultValue with no log
         ' entry.
-        myConfigFolder = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\" & ApplicationName & "\Config.Dat"
+        myConfigFile = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\" & ApplicationName & "\Config.Dat"
       Else
-        myConfigFolder = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\" & ApplicationName & "\Config.Dat"
+        myConfigFile = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\" & ApplicationName & "\Config.Dat"
       End If
 
-      If File.Exists(myConfigFolder) Then
+      If File.Exists(myConfigFile) Then
         If Decrypt Then
           ' INIRead decodes the stored text before converting it to DefaultValue's type, and a
           ' missing key gives DefaultValue as it is.
-          Return INIRead(myConfigFolder, Section, Key, DefaultValue, Encoding, AutoDetectEncoding, Decrypt)
+          Return INIRead(myConfigFile, Section, Key, DefaultValue, Encoding, AutoDetectEncoding, Decrypt)
         Else
-          Return INIRead(myConfigFolder, Section, Key, DefaultValue, Encoding, AutoDetectEncoding)
+          Return INIRead(myConfigFile, Section, Key, DefaultValue, Encoding, AutoDetectEncoding)
         End If
       Else
         Return DefaultValue
