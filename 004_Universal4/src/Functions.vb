@@ -460,8 +460,6 @@ Public Class Functions
             zaehler = 0
             found = 0
             ' count function
-            Dim s As String
-            s = Text
 
             ' The scan starts at the last position where Zeichen still fits and moves left,
             ' counting overlapping matches. Text "a.b.c", Zeichen ".", Anzahl 2 returns 1. A
@@ -534,34 +532,32 @@ Public Class Functions
     ''' <remarks>The string 'Text' is scanned character by character. Allowed are 0..9, a..z, A..Z, '_', '-', space and the German umlauts. All other characters are dropped or, if 'UnknownCharToSpace' is True, replaced by a space.</remarks>
     Public Shared Function GenerateFileName(ByVal Text As String, Optional ByVal UnknownCharToSpace As Boolean = False, Optional ByVal AllowPoints As Boolean = False, Optional ByVal AllowBrackets As Boolean = False) As String
         Dim index As Integer
-        Dim temp As String
         Dim OUT As String
         Try
             OUT = String.Empty
-            temp = Text
             ' The order of the tests matters: letters, digits and the fixed set always pass,
             ' period and brackets follow their own flags, and only the remaining characters fall
             ' to UnknownCharToSpace. With UnknownCharToSpace True and AllowPoints False,
             ' "Peter+Paul.querydef" gives "Peter Paul querydef".
-            For index = 0 To temp.Length - 1
-                Dim Value As String = temp.Substring(index, 1)
+            For index = 0 To Text.Length - 1
+                Dim Value As String = Text.Substring(index, 1)
                 If (Value >= "A") AndAlso (Value <= "Z") Then
-                    OUT &= temp.Substring(index, 1)
+                    OUT &= Text.Substring(index, 1)
                 ElseIf (Value >= "a") AndAlso (Value <= "z") Then
-                    OUT &= temp.Substring(index, 1)
+                    OUT &= Text.Substring(index, 1)
                 ElseIf (Value >= "0") AndAlso (Value <= "9") Then
-                    OUT &= temp.Substring(index, 1)
+                    OUT &= Text.Substring(index, 1)
                 ElseIf Value = "_" OrElse Value = "-" OrElse Value = " " OrElse Value = "ö" OrElse Value = "ü" OrElse Value = "ä" OrElse Value = "Ö" OrElse Value = "Ü" OrElse Value = "Ä" OrElse Value = "ß" Then
-                    OUT &= temp.Substring(index, 1)
+                    OUT &= Text.Substring(index, 1)
                 ElseIf Value = "." Then
                     If AllowPoints Then
-                        OUT &= temp.Substring(index, 1)
+                        OUT &= Text.Substring(index, 1)
                     ElseIf UnknownCharToSpace Then
                         OUT &= " "
                     End If
                 ElseIf Value = "(" OrElse Value = ")" Then
                     If AllowBrackets Then
-                        OUT &= temp.Substring(index, 1)
+                        OUT &= Text.Substring(index, 1)
                     ElseIf UnknownCharToSpace Then
                         OUT &= " "
                     End If
@@ -569,7 +565,6 @@ Public Class Functions
                     OUT &= " "
                 End If
             Next
-            temp = Nothing
             ' Text made only of other characters gives an empty string when UnknownCharToSpace is
             ' False.
             Return OUT
@@ -739,7 +734,6 @@ Public Class Functions
     Public Shared Function DateOfWeek(ByVal Kalenderwoche As Integer, Optional ByVal Jahr As Integer = -1) As Date
         Dim z, week As Integer
         Dim d As Date
-        Dim ret As Date
         Try
             If Jahr = -1 Then
                 Jahr = Today.Year
@@ -761,8 +755,7 @@ Public Class Functions
                     ' Weekday with Monday first runs from 1 for Monday to 7 for Sunday, so
                     ' subtracting one less steps back to that week's Monday. For week 1 that
                     ' Monday can lie in December of the previous year.
-                    ret = DateAdd("d", 0 - (Weekday(d, FirstDayOfWeek.Monday) - 1), d)
-                    Return ret
+                    Return DateAdd("d", 0 - (Weekday(d, FirstDayOfWeek.Monday) - 1), d)
                 End If
                 d = d.AddDays(7)
             Next
@@ -848,7 +841,7 @@ Public Class Functions
     Public Shared Function getSystemInformation() As MySystem
         Dim index As Integer
         Dim myArgs As String()
-        Dim MyEnvironmentVariables As System.Collections.DictionaryEntry
+        Dim MyEnvironmentVariable As System.Collections.DictionaryEntry
 
         Try
             Dim MyList As New ArrayList
@@ -881,8 +874,8 @@ Public Class Functions
             getSystemInformation.Machine.DomainName = System.Environment.UserDomainName
 
             MyList = New ArrayList
-            For Each MyEnvironmentVariables In System.Environment.GetEnvironmentVariables
-                MyList.Add(MyEnvironmentVariables.Key.ToString & "=" & MyEnvironmentVariables.Value.ToString)
+            For Each MyEnvironmentVariable In System.Environment.GetEnvironmentVariables
+                MyList.Add(MyEnvironmentVariable.Key.ToString & "=" & MyEnvironmentVariable.Value.ToString)
             Next
             getSystemInformation.Machine.EnvironmentVariables = MyList
 
