@@ -120,7 +120,6 @@ Public Class Database
         Try
             Dim DBCommand As IDbCommand = Nothing
             Dim DBAdapter As IDataAdapter = Nothing
-            Dim DBParameter As IDataParameter = Nothing
             Dim DBResultSet As DataSet = Nothing
             Dim DBResultTable As DataTable = Nothing
             Dim SQL As String = "SELECT [" & DBColumnName & "] FROM [" & DBTableName & "]"
@@ -130,7 +129,6 @@ Public Class Database
                 WriteDebug("DBTableCheck: OleDbConnection")
                 DBCommand = New OleDbCommand
                 DBAdapter = New OleDbDataAdapter
-                DBParameter = New OleDbParameter
                 If DBConnection.ConnectionString.IndexOf("DB2") > 0 Then
                     ConnectionType = EnumConnectionType.DB2
                 End If
@@ -138,18 +136,15 @@ Public Class Database
                 WriteDebug("DBTableCheck: OracleConnection")
                 DBCommand = New OracleCommand
                 DBAdapter = New OracleDataAdapter
-                DBParameter = New OracleParameter
                 ConnectionType = EnumConnectionType.Oracle
             ElseIf TypeOf DBConnection Is SAConnection Then
                 WriteDebug("DBTableCheck: SAConnection")
                 DBCommand = New SACommand
                 DBAdapter = New SADataAdapter
-                DBParameter = New SAParameter
             ElseIf TypeOf DBConnection Is OdbcConnection Then
                 WriteDebug("DBTableCheck: OdbcConnection")
                 DBCommand = New OdbcCommand
                 DBAdapter = New OdbcDataAdapter
-                DBParameter = New OdbcParameter
                 ConnectionType = EnumConnectionType.MySQL
             End If
             WriteDebug("DBTableCheck: ConnectionType " & ConnectionType.ToString)
@@ -202,7 +197,6 @@ Public Class Database
                     DBCommand.Dispose()
                 End If
                 DBAdapter = Nothing
-                DBParameter = Nothing
                 DBResultSet = Nothing
             End Try
         Catch ex As Exception
@@ -509,13 +503,11 @@ Public Class Database
 
     Public Shared Function DBRead(ByRef DBConnection As IDbConnection, ByRef DBReader As IDataReader, ByVal CommandString As String, Optional ByVal ParameterList As ArrayList = Nothing, Optional ByVal InsertBrackets As Boolean = False, Optional ByVal AutoCloseConnection As Boolean = True, Optional ConnectionType As EnumConnectionType = EnumConnectionType.None) As Boolean
         Dim DBCommand As IDbCommand = Nothing
-        Dim DBParameter As IDataParameter = Nothing
 
         'Determine connection type & Create Objects
         If TypeOf DBConnection Is OleDbConnection Then
             WriteDebug("DBRead: OleDbConnection")
             DBCommand = New OleDbCommand
-            DBParameter = New OleDbParameter
             If DBConnection.ConnectionString.IndexOf("DB2") > 0 Then
                 ConnectionType = EnumConnectionType.DB2
             End If
@@ -523,17 +515,14 @@ Public Class Database
         ElseIf TypeOf DBConnection Is OracleConnection Then
             WriteDebug("DBRead: OracleConnection")
             DBCommand = New OracleCommand
-            DBParameter = New OracleParameter
             ConnectionType = EnumConnectionType.Oracle
 
         ElseIf TypeOf DBConnection Is SAConnection Then
             WriteDebug("DBRead: SAConnection")
             DBCommand = New SACommand
-            DBParameter = New SAParameter
         ElseIf TypeOf DBConnection Is OdbcConnection Then
             WriteDebug("DBRead: OdbcConnection")
             DBCommand = New OdbcCommand
-            DBParameter = New OdbcParameter
             ConnectionType = EnumConnectionType.MySQL
 
 
@@ -583,7 +572,6 @@ Public Class Database
             If Not DBCommand Is Nothing Then
                 DBCommand.Dispose()
             End If
-            DBParameter = Nothing
         End Try
 
     End Function
@@ -591,7 +579,6 @@ Public Class Database
     Public Shared Function DBRead(ByRef DBConnection As IDbConnection, ByRef DBTable As DataTable, ByVal CommandString As String, Optional ByVal ParameterList As ArrayList = Nothing, Optional ByVal InsertBrackets As Boolean = False, Optional ByVal AutoCloseConnection As Boolean = True, Optional ConnectionType As EnumConnectionType = EnumConnectionType.None) As Boolean
         Dim DBCommand As IDbCommand = Nothing
         Dim DBAdapter As IDataAdapter = Nothing
-        Dim DBParameter As IDataParameter = Nothing
         Dim DBResultSet As DataSet = Nothing
 
         'Determine connection type & Create Objects
@@ -599,7 +586,6 @@ Public Class Database
             WriteDebug("DBRead: OleDbConnection")
             DBCommand = New OleDbCommand
             DBAdapter = New OleDbDataAdapter
-            DBParameter = New OleDbParameter
             If DBConnection.ConnectionString.IndexOf("DB2") > 0 Then
                 ConnectionType = EnumConnectionType.DB2
             End If
@@ -608,19 +594,16 @@ Public Class Database
             WriteDebug("DBRead: OracleConnection")
             DBCommand = New OracleCommand
             DBAdapter = New OracleDataAdapter
-            DBParameter = New OracleParameter
             ConnectionType = EnumConnectionType.Oracle
 
         ElseIf TypeOf DBConnection Is SAConnection Then
             WriteDebug("DBRead: SAConnection")
             DBCommand = New SACommand
             DBAdapter = New SADataAdapter
-            DBParameter = New SAParameter
         ElseIf TypeOf DBConnection Is OdbcConnection Then
             WriteDebug("DBRead: OdbcConnection")
             DBCommand = New OdbcCommand
             DBAdapter = New OdbcDataAdapter
-            DBParameter = New OdbcParameter
             ConnectionType = EnumConnectionType.MySQL
 
 
@@ -685,7 +668,6 @@ Public Class Database
                 DBCommand.Dispose()
             End If
             DBAdapter = Nothing
-            DBParameter = Nothing
             DBResultSet = Nothing
         End Try
     End Function
@@ -696,7 +678,6 @@ Public Class Database
 
     Public Shared Function DBExecute(ByRef DBConnection As IDbConnection, ByVal CommandString As String, Optional ByVal ParameterList As ArrayList = Nothing, Optional ByVal InsertBrackets As Boolean = False, Optional ByVal AutoCloseConnection As Boolean = True, Optional ConnectionType As EnumConnectionType = EnumConnectionType.None, Optional ConstraintList As ArrayList = Nothing) As Integer
         Dim DBCommand As IDbCommand = Nothing
-        Dim DBParameter As IDataParameter = Nothing
 
         'Execute
         Try
@@ -705,19 +686,15 @@ Public Class Database
             If TypeOf DBConnection Is OleDbConnection Then
                 WriteDebug("DBExecute: OleDbConnection")
                 DBCommand = New OleDbCommand
-                DBParameter = New OleDbParameter
             ElseIf TypeOf DBConnection Is OracleConnection Then
                 WriteDebug("DBExecute: OracleConnection")
                 DBCommand = New OracleCommand
-                DBParameter = New OracleParameter
             ElseIf TypeOf DBConnection Is SAConnection Then
                 WriteDebug("DBExecute: SAConnection")
                 DBCommand = New SACommand
-                DBParameter = New SAParameter
             ElseIf TypeOf DBConnection Is OdbcConnection Then
                 WriteDebug("DBExecute: OdbcConnection")
                 DBCommand = New OdbcCommand
-                DBParameter = New OdbcParameter
             Else
                 WriteDebug("DBExecute: Unknown")
                 Return -1
@@ -768,7 +745,6 @@ Public Class Database
             If Not DBCommand Is Nothing Then
                 DBCommand.Dispose()
             End If
-            DBParameter = Nothing
         End Try
     End Function
 
