@@ -17,8 +17,8 @@ Public Class AccessDatabaseTests
         AssertCurrentVersion()
         Assert.Equal("C:\Daten\O'Brien\", getGrundeinstellung(enGrundeinstellungen.Sicherungspfad))
         ' A version that cannot be written (systbl now a view) ends the upgrade instead of repeating its step.
-        MyConnection.AbfageAusfuehren("DROP TABLE systbl")
-        MyConnection.AbfageAusfuehren("CREATE VIEW systbl AS SELECT '1.0.0.35' AS DBVERSION")
+        MyConnection.AbfrageAusfuehren("DROP TABLE systbl")
+        MyConnection.AbfrageAusfuehren("CREATE VIEW systbl AS SELECT '1.0.0.35' AS DBVERSION")
         MyConnection.CloseDB()
         Assert.True(Task.Run(Sub() Call New clDatabase(dir & "\").CloseDB()).Wait(60000))
     End Sub

@@ -107,7 +107,7 @@ Public Class clDatabase
     Public ReadOnly Property DBType() As enDBType
         Get
             ' Until either connection setter runs, this is 0. That matches neither enum value, so
-            ' the Select Case blocks do nothing and AbfageAusfuehren returns -1.
+            ' the Select Case blocks do nothing and AbfrageAusfuehren returns -1.
             Return pDBType
         End Get
     End Property
@@ -264,7 +264,7 @@ Public Class clDatabase
         'Ausführen eine neue Tabelle erstellen Zahlungsdaten
         Select Case DBType
             Case enDBType.ACCESS
-                ' The Access branch of AbfageAusfuehren starts at -1 and keeps that value when the
+                ' The Access branch of AbfrageAusfuehren starts at -1 and keeps that value when the
                 ' statement throws, so only a negative result counts as failure here. A result of
                 ' 0 from an existing table lets creation continue.
                 If TabelleErstellenOderAendern(strSql, "Zahlungsdaten") < 0 Then
@@ -272,7 +272,7 @@ Public Class clDatabase
                 End If
             Case enDBType.SQL
                 ' On SQL Server, ExecuteNonQuery returns -1 for DDL, and the SQL branch of
-                ' AbfageAusfuehren starts at 0. So 0 here means the statement failed or was not
+                ' AbfrageAusfuehren starts at 0. So 0 here means the statement failed or was not
                 ' run because the table already existed.
                 If TabelleErstellenOderAendern(strSql, "Zahlungsdaten") = 0 Then
                     Return False
@@ -452,7 +452,7 @@ Public Class clDatabase
         strSql = "INSERT INTO systbl (DBVERSION) VALUES ('1.0.0.00')"
         ' For the INSERT, a successful run reports one row written; a failure reports 0 (SQL) or
         ' -1 (Access).
-        If AbfageAusfuehren(strSql) <= 0 Then
+        If AbfrageAusfuehren(strSql) <= 0 Then
             Return False
         Else
             Return True
@@ -523,7 +523,7 @@ Public Class clDatabase
     Public Function TabelleErstellenOderAendern(ByVal aQuery As String, _
                                                 ByVal aTableName As String) As Long
         ' Returns 0 when the table already exists and nothing runs. Otherwise it returns the
-        ' result of AbfageAusfuehren, whose failure value differs per database type.
+        ' result of AbfrageAusfuehren, whose failure value differs per database type.
         Try
             Dim rueckgabewert As Long = 0
             Dim strSql As String = String.Empty
@@ -538,7 +538,7 @@ Public Class clDatabase
                     'Ist Tabelle nicht vorhanden also erstellen.
                     'Für bestehende Tabellen ALTER TABLE ausführen.
                     If SelektionAusfuehren(strSql, tabletmp, True) = False Or aQuery.ToUpper.StartsWith("ALTER TABLE") Then
-                        rueckgabewert = AbfageAusfuehren(aQuery)
+                        rueckgabewert = AbfrageAusfuehren(aQuery)
                     End If
                 Case enDBType.SQL
                     ' Only the table name is checked, in any schema.
@@ -550,11 +550,11 @@ Public Class clDatabase
                     If tabletmp IsNot Nothing Then
                         If tabletmp.Rows.Count > 0 Then
                             If tabletmp.Rows(0)("vorhanden") = 0 Or aQuery.ToUpper.StartsWith("ALTER TABLE") Then
-                                rueckgabewert = AbfageAusfuehren(aQuery)
+                                rueckgabewert = AbfrageAusfuehren(aQuery)
                             End If
                         End If
                     Else
-                        rueckgabewert = AbfageAusfuehren(aQuery)
+                        rueckgabewert = AbfrageAusfuehren(aQuery)
                     End If
             End Select
             '+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
@@ -564,7 +564,7 @@ Public Class clDatabase
             Return 0
         End Try
     End Function
-    Public Function AbfageAusfuehren(ByVal aQuery As String) As Long
+    Public Function AbfrageAusfuehren(ByVal aQuery As String) As Long
         Select Case DBType
             Case enDBType.ACCESS
                 Dim newCmd As New OleDbCommand
@@ -787,16 +787,16 @@ Public Class clDatabase
                             End Select
                             'Um einen Schritt nach oben führen, die DB-Version speichern
                             strSql = "UPDATE systbl SET DBVERSION = '1.0.0.15'"
-                            AbfageAusfuehren(strSql)
+                            AbfrageAusfuehren(strSql)
                             '=================================================================================================
                         Case "1.0.0.15"
                             '====================================================================================================================================================================
                             strSql = "INSERT INTO grundeinstellungen (Kennung,Wert) VALUES('" & enGrundeinstellungen.Ausgabepfad.ToString & "','" & Application.StartupPath.Replace("'", "''") & "\SEPA-Dateien\')"
-                            AbfageAusfuehren(strSql)
+                            AbfrageAusfuehren(strSql)
                             '
                             'Um einen Schritt nach oben führen, die DB-Version speichern
                             strSql = "UPDATE systbl SET DBVERSION = '1.0.0.20'"
-                            AbfageAusfuehren(strSql)
+                            AbfrageAusfuehren(strSql)
                             '====================================================================================================================================================================
                         Case "1.0.0.20"
                             '----------
@@ -813,7 +813,7 @@ Public Class clDatabase
                             TabelleErstellenOderAendern(strSql, "Transaktion")
                             'Um einen Schritt nach oben führen, die DB-Version speichern
                             strSql = "UPDATE systbl SET DBVERSION = '1.0.0.25'"
-                            AbfageAusfuehren(strSql)
+                            AbfrageAusfuehren(strSql)
                             '=================================================================================================
                         Case "1.0.0.25"
                             '====================================================================================================================================================================
@@ -853,7 +853,7 @@ Public Class clDatabase
                             End Select
                             'Um einen Schritt nach oben führen, die DB-Version speichern
                             strSql = "UPDATE systbl SET DBVERSION = '1.0.0.30'"
-                            AbfageAusfuehren(strSql)
+                            AbfrageAusfuehren(strSql)
                             '=================================================================================================
                         Case "1.0.0.30"
                             Select Case DBType
@@ -865,15 +865,15 @@ Public Class clDatabase
                             TabelleErstellenOderAendern(strSql, "Protokoll_Umstellung")
                             'Um einen Schritt nach oben führen, die DB-Version speichern
                             strSql = "UPDATE systbl SET DBVERSION = '1.0.0.35'"
-                            AbfageAusfuehren(strSql)
+                            AbfrageAusfuehren(strSql)
                             '=================================================================================================
                         Case "1.0.0.35"
                             'Eintragen des Sicherungspfads in die Grundeinstellungen
                             strSql = "INSERT INTO grundeinstellungen (Kennung,Wert) VALUES('" & enGrundeinstellungen.Sicherungspfad.ToString & "','')"
-                            AbfageAusfuehren(strSql)
+                            AbfrageAusfuehren(strSql)
                             'Um einen Schritt nach oben führen, die DB-Version speichern
                             strSql = "UPDATE systbl SET DBVERSION = '1.0.0.40'"
-                            AbfageAusfuehren(strSql)
+                            AbfrageAusfuehren(strSql)
                             '=================================================================================================
                         Case Else
                             exit_do = True

@@ -123,7 +123,7 @@ Public Class frmEinstellungen
                     mySQL = mySQL.Replace("True", "'True'").Replace("False", "'False'")
                 End If
 
-                MyConnection.AbfageAusfuehren(mySQL)
+                MyConnection.AbfrageAusfuehren(mySQL)
             Else
                 mySQL = "INSERT INTO LayoutVZ (RechnungsnummerInVZ,KundennummerInVZ,Brutto_BetragInVZ,Skonto_BetragInVZ,Netto_BetragInVZ) VALUES ("
                 mySQL &= IIf(clbLayoutVz.Items(0).CheckState = CheckState.Checked, True, False) & ","
@@ -136,7 +136,7 @@ Public Class frmEinstellungen
                     mySQL = mySQL.Replace("True", "'True'").Replace("False", "'False'")
                 End If
 
-                MyConnection.AbfageAusfuehren(mySQL)
+                MyConnection.AbfrageAusfuehren(mySQL)
             End If
 
             'Mit DEL entfernte Sachbearbeiter löschen
@@ -170,7 +170,7 @@ Public Class frmEinstellungen
                         mySQL &= "Faxnummer= '" & Replace(.Faxnummer, "'", "''") & "',"
                         mySQL &= "EMail= '" & Replace(.EMail, "'", "''") & "' "
                         mySQL &= "WHERE Firmennummer = " & Mitarbeiter.Firma
-                        MyConnection.AbfageAusfuehren(mySQL)
+                        MyConnection.AbfrageAusfuehren(mySQL)
                     End With
                 Else
                     With Mitarbeiter
@@ -183,7 +183,7 @@ Public Class frmEinstellungen
                         mySQL &= "'" & Replace(.EMail, "'", "''") & "'"
                         mySQL &= ")"
 
-                        MyConnection.AbfageAusfuehren(mySQL)
+                        MyConnection.AbfrageAusfuehren(mySQL)
                     End With
                 End If
             Next

@@ -194,7 +194,7 @@ Partial Public Class frmUmstellung
 
                             ' A protocol row is written for every processed account, including
                             ' those without errors.
-                            MyConnection.AbfageAusfuehren(strText)
+                            MyConnection.AbfrageAusfuehren(strText)
                         Next
                     End If
                 Next

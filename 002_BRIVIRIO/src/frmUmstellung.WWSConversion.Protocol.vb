@@ -234,7 +234,7 @@ Partial Public Class frmUmstellung
                         strSelect &= i.ToString & ")"
 
                         ' The protocol row is written through MyConnection, not dbWWS.
-                        MyConnection.AbfageAusfuehren(strSelect)
+                        MyConnection.AbfrageAusfuehren(strSelect)
 
                     Next
 

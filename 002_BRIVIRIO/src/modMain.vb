@@ -155,11 +155,11 @@ Module modMain
             ' the SQL literal.
             If Not tabGrundeinstellungen Is Nothing AndAlso tabGrundeinstellungen.Rows.Count > 0 Then
                 strSql = "UPDATE grundeinstellungen SET Wert = '" & Replace(Wert, "'", "''") & "' WHERE Kennung = '" & Kennung.ToString & "'"
-                MyConnection.AbfageAusfuehren(strSql)
+                MyConnection.AbfrageAusfuehren(strSql)
                 xWert = True
             Else
                 strSql = "INSERT INTO grundeinstellungen (Kennung,Wert) VALUES ('" & Kennung.ToString & "','" & Replace(Wert, "'", "''") & "')"
-                MyConnection.AbfageAusfuehren(strSql)
+                MyConnection.AbfrageAusfuehren(strSql)
                 xWert = True
             End If
 

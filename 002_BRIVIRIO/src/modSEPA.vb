@@ -269,7 +269,7 @@ Module modSEPA
                         ' holds only while every branch leaves myDrctDbtTxInf and myPmtInf
                         ' pointing at the current row's objects.
                         Dim sql As String = "UPDATE Transaktion SET ETE_Nr = '" & SqlWert(myDrctDbtTxInf.PmtId.EndToEnd) & "' , PID_Nr = '" & SqlWert(myPmtInf.PmtInfId) & "' WHERE Transaktions_Nr = '" & SqlWert(NINS(tRow("Transaktions_Nr"))) & "'"
-                        myConnection.AbfageAusfuehren(sql)
+                        myConnection.AbfrageAusfuehren(sql)
                     Next
                 End If
 
@@ -296,7 +296,7 @@ Module modSEPA
                         ' a later run. Good blocks of an ERROR_ message stay open for the next run.
                         If myLastschrift.PmtInf.Item(iCounter).ErrorOccured = True Then
                             mySQL = "UPDATE Zahlungsdaten SET Status = 'FAIL' WHERE Zahlungsdaten_Nr = '" & SqlWert(myLastschrift.PmtInf.Item(iCounter).Zahlungsdaten_Nr) & "' "
-                            myConnection.AbfageAusfuehren(mySQL)
+                            myConnection.AbfrageAusfuehren(mySQL)
 
                             myLastschrift.PmtInf.Remove(myLastschrift.PmtInf.Item(iCounter))
 
@@ -310,7 +310,7 @@ Module modSEPA
                             verlauf.addFehler()
                         ElseIf Not myLastschrift.ErrorOccured Then
                             mySQL = "UPDATE Zahlungsdaten SET Status = 'DONE' WHERE Zahlungsdaten_Nr = '" & SqlWert(myLastschrift.PmtInf.Item(iCounter).Zahlungsdaten_Nr) & "' "
-                            myConnection.AbfageAusfuehren(mySQL)
+                            myConnection.AbfrageAusfuehren(mySQL)
                         End If
                     Next
 
@@ -593,7 +593,7 @@ Module modSEPA
                         End If
 
                         Dim sql As String = "UPDATE Transaktion SET ETE_Nr = '" & SqlWert(myDrctDbtTxInf.PmtID.EndToEnd) & "' , PID_Nr = '" & SqlWert(myPmtInf.PmtInfId) & "' WHERE Transaktions_Nr = '" & SqlWert(NINS(tRow("Transaktions_Nr"))) & "'"
-                        myConnection.AbfageAusfuehren(sql)
+                        myConnection.AbfrageAusfuehren(sql)
                     Next
                 End If
 
@@ -612,7 +612,7 @@ Module modSEPA
 
                         If myÜberweisung.PmtInf.Item(iCounter).ErrorOccured = True Then
                             mySQL = "UPDATE Zahlungsdaten SET Status = 'FAIL' WHERE Zahlungsdaten_Nr = '" & SqlWert(myÜberweisung.PmtInf.Item(iCounter).Zahlungsdaten_Nr) & "'"
-                            myConnection.AbfageAusfuehren(mySQL)
+                            myConnection.AbfrageAusfuehren(mySQL)
 
                             myÜberweisung.PmtInf.Remove(myÜberweisung.PmtInf.Item(iCounter))
 
@@ -624,7 +624,7 @@ Module modSEPA
                             verlauf.addFehler()
                         ElseIf Not myÜberweisung.ErrorOccured Then
                             mySQL = "UPDATE Zahlungsdaten SET Status = 'DONE' WHERE Zahlungsdaten_Nr = '" & SqlWert(myÜberweisung.PmtInf.Item(iCounter).Zahlungsdaten_Nr) & "'"
-                            myConnection.AbfageAusfuehren(mySQL)
+                            myConnection.AbfrageAusfuehren(mySQL)
                         End If
                     Next
 
@@ -1425,10 +1425,10 @@ Module modSEPA
 
             ' The advice number written here ties the transaction and invoice rows to the PDF.
             mySQL = "UPDATE Transaktion SET AVIS_Kennung = '" & SqlWert(myAvis.Avisnummer) & "' WHERE Transaktions_Nr = '" & SqlWert(xTransaktionsnummer) & "'"
-            MyConnection.AbfageAusfuehren(mySQL)
+            MyConnection.AbfrageAusfuehren(mySQL)
 
             mySQL = "UPDATE Verwendungszweck SET AVIS_Kennung = '" & SqlWert(myAvis.Avisnummer) & "' WHERE Transaktions_Nr = '" & SqlWert(xTransaktionsnummer) & "'"
-            MyConnection.AbfageAusfuehren(mySQL)
+            MyConnection.AbfrageAusfuehren(mySQL)
 
             Return myAvis.Avisnummer
         Catch ex As Exception
