@@ -306,7 +306,7 @@ Public Class SepaTests
     Public Sub LayoutDecidesHowManyInvoicesFitTheRemittanceText()
         NewDatabase(False)
         Order("Z1", "LS", 1, 1, {"A4", 40, 5, Ok, 4}, {"A5", 50, 5, Ok, 5}, {"B2", 20, 5, Ok, 2}, {"B3", 30, 5, Ok, 3})
-        Dim vz = Function(nr As String) CStr(CallModule("GetVerwendugnszweckByTxID", nr, "LS", "M1"))
+        Dim vz = Function(nr As String) CStr(CallModule("GetVerwendungszweckByTxID", nr, "LS", "M1"))
         Assert.Equal("RA4-1 10.00/RA4-2 10.00/RA4-3 10.00/RA4-4 10.00/", vz("A4"))
         ' A name that a file name cannot hold as it is.
         Exec(Conn(), "UPDATE Transaktion SET tr_Name = @p1 WHERE Transaktions_Nr = @p2", "Meyer/Partner", "A5")

@@ -130,7 +130,7 @@ Module modSEPA
                             ' The remittance text may instead be an advice number. The MsgId is
                             ' passed so the advice PDF lands in this message's folder, which means
                             ' the message has to exist before this call.
-                            myDrctDbtTxInf.RmtInf.Ustrd = GetVerwendugnszweckByTxID(NINS(tRow("Transaktions_Nr")), NINS(tRow("Art")), myLastschrift.GrpHdr.MsgId).Trim
+                            myDrctDbtTxInf.RmtInf.Ustrd = GetVerwendungszweckByTxID(NINS(tRow("Transaktions_Nr")), NINS(tRow("Art")), myLastschrift.GrpHdr.MsgId).Trim
                             myPmtInf.DrctDbtTxInf.Add(myDrctDbtTxInf)
 
                             ' The message is added to the list once, when it is opened. Blocks and
@@ -182,7 +182,7 @@ Module modSEPA
 
                             myDrctDbtTxInf.DbtrAgt.BIC = NINS(tRow("tr_BIC")).Trim
 
-                            myDrctDbtTxInf.RmtInf.Ustrd = GetVerwendugnszweckByTxID(NINS(tRow("Transaktions_Nr")), NINS(tRow("Art")), myLastschrift.GrpHdr.MsgId).Trim
+                            myDrctDbtTxInf.RmtInf.Ustrd = GetVerwendungszweckByTxID(NINS(tRow("Transaktions_Nr")), NINS(tRow("Art")), myLastschrift.GrpHdr.MsgId).Trim
                             myPmtInf.DrctDbtTxInf.Add(myDrctDbtTxInf)
 
                             myLastschriften.Add(myLastschrift)
@@ -234,7 +234,7 @@ Module modSEPA
 
                                 myDrctDbtTxInf.DbtrAgt.BIC = NINS(tRow("tr_BIC")).Trim
 
-                                myDrctDbtTxInf.RmtInf.Ustrd = GetVerwendugnszweckByTxID(NINS(tRow("Transaktions_Nr")), NINS(tRow("Art")), myLastschrift.GrpHdr.MsgId).Trim
+                                myDrctDbtTxInf.RmtInf.Ustrd = GetVerwendungszweckByTxID(NINS(tRow("Transaktions_Nr")), NINS(tRow("Art")), myLastschrift.GrpHdr.MsgId).Trim
                                 myPmtInf.DrctDbtTxInf.Add(myDrctDbtTxInf)
 
                                 'Merker hochsetzen
@@ -259,7 +259,7 @@ Module modSEPA
 
                                 myDrctDbtTxInf.DbtrAgt.BIC = NINS(tRow("tr_BIC")).Trim
 
-                                myDrctDbtTxInf.RmtInf.Ustrd = GetVerwendugnszweckByTxID(NINS(tRow("Transaktions_Nr")), NINS(tRow("Art")), myLastschrift.GrpHdr.MsgId).Trim
+                                myDrctDbtTxInf.RmtInf.Ustrd = GetVerwendungszweckByTxID(NINS(tRow("Transaktions_Nr")), NINS(tRow("Art")), myLastschrift.GrpHdr.MsgId).Trim
                                 myPmtInf.DrctDbtTxInf.Add(myDrctDbtTxInf)
                             End If
                         End If
@@ -486,7 +486,7 @@ Module modSEPA
 
                             myDrctDbtTxInf.CdtrAgt.BIC = NINS(tRow("tr_BIC")).Trim
 
-                            myDrctDbtTxInf.RmtInf.Ustrd = GetVerwendugnszweckByTxID(NINS(tRow("Transaktions_Nr")), NINS(tRow("Art")), myÜberweisung.GrpHdr.MsgId).Trim
+                            myDrctDbtTxInf.RmtInf.Ustrd = GetVerwendungszweckByTxID(NINS(tRow("Transaktions_Nr")), NINS(tRow("Art")), myÜberweisung.GrpHdr.MsgId).Trim
                             myPmtInf.CdtTrfTxInf.Add(myDrctDbtTxInf)
 
                             myÜberweisungen.Add(myÜberweisung)
@@ -527,7 +527,7 @@ Module modSEPA
 
                             myDrctDbtTxInf.CdtrAgt.BIC = NINS(tRow("tr_BIC")).Trim
 
-                            myDrctDbtTxInf.RmtInf.Ustrd = GetVerwendugnszweckByTxID(NINS(tRow("Transaktions_Nr")), NINS(tRow("Art")), myÜberweisung.GrpHdr.MsgId).Trim
+                            myDrctDbtTxInf.RmtInf.Ustrd = GetVerwendungszweckByTxID(NINS(tRow("Transaktions_Nr")), NINS(tRow("Art")), myÜberweisung.GrpHdr.MsgId).Trim
                             myPmtInf.CdtTrfTxInf.Add(myDrctDbtTxInf)
 
                             myÜberweisungen.Add(myÜberweisung)
@@ -568,7 +568,7 @@ Module modSEPA
 
                                 myDrctDbtTxInf.CdtrAgt.BIC = NINS(tRow("tr_BIC")).Trim
 
-                                myDrctDbtTxInf.RmtInf.Ustrd = GetVerwendugnszweckByTxID(NINS(tRow("Transaktions_Nr")), NINS(tRow("Art")), myÜberweisung.GrpHdr.MsgId).Trim
+                                myDrctDbtTxInf.RmtInf.Ustrd = GetVerwendungszweckByTxID(NINS(tRow("Transaktions_Nr")), NINS(tRow("Art")), myÜberweisung.GrpHdr.MsgId).Trim
                                 myPmtInf.CdtTrfTxInf.Add(myDrctDbtTxInf)
 
                                 'Merker hochsetzen
@@ -587,7 +587,7 @@ Module modSEPA
 
                                 myDrctDbtTxInf.CdtrAgt.BIC = NINS(tRow("tr_BIC")).Trim
 
-                                myDrctDbtTxInf.RmtInf.Ustrd = GetVerwendugnszweckByTxID(NINS(tRow("Transaktions_Nr")), NINS(tRow("Art")), myÜberweisung.GrpHdr.MsgId).Trim
+                                myDrctDbtTxInf.RmtInf.Ustrd = GetVerwendungszweckByTxID(NINS(tRow("Transaktions_Nr")), NINS(tRow("Art")), myÜberweisung.GrpHdr.MsgId).Trim
                                 myPmtInf.CdtTrfTxInf.Add(myDrctDbtTxInf)
                             End If
                         End If
@@ -699,7 +699,7 @@ Module modSEPA
     ''' <summary>
     ''' Adds the six columns by name. It is called from dtMail_Row whenever the table has no rows.
     ''' </summary>
-    Private Sub dtMail_Inital()
+    Private Sub dtMail_Initial()
         Try
             dtMail.Clear()
             dtMail.Columns.Add("Transaktions_Nr")
@@ -725,7 +725,7 @@ Module modSEPA
             tIndex -= 1
             Dim myRow As DataRow
             If dtMail.Rows.Count = 0 Then
-                dtMail_Inital()
+                dtMail_Initial()
             End If
             If tIndex >= 0 And tIndex < dtMail.Rows.Count And dtMail.Rows.Count > 0 Then
                 myRow = dtMail.Rows(tIndex)
@@ -1018,7 +1018,7 @@ Module modSEPA
     ''' go into it. When the invoices do not fit, or the program name starts with 1, an advice PDF
     ''' is made and its number is returned instead. An exception returns whatever was built so far.
     ''' </summary>
-    Private Function GetVerwendugnszweckByTxID(ByVal Transaktionsnummer As String, ByVal xTyp As String, ByVal MsgID As String) As String
+    Private Function GetVerwendungszweckByTxID(ByVal Transaktionsnummer As String, ByVal xTyp As String, ByVal MsgID As String) As String
         Dim mySQL As String = String.Empty
         Dim myTable As New DataTable
         Dim myVerwendungszweck As String = String.Empty
