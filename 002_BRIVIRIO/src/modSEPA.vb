@@ -855,12 +855,12 @@ Module modSEPA
                 End If
             End If
 
-            dBF.Add("Datum", Now, 4)
-            dBF.Add("UserID", NINI(dtEmp.Rows.Item(0).Item("MitarbeiterID")), 2)
+            dBF.Add("Datum", Now, SELDARIO_Database4.DBFieldArray.DatenTyp.Datum)
+            dBF.Add("UserID", NINI(dtEmp.Rows.Item(0).Item("MitarbeiterID")), SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
             dBF.Add("kategorie", "Gesendet")
-            dBF.Add("Assigned", 1, 2)
-            dBF.Add("public1", 0, 2)
-            dBF.Add("geloescht", 0, 2)
+            dBF.Add("Assigned", 1, SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
+            dBF.Add("public1", 0, SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
+            dBF.Add("geloescht", 0, SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
 
             Select Case NINS(dtMail.Rows.Item(iTindex).Item("Typ"))
                 Case "LS"
@@ -890,14 +890,14 @@ Module modSEPA
             dBF.Add("Absender", NINS(dtEmp.Rows.Item(0).Item("EMailAdresse")))
 
 
-            dBF.Add("HatAnhang", 1, 2)
-            dBF.Add("status1", 0, 2)
-            dBF.Add("prioritaet", 0, 2)
-            dBF.Add("Empfangsbestaetigung", 0, 2)
-            dBF.Add("ausgangsaccountID", NINI(dtEmp.Rows.Item(0).Item("AusgangsAccountID")), 2)
+            dBF.Add("HatAnhang", 1, SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
+            dBF.Add("status1", 0, SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
+            dBF.Add("prioritaet", 0, SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
+            dBF.Add("Empfangsbestaetigung", 0, SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
+            dBF.Add("ausgangsaccountID", NINI(dtEmp.Rows.Item(0).Item("AusgangsAccountID")), SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
 
             If EMailAutoID = False Then
-                strSQL = dBF.CreateQuery(2, 1, "CRM_EMail", "", "ID")
+                strSQL = dBF.CreateQuery(SELDARIO_Database4.DBFields.QueryType.INSERT, EnumConnectionType.SQLServer, "CRM_EMail", "", "ID")
                 ' Reads the new ID out of the generated insert text, taking the part after the
                 ' last ", " up to the last ")". A statement ending in ", 4711)" gives 4711. This
                 ' works only while the ID is the last value of the insert.
@@ -905,7 +905,7 @@ Module modSEPA
                 strLastID = strLastID.Substring(0, strLastID.LastIndexOf(")"))
                 DBExecute(CRMConn, strSQL)
             Else
-                strSQL = dBF.CreateQuery(2, 1, "CRM_EMail", "", "")
+                strSQL = dBF.CreateQuery(SELDARIO_Database4.DBFields.QueryType.INSERT, EnumConnectionType.SQLServer, "CRM_EMail", "", "")
                 ' SCOPE_IDENTITY returns the identity created in the same batch, so it has to run
                 ' in the same command as the insert.
                 strSQL &= "; SELECT SCOPE_IDENTITY()"
@@ -916,19 +916,19 @@ Module modSEPA
             ' A recipient row is written only when abbruch is False. The attachment row below is
             ' written in both cases.
             If abbruch = False Then
-                dBF.Add("ID", NINI(strLastID), 2)
-                dBF.Add("geloescht", 0, 2)
+                dBF.Add("ID", NINI(strLastID), SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
+                dBF.Add("geloescht", 0, SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
                 dBF.Add("Adresse", NINS(dtAbs.Rows.Item(0).Item("EMail")))
-                dBF.Add("Versandart", 0, 2)
-                strSQL = dBF.CreateQuery(2, 1, "CRM_EMail_Empfaenger", "", "")
+                dBF.Add("Versandart", 0, SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
+                strSQL = dBF.CreateQuery(SELDARIO_Database4.DBFields.QueryType.INSERT, EnumConnectionType.SQLServer, "CRM_EMail_Empfaenger", "", "")
                 DBExecute(CRMConn, strSQL)
                 dBF.Clear()
             End If
 
-            dBF.Add("ID", NINI(strLastID), 2)
-            dBF.Add("geloescht", 0, 2)
+            dBF.Add("ID", NINI(strLastID), SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
+            dBF.Add("geloescht", 0, SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
             dBF.Add("DateiPfad", NINS(dtMail.Rows.Item(iTindex).Item("AVIS_Pfad")))
-            strSQL = dBF.CreateQuery(2, 1, "CRM_EMail_Anhaenge", "", "")
+            strSQL = dBF.CreateQuery(SELDARIO_Database4.DBFields.QueryType.INSERT, EnumConnectionType.SQLServer, "CRM_EMail_Anhaenge", "", "")
             DBExecute(CRMConn, strSQL)
             dBF.Clear()
 
