@@ -16,7 +16,6 @@ Module modSEPA
         Dim bSeq As clSEPA.clPmtTpInfLS.enSeqTp
         Dim bFirma As Integer
         Dim bZD_Nr As String
-        Dim bTr_Nr As String
         Dim verlauf As New frmVerlauf
 
         Dim myLastschrift As New clSEPA.clLastschrift
@@ -58,7 +57,6 @@ Module modSEPA
             bfällig = Now.Date.AddDays(-30)
             bSeq = clSEPA.clPmtTpInfLS.enSeqTp.RCUR
             first = True
-            bTr_Nr = ""
 
             myLastschrift = New clSEPA.clLastschrift
             myPmtInf = New clSEPA.clPmtInfLS
@@ -81,11 +79,9 @@ Module modSEPA
                         verlauf.einlesen("Lese ein: Lastschrift " & NINS(tRow("Zahlungsdaten_Nr")))
 
                         If first = True Then
-                            ' VB names are not case-sensitive, so First is the same variable as
-                            ' first.
-                            First = False
+                            first = False
 
-                            myLastschrift = New clSEPA.clLastschrift(CInt(NINI(tRow("Firma"))))
+                            myLastschrift = New clSEPA.clLastschrift(NINI(tRow("Firma")))
                             myLastschrift.GrpHdr.InitgPtyNm = NINS(tRow("Auftraggeber_Name"))
 
                             myPmtInf = New clSEPA.clPmtInfLS
@@ -143,7 +139,7 @@ Module modSEPA
                             bfällig = NINT(tRow("Ausfuehrungsdatum"))
                             bSeq = CType(NINI(tRow("LS_Art")), clSEPA.clPmtTpInfLS.enSeqTp)
                         ElseIf bFirma <> NINI(tRow("Firma")) Then
-                            myLastschrift = New clSEPA.clLastschrift(CInt(NINI(tRow("Firma"))))
+                            myLastschrift = New clSEPA.clLastschrift(NINI(tRow("Firma")))
                             myLastschrift.GrpHdr.InitgPtyNm = NINS(tRow("Auftraggeber_Name"))
 
                             myPmtInf = New clSEPA.clPmtInfLS
@@ -396,7 +392,6 @@ Module modSEPA
         ' Merker für Control-Break
         Dim first As Boolean
         Dim bfällig As Date
-        Dim bSeq As clSEPA.clPmtTpInfLS.enSeqTp
         Dim bFirma As Integer
         Dim bZD_Nr As String
         Dim verlauf As New frmVerlauf
@@ -427,7 +422,6 @@ Module modSEPA
             bFirma = -1
             bZD_Nr = String.Empty
             bfällig = Now.Date.AddDays(-30)
-            bSeq = clSEPA.clPmtTpInfLS.enSeqTp.RCUR
             first = True
 
             myÜberweisung = New clSEPA.clÜberweisung
@@ -537,8 +531,7 @@ Module modSEPA
                             bZD_Nr = NINS(tRow("Zahlungsdaten_Nr"))
                             bfällig = NINT(tRow("Ausfuehrungsdatum"))
                         Else ' bFirma = NINI(tRow("Firma")) //Firma und Datensammlung ist identisch
-                            ' A block changes only on collection number or execution date; bSeq
-                            ' plays no part in this comparison.
+                            ' A block changes only on collection number or execution date.
                             If bZD_Nr <> NINS(tRow("Zahlungsdaten_Nr")) Or bfällig <> NINT(tRow("Ausfuehrungsdatum")) Then
                                 myPmtInf = New clSEPA.clPmtInfÜW
                                 myPmtInf.Zahlungsdaten_Nr = NINS(tRow("Zahlungsdaten_Nr"))
@@ -991,7 +984,6 @@ Module modSEPA
     ''' Rejects Nothing and anything shorter than 6 characters before the pattern check.
     ''' </summary>
     Public Function CheckValidMailAddressB(ByVal MailAddy As String) As Boolean
-        Dim regMail As System.Text.RegularExpressions.Regex
         Dim strRegex As String
         Try
             If MailAddy Is Nothing Then
@@ -1002,7 +994,6 @@ Module modSEPA
             End If
 
             strRegex = "^[a-zA-Z0-9][\w\.-]*[a-zA-Z0-9]@[a-zA-Z0-9][\w\.-]*[a-zA-Z0-9]\.[a-zA-Z][a-zA-Z\.]*[a-zA-Z]$"
-            regMail = New System.Text.RegularExpressions.Regex(strRegex)
             If (System.Text.RegularExpressions.Regex.Match(MailAddy, strRegex).Success) Then
                 Return True
             End If
@@ -1154,8 +1145,6 @@ Module modSEPA
             ' Avisobjekt
             Dim myAvis As New clSEPA.clZahlungsavis
 
-            Dim MsgPath As String
-            Dim BatchBooking As String = String.Empty
             Dim SpeicherPfad As String
 
             Dim myRow As DataRow
@@ -1276,8 +1265,6 @@ Module modSEPA
             ' fresh one with header and address.
             pagAvis = New Gnostice.PDFOne.PDFPage(Drawing.Printing.PaperKind.A4)
 
-            MsgPath = String.Empty
-
             ' ----------------------------------------------------
             ' LKS = Lastschrift / Gutschrift
             ' Generierung Anschluss 1
@@ -1317,8 +1304,6 @@ Module modSEPA
 
             pagAvis.WriteText("Sehr geehrte Damen und Herren,", New Gnostice.PDFOne.PDFFont(Gnostice.PDFOne.StdType1Font.Helvetica, 12), lCorner, 4.0)
 
-            ' The advice number also ends the file name.
-            BatchBooking = myAvis.Avisnummer
             Select Case xTyp
                 Case "LS"
                     pagAvis.WriteText("mit dem Einzug , Avisnummer: " & myAvis.Avisnummer & ", ziehen wir folgende", New Gnostice.PDFOne.PDFFont(Gnostice.PDFOne.StdType1Font.Helvetica, 12), lCorner, 4.4)
@@ -1404,7 +1389,7 @@ Module modSEPA
                                    MsgId & _
                                    "\AVIS_" & myAvis.Empfänger_KdNr & "_" & _
                                    String.Join("_", myAvis.Empfänger_Name.Split(IO.Path.GetInvalidFileNameChars)) & "_" & _
-                                   BatchBooking & ".pdf")
+                                   myAvis.Avisnummer & ".pdf")
                     pdAvis.Save(SpeicherPfad)
                 Case "UW"
                     ' Ueberweisung Speicherpfad
@@ -1415,7 +1400,7 @@ Module modSEPA
                                    MsgId & _
                                    "\AVIS_" & myAvis.Empfänger_KdNr & "_" & _
                                    String.Join("_", myAvis.Empfänger_Name.Split(IO.Path.GetInvalidFileNameChars)) & "_" & _
-                                   BatchBooking & ".pdf")
+                                   myAvis.Avisnummer & ".pdf")
                     pdAvis.Save(SpeicherPfad)
             End Select
 
@@ -1507,8 +1492,6 @@ Module modSEPA
             Dim measureGraphic As Graphics = Graphics.FromImage(bmp)
 
             Dim myLine As New DevExpress.XtraPrinting.LineBrick
-
-            Dim myString As String = String.Empty
 
             Dim brick As New DevExpress.XtraPrinting.TextBrick
             brick.Text = "Protokoll der Erzeugten Dateien"
