@@ -398,7 +398,7 @@ Module modSEPA
 
         Dim myÜberweisung As New clSEPA.clÜberweisung
         Dim myPmtInf As New clSEPA.clPmtInfÜW
-        Dim myDrctDbtTxInf As New clSEPA.clCdtTrfTxInf
+        Dim myCdtTrfTxInf As New clSEPA.clCdtTrfTxInf
 
         Try
             ' SQL about Kontobewegungen
@@ -426,7 +426,7 @@ Module modSEPA
 
             myÜberweisung = New clSEPA.clÜberweisung
             myPmtInf = New clSEPA.clPmtInfÜW
-            myDrctDbtTxInf = New clSEPA.clCdtTrfTxInf
+            myCdtTrfTxInf = New clSEPA.clCdtTrfTxInf
             verlauf = New frmVerlauf
 
             ' SQL about Kontobewegungen ausführen
@@ -469,19 +469,19 @@ Module modSEPA
 
                             myÜberweisung.PmtInf.Add(myPmtInf)
 
-                            myDrctDbtTxInf = New clSEPA.clCdtTrfTxInf
-                            myDrctDbtTxInf.Amt.InstdAmt = NIND(tRow("Betrag"))
-                            myDrctDbtTxInf.Cdtr.Nm = NINS(tRow("tr_Name")).Trim
-                            myDrctDbtTxInf.Cdtr.Pstladr.AdrLine1 = NINS(tRow("tr_Strasse")).Trim
-                            myDrctDbtTxInf.Cdtr.Pstladr.AdrLine2 = NINS(tRow("tr_PLZ_Ort")).Trim
-                            myDrctDbtTxInf.Cdtr.Pstladr.Ctry = NINS(tRow("tr_Land_Kurz")).Trim
+                            myCdtTrfTxInf = New clSEPA.clCdtTrfTxInf
+                            myCdtTrfTxInf.Amt.InstdAmt = NIND(tRow("Betrag"))
+                            myCdtTrfTxInf.Cdtr.Nm = NINS(tRow("tr_Name")).Trim
+                            myCdtTrfTxInf.Cdtr.Pstladr.AdrLine1 = NINS(tRow("tr_Strasse")).Trim
+                            myCdtTrfTxInf.Cdtr.Pstladr.AdrLine2 = NINS(tRow("tr_PLZ_Ort")).Trim
+                            myCdtTrfTxInf.Cdtr.Pstladr.Ctry = NINS(tRow("tr_Land_Kurz")).Trim
 
-                            myDrctDbtTxInf.CdtrAcct.IBAN = NINS(tRow("tr_IBAN")).Trim
+                            myCdtTrfTxInf.CdtrAcct.IBAN = NINS(tRow("tr_IBAN")).Trim
 
-                            myDrctDbtTxInf.CdtrAgt.BIC = NINS(tRow("tr_BIC")).Trim
+                            myCdtTrfTxInf.CdtrAgt.BIC = NINS(tRow("tr_BIC")).Trim
 
-                            myDrctDbtTxInf.RmtInf.Ustrd = GetVerwendungszweckByTxID(NINS(tRow("Transaktions_Nr")), NINS(tRow("Art")), myÜberweisung.GrpHdr.MsgId).Trim
-                            myPmtInf.CdtTrfTxInf.Add(myDrctDbtTxInf)
+                            myCdtTrfTxInf.RmtInf.Ustrd = GetVerwendungszweckByTxID(NINS(tRow("Transaktions_Nr")), NINS(tRow("Art")), myÜberweisung.GrpHdr.MsgId).Trim
+                            myPmtInf.CdtTrfTxInf.Add(myCdtTrfTxInf)
 
                             myÜberweisungen.Add(myÜberweisung)
 
@@ -510,19 +510,19 @@ Module modSEPA
 
                             myÜberweisung.PmtInf.Add(myPmtInf)
 
-                            myDrctDbtTxInf = New clSEPA.clCdtTrfTxInf
-                            myDrctDbtTxInf.Amt.InstdAmt = NIND(tRow("Betrag"))
-                            myDrctDbtTxInf.Cdtr.Nm = NINS(tRow("tr_Name")).Trim
-                            myDrctDbtTxInf.Cdtr.Pstladr.AdrLine1 = NINS(tRow("tr_Strasse")).Trim
-                            myDrctDbtTxInf.Cdtr.Pstladr.AdrLine2 = NINS(tRow("tr_PLZ_Ort")).Trim
-                            myDrctDbtTxInf.Cdtr.Pstladr.Ctry = NINS(tRow("tr_Land_Kurz")).Trim
+                            myCdtTrfTxInf = New clSEPA.clCdtTrfTxInf
+                            myCdtTrfTxInf.Amt.InstdAmt = NIND(tRow("Betrag"))
+                            myCdtTrfTxInf.Cdtr.Nm = NINS(tRow("tr_Name")).Trim
+                            myCdtTrfTxInf.Cdtr.Pstladr.AdrLine1 = NINS(tRow("tr_Strasse")).Trim
+                            myCdtTrfTxInf.Cdtr.Pstladr.AdrLine2 = NINS(tRow("tr_PLZ_Ort")).Trim
+                            myCdtTrfTxInf.Cdtr.Pstladr.Ctry = NINS(tRow("tr_Land_Kurz")).Trim
 
-                            myDrctDbtTxInf.CdtrAcct.IBAN = NINS(tRow("tr_IBAN")).Trim
+                            myCdtTrfTxInf.CdtrAcct.IBAN = NINS(tRow("tr_IBAN")).Trim
 
-                            myDrctDbtTxInf.CdtrAgt.BIC = NINS(tRow("tr_BIC")).Trim
+                            myCdtTrfTxInf.CdtrAgt.BIC = NINS(tRow("tr_BIC")).Trim
 
-                            myDrctDbtTxInf.RmtInf.Ustrd = GetVerwendungszweckByTxID(NINS(tRow("Transaktions_Nr")), NINS(tRow("Art")), myÜberweisung.GrpHdr.MsgId).Trim
-                            myPmtInf.CdtTrfTxInf.Add(myDrctDbtTxInf)
+                            myCdtTrfTxInf.RmtInf.Ustrd = GetVerwendungszweckByTxID(NINS(tRow("Transaktions_Nr")), NINS(tRow("Art")), myÜberweisung.GrpHdr.MsgId).Trim
+                            myPmtInf.CdtTrfTxInf.Add(myCdtTrfTxInf)
 
                             myÜberweisungen.Add(myÜberweisung)
 
@@ -550,42 +550,42 @@ Module modSEPA
 
                                 myÜberweisung.PmtInf.Add(myPmtInf)
 
-                                myDrctDbtTxInf = New clSEPA.clCdtTrfTxInf
-                                myDrctDbtTxInf.Amt.InstdAmt = NIND(tRow("Betrag"))
-                                myDrctDbtTxInf.Cdtr.Nm = NINS(tRow("tr_Name")).Trim
-                                myDrctDbtTxInf.Cdtr.Pstladr.AdrLine1 = NINS(tRow("tr_Strasse")).Trim
-                                myDrctDbtTxInf.Cdtr.Pstladr.AdrLine2 = NINS(tRow("tr_PLZ_Ort")).Trim
-                                myDrctDbtTxInf.Cdtr.Pstladr.Ctry = NINS(tRow("tr_Land_Kurz")).Trim
+                                myCdtTrfTxInf = New clSEPA.clCdtTrfTxInf
+                                myCdtTrfTxInf.Amt.InstdAmt = NIND(tRow("Betrag"))
+                                myCdtTrfTxInf.Cdtr.Nm = NINS(tRow("tr_Name")).Trim
+                                myCdtTrfTxInf.Cdtr.Pstladr.AdrLine1 = NINS(tRow("tr_Strasse")).Trim
+                                myCdtTrfTxInf.Cdtr.Pstladr.AdrLine2 = NINS(tRow("tr_PLZ_Ort")).Trim
+                                myCdtTrfTxInf.Cdtr.Pstladr.Ctry = NINS(tRow("tr_Land_Kurz")).Trim
 
-                                myDrctDbtTxInf.CdtrAcct.IBAN = NINS(tRow("tr_IBAN")).Trim
+                                myCdtTrfTxInf.CdtrAcct.IBAN = NINS(tRow("tr_IBAN")).Trim
 
-                                myDrctDbtTxInf.CdtrAgt.BIC = NINS(tRow("tr_BIC")).Trim
+                                myCdtTrfTxInf.CdtrAgt.BIC = NINS(tRow("tr_BIC")).Trim
 
-                                myDrctDbtTxInf.RmtInf.Ustrd = GetVerwendungszweckByTxID(NINS(tRow("Transaktions_Nr")), NINS(tRow("Art")), myÜberweisung.GrpHdr.MsgId).Trim
-                                myPmtInf.CdtTrfTxInf.Add(myDrctDbtTxInf)
+                                myCdtTrfTxInf.RmtInf.Ustrd = GetVerwendungszweckByTxID(NINS(tRow("Transaktions_Nr")), NINS(tRow("Art")), myÜberweisung.GrpHdr.MsgId).Trim
+                                myPmtInf.CdtTrfTxInf.Add(myCdtTrfTxInf)
 
                                 'Merker hochsetzen
                                 bFirma = NINI(tRow("Firma"))
                                 bZD_Nr = NINS(tRow("Zahlungsdaten_Nr"))
                                 bfällig = NINT(tRow("Ausfuehrungsdatum"))
                             Else
-                                myDrctDbtTxInf = New clSEPA.clCdtTrfTxInf
-                                myDrctDbtTxInf.Amt.InstdAmt = NIND(tRow("Betrag"))
-                                myDrctDbtTxInf.Cdtr.Nm = NINS(tRow("tr_Name")).Trim
-                                myDrctDbtTxInf.Cdtr.Pstladr.AdrLine1 = NINS(tRow("tr_Strasse")).Trim
-                                myDrctDbtTxInf.Cdtr.Pstladr.AdrLine2 = NINS(tRow("tr_PLZ_Ort")).Trim
-                                myDrctDbtTxInf.Cdtr.Pstladr.Ctry = NINS(tRow("tr_Land_Kurz")).Trim
+                                myCdtTrfTxInf = New clSEPA.clCdtTrfTxInf
+                                myCdtTrfTxInf.Amt.InstdAmt = NIND(tRow("Betrag"))
+                                myCdtTrfTxInf.Cdtr.Nm = NINS(tRow("tr_Name")).Trim
+                                myCdtTrfTxInf.Cdtr.Pstladr.AdrLine1 = NINS(tRow("tr_Strasse")).Trim
+                                myCdtTrfTxInf.Cdtr.Pstladr.AdrLine2 = NINS(tRow("tr_PLZ_Ort")).Trim
+                                myCdtTrfTxInf.Cdtr.Pstladr.Ctry = NINS(tRow("tr_Land_Kurz")).Trim
 
-                                myDrctDbtTxInf.CdtrAcct.IBAN = NINS(tRow("tr_IBAN")).Trim
+                                myCdtTrfTxInf.CdtrAcct.IBAN = NINS(tRow("tr_IBAN")).Trim
 
-                                myDrctDbtTxInf.CdtrAgt.BIC = NINS(tRow("tr_BIC")).Trim
+                                myCdtTrfTxInf.CdtrAgt.BIC = NINS(tRow("tr_BIC")).Trim
 
-                                myDrctDbtTxInf.RmtInf.Ustrd = GetVerwendungszweckByTxID(NINS(tRow("Transaktions_Nr")), NINS(tRow("Art")), myÜberweisung.GrpHdr.MsgId).Trim
-                                myPmtInf.CdtTrfTxInf.Add(myDrctDbtTxInf)
+                                myCdtTrfTxInf.RmtInf.Ustrd = GetVerwendungszweckByTxID(NINS(tRow("Transaktions_Nr")), NINS(tRow("Art")), myÜberweisung.GrpHdr.MsgId).Trim
+                                myPmtInf.CdtTrfTxInf.Add(myCdtTrfTxInf)
                             End If
                         End If
 
-                        Dim sql As String = "UPDATE Transaktion SET ETE_Nr = '" & SqlWert(myDrctDbtTxInf.PmtID.EndToEnd) & "' , PID_Nr = '" & SqlWert(myPmtInf.PmtInfId) & "' WHERE Transaktions_Nr = '" & SqlWert(NINS(tRow("Transaktions_Nr"))) & "'"
+                        Dim sql As String = "UPDATE Transaktion SET ETE_Nr = '" & SqlWert(myCdtTrfTxInf.PmtID.EndToEnd) & "' , PID_Nr = '" & SqlWert(myPmtInf.PmtInfId) & "' WHERE Transaktions_Nr = '" & SqlWert(NINS(tRow("Transaktions_Nr"))) & "'"
                         myConnection.AbfrageAusfuehren(sql)
                     Next
                 End If
@@ -781,25 +781,23 @@ Module modSEPA
                 Exit Sub
             End If
 
-            Dim dtAbs As DataTable
-            Dim dtEmp As DataTable
+            Dim dtAnsprechpartner As DataTable
+            Dim dtMailKonto As DataTable
             Dim dBF As New SELDARIO_Database4.DBFields
             Dim strSQL As String
             Dim strLastID As String
-            Dim strCRMMailAdresse As String
-            Dim iTindex As Integer
+            Dim iMailIndex As Integer
 
-            Dim abbruch As Boolean
+            Dim ohneEmpfaenger As Boolean
 
 
-            dtEmp = New DataTable
-            dtAbs = New DataTable
+            dtMailKonto = New DataTable
+            dtAnsprechpartner = New DataTable
 
             strSQL = ""
             strLastID = ""
-            strCRMMailAdresse = ""
 
-            abbruch = False
+            ohneEmpfaenger = False
 
             If IsNothing(CRMConn) = True Then
                 Exit Sub
@@ -817,7 +815,7 @@ Module modSEPA
 
             For iB As Integer = 0 To dtMail.Rows.Count - 1
                 If dtMail.Rows.Item(iB).Item("AVIS_Pfad") = AVIS_Pfad Then
-                    iTindex = iB
+                    iMailIndex = iB
                     Exit For
                 End If
             Next
@@ -825,8 +823,8 @@ Module modSEPA
             ' CRMMailKonto goes into the query without quotes, so it must hold a numeric
             ' EingangsAccountID.
             strSQL = "SELECT AusgangsAccountID, MitarbeiterID, VollName, EMailAdresse FROM CRM_EMail_Eingangsserver WHERE EingangsAccountID = " & CRMMailKonto
-            DBRead(CRMConn, dtEmp, strSQL)
-            If IsNothing(dtEmp) = True OrElse dtEmp.Rows.Count = 0 Then
+            DBRead(CRMConn, dtMailKonto, strSQL)
+            If IsNothing(dtMailKonto) = True OrElse dtMailKonto.Rows.Count = 0 Then
                 Exit Sub
             End If
 
@@ -834,60 +832,60 @@ Module modSEPA
             ' active. Only the first row is used.
             strSQL = "SELECT Ansprechpartner.EMail, Adressenstamm.Name1 " & _
                      "FROM Ansprechpartner LEFT JOIN Adressenstamm ON Ansprechpartner.Kundennummer = Adressenstamm.Kunden_Nr " & _
-                     "WHERE Kundennummer = '" & SqlWert(NINS(dtMail.Rows.Item(iTindex).Item("tr_Kundennummer"))) & "' " & _
+                     "WHERE Kundennummer = '" & SqlWert(NINS(dtMail.Rows.Item(iMailIndex).Item("tr_Kundennummer"))) & "' " & _
                      "AND (NOT Inaktiv = 1 OR Inaktiv IS NULL)"
-            DBRead(CRMConn, dtAbs, strSQL)
-            If IsNothing(dtAbs) = True OrElse dtAbs.Rows.Count <= 0 Then
-                abbruch = True
+            DBRead(CRMConn, dtAnsprechpartner, strSQL)
+            If IsNothing(dtAnsprechpartner) = True OrElse dtAnsprechpartner.Rows.Count <= 0 Then
+                ohneEmpfaenger = True
             Else
-                ' abbruch marks a mail without a usable recipient: no contact, an empty address,
-                ' or an address that fails CheckValidMailAddressB. The mail is still stored, but
-                ' with no recipient row and with status1 left at 0.
-                If NINS(dtAbs.Rows.Item(0).Item("EMail")).Trim.Length <= 0 OrElse CheckValidMailAddressB(NINS(dtAbs.Rows.Item(0).Item("EMail")).Trim) = False Then
-                    abbruch = True
+                ' A mail without a usable recipient: no contact, an empty address, or an address
+                ' that fails CheckValidMailAddressB. The mail is still stored, but with no recipient
+                ' row and with status1 left at 0.
+                If NINS(dtAnsprechpartner.Rows.Item(0).Item("EMail")).Trim.Length <= 0 OrElse CheckValidMailAddressB(NINS(dtAnsprechpartner.Rows.Item(0).Item("EMail")).Trim) = False Then
+                    ohneEmpfaenger = True
                 End If
             End If
 
             dBF.Add("Datum", Now, SELDARIO_Database4.DBFieldArray.DatenTyp.Datum)
-            dBF.Add("UserID", NINI(dtEmp.Rows.Item(0).Item("MitarbeiterID")), SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
+            dBF.Add("UserID", NINI(dtMailKonto.Rows.Item(0).Item("MitarbeiterID")), SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
             dBF.Add("kategorie", "Gesendet")
             dBF.Add("Assigned", 1, SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
             dBF.Add("public1", 0, SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
             dBF.Add("geloescht", 0, SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
 
-            Select Case NINS(dtMail.Rows.Item(iTindex).Item("Typ"))
+            Select Case NINS(dtMail.Rows.Item(iMailIndex).Item("Typ"))
                 Case "LS"
-                    If abbruch = False Then
-                        dBF.Add("betreff", "Einzugsavis: " & NINS(dtMail.Rows.Item(iTindex).Item("AVIS_Kennung")))
+                    If ohneEmpfaenger = False Then
+                        dBF.Add("betreff", "Einzugsavis: " & NINS(dtMail.Rows.Item(iMailIndex).Item("AVIS_Kennung")))
                     Else
                         ' Without a recipient, the subject also carries the customer number and,
                         ' when present, Name1 from Adressenstamm.
-                        If IsNothing(dtAbs) = False AndAlso dtAbs.Rows.Count > 0 AndAlso NINS(dtAbs.Rows.Item(0).Item("Name1")).Trim.Length > 0 Then
-                            dBF.Add("betreff", "Einzugsavis: " & NINS(dtMail.Rows.Item(iTindex).Item("AVIS_Kennung")) & " - " & NINS(dtMail.Rows.Item(iTindex).Item("tr_Kundennummer")) & " " & NINS(dtAbs.Rows.Item(0).Item("Name1")))
+                        If IsNothing(dtAnsprechpartner) = False AndAlso dtAnsprechpartner.Rows.Count > 0 AndAlso NINS(dtAnsprechpartner.Rows.Item(0).Item("Name1")).Trim.Length > 0 Then
+                            dBF.Add("betreff", "Einzugsavis: " & NINS(dtMail.Rows.Item(iMailIndex).Item("AVIS_Kennung")) & " - " & NINS(dtMail.Rows.Item(iMailIndex).Item("tr_Kundennummer")) & " " & NINS(dtAnsprechpartner.Rows.Item(0).Item("Name1")))
                         Else
-                            dBF.Add("betreff", "Einzugsavis: " & NINS(dtMail.Rows.Item(iTindex).Item("AVIS_Kennung")) & " - " & NINS(dtMail.Rows.Item(iTindex).Item("tr_Kundennummer")))
+                            dBF.Add("betreff", "Einzugsavis: " & NINS(dtMail.Rows.Item(iMailIndex).Item("AVIS_Kennung")) & " - " & NINS(dtMail.Rows.Item(iMailIndex).Item("tr_Kundennummer")))
                         End If
                     End If
                 Case "UW"
-                    If abbruch = False Then
-                        dBF.Add("betreff", "Zahlungsavis: " & NINS(dtMail.Rows.Item(iTindex).Item("AVIS_Kennung")))
+                    If ohneEmpfaenger = False Then
+                        dBF.Add("betreff", "Zahlungsavis: " & NINS(dtMail.Rows.Item(iMailIndex).Item("AVIS_Kennung")))
                     Else
-                        If IsNothing(dtAbs) = False AndAlso dtAbs.Rows.Count > 0 AndAlso NINS(dtAbs.Rows.Item(0).Item("Name1")).Trim.Length > 0 Then
-                            dBF.Add("betreff", "Zahlungsavis: " & NINS(dtMail.Rows.Item(iTindex).Item("AVIS_Kennung")) & " - " & NINS(dtMail.Rows.Item(iTindex).Item("tr_Kundennummer")) & " " & NINS(dtAbs.Rows.Item(0).Item("Name1")))
+                        If IsNothing(dtAnsprechpartner) = False AndAlso dtAnsprechpartner.Rows.Count > 0 AndAlso NINS(dtAnsprechpartner.Rows.Item(0).Item("Name1")).Trim.Length > 0 Then
+                            dBF.Add("betreff", "Zahlungsavis: " & NINS(dtMail.Rows.Item(iMailIndex).Item("AVIS_Kennung")) & " - " & NINS(dtMail.Rows.Item(iMailIndex).Item("tr_Kundennummer")) & " " & NINS(dtAnsprechpartner.Rows.Item(0).Item("Name1")))
                         Else
-                            dBF.Add("betreff", "Zahlungsavis: " & NINS(dtMail.Rows.Item(iTindex).Item("AVIS_Kennung")) & " - " & NINS(dtMail.Rows.Item(iTindex).Item("tr_Kundennummer")))
+                            dBF.Add("betreff", "Zahlungsavis: " & NINS(dtMail.Rows.Item(iMailIndex).Item("AVIS_Kennung")) & " - " & NINS(dtMail.Rows.Item(iMailIndex).Item("tr_Kundennummer")))
                         End If
                     End If
             End Select
-            dBF.Add("HTMLCode1", CRM_Email_HTMLCode1(NINS(dtMail.Rows.Item(iTindex).Item("Typ")), dtMail.Rows.Item(iTindex).Item("AVIS_Kennung"), NINS(dtEmp.Rows.Item(0).Item("VollName"))))
-            dBF.Add("Absender", NINS(dtEmp.Rows.Item(0).Item("EMailAdresse")))
+            dBF.Add("HTMLCode1", CRM_Email_HTMLCode1(NINS(dtMail.Rows.Item(iMailIndex).Item("Typ")), dtMail.Rows.Item(iMailIndex).Item("AVIS_Kennung"), NINS(dtMailKonto.Rows.Item(0).Item("VollName"))))
+            dBF.Add("Absender", NINS(dtMailKonto.Rows.Item(0).Item("EMailAdresse")))
 
 
             dBF.Add("HatAnhang", 1, SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
             dBF.Add("status1", 0, SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
             dBF.Add("prioritaet", 0, SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
             dBF.Add("Empfangsbestaetigung", 0, SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
-            dBF.Add("ausgangsaccountID", NINI(dtEmp.Rows.Item(0).Item("AusgangsAccountID")), SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
+            dBF.Add("ausgangsaccountID", NINI(dtMailKonto.Rows.Item(0).Item("AusgangsAccountID")), SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
 
             If EMailAutoID = False Then
                 strSQL = dBF.CreateQuery(SELDARIO_Database4.DBFields.QueryType.INSERT, EnumConnectionType.SQLServer, "CRM_EMail", "", "ID")
@@ -906,12 +904,12 @@ Module modSEPA
             End If
             dBF.Clear()
 
-            ' A recipient row is written only when abbruch is False. The attachment row below is
-            ' written in both cases.
-            If abbruch = False Then
+            ' A recipient row is written only for a mail with a recipient. The attachment row
+            ' below is written in both cases.
+            If ohneEmpfaenger = False Then
                 dBF.Add("ID", NINI(strLastID), SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
                 dBF.Add("geloescht", 0, SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
-                dBF.Add("Adresse", NINS(dtAbs.Rows.Item(0).Item("EMail")))
+                dBF.Add("Adresse", NINS(dtAnsprechpartner.Rows.Item(0).Item("EMail")))
                 dBF.Add("Versandart", 0, SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
                 strSQL = dBF.CreateQuery(SELDARIO_Database4.DBFields.QueryType.INSERT, EnumConnectionType.SQLServer, "CRM_EMail_Empfaenger", "", "")
                 DBExecute(CRMConn, strSQL)
@@ -920,12 +918,12 @@ Module modSEPA
 
             dBF.Add("ID", NINI(strLastID), SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
             dBF.Add("geloescht", 0, SELDARIO_Database4.DBFieldArray.DatenTyp.ZahlINT)
-            dBF.Add("DateiPfad", NINS(dtMail.Rows.Item(iTindex).Item("AVIS_Pfad")))
+            dBF.Add("DateiPfad", NINS(dtMail.Rows.Item(iMailIndex).Item("AVIS_Pfad")))
             strSQL = dBF.CreateQuery(SELDARIO_Database4.DBFields.QueryType.INSERT, EnumConnectionType.SQLServer, "CRM_EMail_Anhaenge", "", "")
             DBExecute(CRMConn, strSQL)
             dBF.Clear()
 
-            If abbruch = False Then
+            If ohneEmpfaenger = False Then
                 ' status1 becomes 2 only for mails that have a recipient.
                 DBExecute(CRMConn, "UPDATE crm_email SET status1 = 2 WHERE ID = " & NINI(strLastID))
             Else
@@ -1041,35 +1039,35 @@ Module modSEPA
             ' With no LayoutVZ row, the limit stays 0 and no field flag is set, so any transaction
             ' with invoice rows gets an advice.
             If (myTable Is Nothing = False) AndAlso myTable.Rows.Count > 0 Then
-                Dim iDummyPosition As Integer
+                Dim iPositionsbreite As Integer
 
-                iDummyPosition = 0
+                iPositionsbreite = 0
 
                 If NINB(myTable.Rows.Item(0).Item("RechnungsnummerInVz")) = True Then
-                    iDummyPosition = iDummyPosition + 19
+                    iPositionsbreite = iPositionsbreite + 19
                     iRechnungsnummer = True
                 End If
                 If NINB(myTable.Rows.Item(0).Item("KundennummerInVz")) = True Then
-                    iDummyPosition = iDummyPosition + 8
+                    iPositionsbreite = iPositionsbreite + 8
                     vKundennummer = True
                 End If
                 If NINB(myTable.Rows.Item(0).Item("Brutto_BetragInVZ")) = True Then
-                    iDummyPosition = iDummyPosition + 13
+                    iPositionsbreite = iPositionsbreite + 13
                     iBruttoBetrag = True
                 End If
                 If NINB(myTable.Rows.Item(0).Item("Skonto_BetragInVZ")) = True Then
-                    iDummyPosition = iDummyPosition + 13
+                    iPositionsbreite = iPositionsbreite + 13
                     iSkontoBetrag = True
                 End If
                 If NINB(myTable.Rows.Item(0).Item("Netto_BetragInVZ")) = True Then
-                    iDummyPosition = iDummyPosition + 13
+                    iPositionsbreite = iPositionsbreite + 13
                     iNettoBetrag = True
                 End If
-                ' Each enabled field adds its width to iDummyPosition, and the limit is how many
+                ' Each enabled field adds its width to iPositionsbreite, and the limit is how many
                 ' invoices fit into 144 at that width. Example: invoice number 19 plus net amount
                 ' 13 gives 32, and Int(144 / 32) allows 4 invoices.
                 ' With every field switched off the limit stays 0, as without a LayoutVZ row.
-                If iDummyPosition > 0 Then Limit_Anzahl_Positionen = Int(144 / iDummyPosition)
+                If iPositionsbreite > 0 Then Limit_Anzahl_Positionen = Int(144 / iPositionsbreite)
             End If
 
             myTable = New DataTable
@@ -1453,25 +1451,25 @@ Module modSEPA
     ''' advice number, sender line and recipient address.
     ''' </summary>
     Private Sub newAvisPage(ByRef xPage As Gnostice.PDFOne.PDFPage, ByVal myAvis As clSEPA.clZahlungsavis, ByVal lCorner As Single, ByVal PageCount As Integer)
-        Dim tstr As String = String.Empty
+        Dim strAbsender As String = String.Empty
         xPage = New Gnostice.PDFOne.PDFPage(Drawing.Printing.PaperKind.A4)
 
         ' Seitenzahl schreiben
         xPage.WriteText("Seite " & PageCount & "       " & "Avisnummer: " & myAvis.Avisnummer, New Gnostice.PDFOne.PDFFont(Gnostice.PDFOne.StdType1Font.Helvetica, 7), 0.2, 0.2)
 
         ' Absenderdaten
-        tstr = myAvis.Sender_Name & " "
-        tstr &= myAvis.Sender_Adresse.AdrLine1 & " "
-        tstr &= myAvis.Sender_Adresse.Ctry & " "
-        tstr &= myAvis.Sender_Adresse.AdrLine2 & " "
+        strAbsender = myAvis.Sender_Name & " "
+        strAbsender &= myAvis.Sender_Adresse.AdrLine1 & " "
+        strAbsender &= myAvis.Sender_Adresse.Ctry & " "
+        strAbsender &= myAvis.Sender_Adresse.AdrLine2 & " "
 
-        xPage.WriteText(tstr, New Gnostice.PDFOne.PDFFont(Gnostice.PDFOne.StdType1Font.Helvetica, 6), lCorner, 1.65)
-        Dim fon1 As Gnostice.PDFOne.PDFFont
-        fon1 = New Gnostice.PDFOne.PDFFont(Gnostice.PDFOne.StdType1Font.Helvetica, 6)
+        xPage.WriteText(strAbsender, New Gnostice.PDFOne.PDFFont(Gnostice.PDFOne.StdType1Font.Helvetica, 6), lCorner, 1.65)
+        Dim fontAbsender As Gnostice.PDFOne.PDFFont
+        fontAbsender = New Gnostice.PDFOne.PDFFont(Gnostice.PDFOne.StdType1Font.Helvetica, 6)
 
         ' The line is as long as the sender text measured in inches at 6 pt, so it underlines
         ' exactly that text.
-        xPage.DrawLine(New Pen(Color.Black, 1), New PointF(lCorner, 1.8), New PointF(lCorner + fon1.GetTextWidth(tstr, Gnostice.PDFOne.PDFMeasurementUnit.Inch), 1.8))
+        xPage.DrawLine(New Pen(Color.Black, 1), New PointF(lCorner, 1.8), New PointF(lCorner + fontAbsender.GetTextWidth(strAbsender, Gnostice.PDFOne.PDFMeasurementUnit.Inch), 1.8))
 
         ' Empfaengerdaten
         xPage.WriteText(myAvis.Empfänger_Name, New Gnostice.PDFOne.PDFFont(Gnostice.PDFOne.StdType1Font.Helvetica, 12), lCorner, 2.1)
@@ -1486,7 +1484,7 @@ Module modSEPA
     Private Sub DruckeProtokoll(ByVal sender As Object, ByVal e As DevExpress.XtraPrinting.CreateAreaEventArgs)
         Try
 
-            Dim MarginTopBottom As Double = 50
+            Dim yPosition As Double = 50
             ' The 1 × 1 bitmap only provides a Graphics object for MeasureString.
             Dim bmp As Bitmap = New Bitmap(1, 1)
             Dim measureGraphic As Graphics = Graphics.FromImage(bmp)
@@ -1496,18 +1494,18 @@ Module modSEPA
             Dim brick As New DevExpress.XtraPrinting.TextBrick
             brick.Text = "Protokoll der Erzeugten Dateien"
             brick.Font = New Font("Tahoma", 16, FontStyle.Regular)
-            brick.Rect = New RectangleF(10, MarginTopBottom, 600.0F, measureGraphic.MeasureString(brick.Text, brick.Font).Height)
-            MarginTopBottom += measureGraphic.MeasureString(brick.Text, brick.Font).Height + 10
+            brick.Rect = New RectangleF(10, yPosition, 600.0F, measureGraphic.MeasureString(brick.Text, brick.Font).Height)
+            yPosition += measureGraphic.MeasureString(brick.Text, brick.Font).Height + 10
             brick.BorderColor = Color.Transparent
             e.Graph.DrawBrick(brick, brick.Rect)
 
-            For Each gpath As String In lstCreatedFiles
+            For Each Eintrag As String In lstCreatedFiles
                 Dim myTextBrick As New DevExpress.XtraPrinting.TextBrick
 
-                myTextBrick.Text = gpath
+                myTextBrick.Text = Eintrag
                 myTextBrick.Font = New Font("Tahoma", 8, FontStyle.Regular)
-                myTextBrick.Rect = New RectangleF(10, MarginTopBottom, 600.0F, measureGraphic.MeasureString(myTextBrick.Text, myTextBrick.Font).Height)
-                MarginTopBottom += measureGraphic.MeasureString(myTextBrick.Text, myTextBrick.Font).Height + 10
+                myTextBrick.Rect = New RectangleF(10, yPosition, 600.0F, measureGraphic.MeasureString(myTextBrick.Text, myTextBrick.Font).Height)
+                yPosition += measureGraphic.MeasureString(myTextBrick.Text, myTextBrick.Font).Height + 10
                 myTextBrick.BorderColor = Color.Transparent
                 e.Graph.DrawBrick(myTextBrick, myTextBrick.Rect)
 
@@ -1518,8 +1516,8 @@ Module modSEPA
             brick.Font = New Font("Tahoma", 10, FontStyle.Regular)
             ' The label sits 20 below the last entry, while y moves by the label's height plus 60.
             ' This leaves space to sign above the line.
-            brick.Rect = New RectangleF(10, CSng(MarginTopBottom + 20), 600.0F, measureGraphic.MeasureString(brick.Text, brick.Font).Height)
-            MarginTopBottom += measureGraphic.MeasureString(brick.Text, brick.Font).Height + 60
+            brick.Rect = New RectangleF(10, CSng(yPosition + 20), 600.0F, measureGraphic.MeasureString(brick.Text, brick.Font).Height)
+            yPosition += measureGraphic.MeasureString(brick.Text, brick.Font).Height + 60
             brick.BorderColor = Color.Transparent
             e.Graph.DrawBrick(brick, brick.Rect)
 
@@ -1528,8 +1526,8 @@ Module modSEPA
             myLine.BorderStyle = DevExpress.XtraPrinting.BorderSide.Right
             myLine.LineStyle = Drawing2D.DashStyle.DashDot
             myLine.LineDirection = DevExpress.XtraReports.UI.LineDirection.Slant
-            myLine.Rect = (New RectangleF(10, MarginTopBottom, 250, 1))
-            MarginTopBottom += 10
+            myLine.Rect = (New RectangleF(10, yPosition, 250, 1))
+            yPosition += 10
             myLine.BorderColor = Color.Black
             e.Graph.DrawBrick(myLine)
             measureGraphic.Dispose()
