@@ -164,7 +164,6 @@ Public Class clDatabase
     Public Function DatenbankErstellen(ByVal Datenbankserver As String, ByVal Datenbankbenutzer As String, ByVal Datenbankpasswort As String) As Boolean
         Try
             Dim ergebnis As Boolean = True
-            Dim strSql As String = String.Empty
             '
             'DB noch nicht vorhanden also eine erstellen
             DBConnSQL.ConnectionString = (New SqlConnectionStringBuilder With {.DataSource = Datenbankserver, .UserID = Datenbankbenutzer, .Password = Datenbankpasswort}).ConnectionString
@@ -174,9 +173,9 @@ Public Class clDatabase
                 If DBConnSQL.State = ConnectionState.Open Then DBConnSQL.Close()
                 ' The existence guard makes the statement harmless if the database has appeared
                 ' since DatabaseExists ran.
-                Dim dummycmd As New SqlCommand("IF NOT EXISTS (SELECT [name] FROM sys.databases WHERE [name] = 'FIBSEPA') CREATE DATABASE FIBSEPA", DBConnSQL)
+                Dim createCmd As New SqlCommand("IF NOT EXISTS (SELECT [name] FROM sys.databases WHERE [name] = 'FIBSEPA') CREATE DATABASE FIBSEPA", DBConnSQL)
                 DBConnSQL.Open()
-                dummycmd.ExecuteNonQuery()
+                createCmd.ExecuteNonQuery()
             Catch ex As Exception
                 ergebnis = False
             End Try
@@ -679,7 +678,6 @@ Public Class clDatabase
     ''' <param name="Datenbankpasswort">SQL-Server PW</param>
     ''' <returns>true wenn Datenbank vorhanden</returns>
     Private Function DatabaseExists(ByVal Datenbankserver As String, ByVal Datenbankbenutzer As String, ByVal Datenbankpasswort As String) As Boolean
-        Dim strSql As String = String.Empty
         Dim tempconn As New SqlConnection()
         Dim result As Boolean = False
         '####################################################################################################
@@ -736,7 +734,6 @@ Public Class clDatabase
     ''' </summary>
     Private Function UpdateDatabase() As Boolean
         Try
-            Dim bolret As Boolean = True
             Dim strSql As String = String.Empty
             Dim dbVersion As DataTable = New DataTable
             Dim exit_do As Boolean = False
@@ -883,7 +880,7 @@ Public Class clDatabase
                     exit_do = True
                 End If
             Loop
-            Return bolret
+            Return True
         Catch ex As Exception
             WriteErrLog(ex, "", "\error", "errorlog.txt", False)
             Return False

@@ -146,7 +146,7 @@ Module modMain
         Try
             Dim strSql As String = String.Empty
             Dim tabGrundeinstellungen As DataTable = New DataTable
-            Dim xWert As Boolean = False
+            Dim erfolgreich As Boolean = False
 
             strSql = "SELECT * FROM grundeinstellungen WHERE Kennung = '" & Kennung.ToString & "'"
             MyConnection.SelektionAusfuehren(strSql, tabGrundeinstellungen, False)
@@ -156,16 +156,16 @@ Module modMain
             If Not tabGrundeinstellungen Is Nothing AndAlso tabGrundeinstellungen.Rows.Count > 0 Then
                 strSql = "UPDATE grundeinstellungen SET Wert = '" & Replace(Wert, "'", "''") & "' WHERE Kennung = '" & Kennung.ToString & "'"
                 MyConnection.AbfrageAusfuehren(strSql)
-                xWert = True
+                erfolgreich = True
             Else
                 strSql = "INSERT INTO grundeinstellungen (Kennung,Wert) VALUES ('" & Kennung.ToString & "','" & Replace(Wert, "'", "''") & "')"
                 MyConnection.AbfrageAusfuehren(strSql)
-                xWert = True
+                erfolgreich = True
             End If
 
 
             ' True after either branch; False only when an exception was caught and logged.
-            Return xWert
+            Return erfolgreich
 
         Catch ex As Exception
             WriteErrLog(ex)
