@@ -16,9 +16,6 @@ Public Class clDatabase
     Public Enum enDBType As Integer
         ACCESS = 1
         SQL = 2
-        SQLServer = SQL
-        MSSQL = SQL
-        MSAccess = ACCESS
     End Enum
     ''' <summary>
     ''' The member names are stored as Kennung text via ToString. Renaming a member breaks lookups
